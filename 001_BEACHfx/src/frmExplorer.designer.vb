@@ -1,0 +1,52 @@
+Partial Class frmExplorer
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents UltraToolbarsManager1 As Infragistics.Win.UltraWinToolbars.UltraToolbarsManager
+    Friend WithEvents panMapTab As System.Windows.Forms.Panel
+    Friend WithEvents panMapTab_Fill_Panel As System.Windows.Forms.Panel
+    Friend WithEvents _panMapTab_Toolbars_Dock_Area_Left As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents _panMapTab_Toolbars_Dock_Area_Right As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents _panMapTab_Toolbars_Dock_Area_Top As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents _panMapTab_Toolbars_Dock_Area_Bottom As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents lvItems As System.Windows.Forms.ListView
+    Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
+    Friend WithEvents lblMapPoint As System.Windows.Forms.Label
+    Friend WithEvents mnuSRDStatistics As System.Windows.Forms.MenuItem
+    Friend WithEvents uddDropDown As Infragistics.Win.UltraWinGrid.UltraDropDown
+    Friend WithEvents cboEventOutputLevel As System.Windows.Forms.ComboBox
+    Friend WithEvents cboDebugOutputLevel As System.Windows.Forms.ComboBox
+    Friend WithEvents cboStormOutputLevel As System.Windows.Forms.ComboBox
+    Friend WithEvents cboDamageOutputLevel As System.Windows.Forms.ComboBox
+    Friend WithEvents cboNourishmentOutputLevel As System.Windows.Forms.ComboBox
+    Friend WithEvents lblStormResponseOutputLevel As System.Windows.Forms.Label
+    Friend WithEvents cboStormResponseOutputLevel As System.Windows.Forms.ComboBox
+    Friend WithEvents mnuCloneFunction As System.Windows.Forms.MenuItem
+    Friend WithEvents btnOutputs As System.Windows.Forms.Button
+    Friend WithEvents btnConfiguration As System.Windows.Forms.Button
+    Friend WithEvents mnuDeleteDamageFunction As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExport As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExportDamageFunctions As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExportFunctionType As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExportSelectedDamageFunction As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExportSelectedSubmergedProfile As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExportSubmergedProfiles As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAddScenario As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuDeleteScenario As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExportAllScenarios As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExportSelectedScenario As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExportStorms As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExportProjectInformation As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExportDamageFunctionMatrix As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExportSpecificStorms As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuNourishmentAltsForReaches As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExportProject As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImport As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImportShorelineStructures As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImportSubmergedProfiles As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImportStorms As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImportSpecificStorms As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImportScenarios As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImportDamageFunctions As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImportProjectConfigurationData As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImportReachNourishmentAltData As System.Windows.Forms.MenuItem
+End Class

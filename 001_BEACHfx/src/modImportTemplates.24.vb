@@ -1,0 +1,467 @@
+Imports System.IO
+Imports System.Data.OleDb
+Imports MapWinGIS
+
+Partial Module modImportTemplates
+
+#Region "Import From Shapefile"
+
+#Region "Reaches"
+    ''' <summary>
+    ''' Imports polygon reach records from the shapefile into tblReach and returns the number of
+    ''' rows inserted, or -1 when the import aborts (no connection, the shapefile will not open,
+    ''' wrong geometry type, wrong field count, or an exception). Record-level problems do not
+    ''' abort; they go to the error collection and set blnErrorsOccurred.
+    ''' </summary>
+    Public Function ImportReachesFromShapefile(ByRef strShapefilePath As String,
+                                               ByRef blnOverWrite As Boolean,
+                                               ByRef blnImportLog As Boolean,
+                                               ByRef swOutputFile As StreamWriter,
+                                               ByRef blnErrorsOccurred As Boolean) As Integer
+        ' The attributes are read by position, 0 through 26, so the field order in the template
+        ' matters as much as the count. Index 1 is never read.
+        Const FIELDCOUNT As Integer = 27
+        Dim totalRecordCt As Integer = 0
+        Const FAILMESSAGE As String = "REACH IMPORT FROM SHAPEFILE FAILED"
+        Const ABORT_TITLE As String = "Reach Import Aborted"
+
+        Dim strSQL As String
+        Dim conData As OleDbConnection = Nothing
+        Dim cmdInsert As OleDbCommand = Nothing
+        Dim daReach As OleDb.OleDbDataAdapter = Nothing
+        Dim cbReach As OleDb.OleDbCommandBuilder = Nothing
+        Dim dtReach As DataTable = Nothing
+        Dim rowReach As DataRow = Nothing
+
+        'get lists of ids for all parent tables so we don't have to save the tables
+        Dim iLandOwnerIDs As ArrayList = Nothing
+        Dim iLandOwnerNums As ArrayList = Nothing
+
+        Dim iExistingReachIDs As ArrayList
+        Dim iLocIndex As Integer = -1
+
+        Dim errorCollection As Collection = Nothing
+        Dim parentID As Integer = 0
+
+        Dim shpReach As New Shapefile
+
+        Dim IntI As Integer = 0
+
+        Dim reachStartX As Double = 0
+        Dim reachStartY As Double = 0
+        Dim reachEndX As Double = 0
+        Dim reachEndY As Double = 0
+        Dim reachShorewardStartX As Double = 0
+        Dim reachShorewardStartY As Double = 0
+        Dim reachShorewardEndX As Double = 0
+        Dim reachShorewardEndY As Double = 0
+        Dim lBWestX As Double = 0
+        Dim lBWestY As Double = 0
+        Dim lBEastX As Double = 0
+        Dim lBEastY As Double = 0
+        Dim profileNum As Integer = 0
+        Dim reachNum As Integer = 0
+        Dim reachDesc As String = ""
+        Dim length As Double = 0
+        Dim reachEroRate As Double = 0
+        Dim upFillVol As Double = 0
+        Dim offLShoreVol As Double = 0
+        Dim dist As Double = 0
+        Dim bbrwrf As String = ""
+        Dim ractstr As String = ""
+        Dim pnstr As String = ""
+        Dim enstr As String = ""
+        Dim econid As Integer = 0
+        Dim dbltemp As Double = 0
+
+
+        Try
+            conData = New OleDbConnection
+            errorCollection = New Collection
+            blnErrorsOccurred = False
+            If ConnectToData(conData, "") = True Then
+                cmdInsert = New OleDbCommand
+                cmdInsert.Connection = conData
+
+                iLandOwnerIDs = New ArrayList
+                iLandOwnerNums = New ArrayList
+                iExistingReachIDs = New ArrayList
+
+                'write to log
+                If blnImportLog = True Then
+                    swOutputFile.WriteLine()
+                    swOutputFile.WriteLine("*******************************************************")
+                    swOutputFile.WriteLine("Import Reaches From Shapefile")
+                    swOutputFile.WriteLine("*******************************************************")
+                    swOutputFile.WriteLine()
+                    swOutputFile.WriteLine()
+                    If blnOverWrite = False Then
+                        swOutputFile.WriteLine("Appending to existing Reaches")
+                    Else
+                        swOutputFile.WriteLine("Overwriting existing Reaches")
+
+                    End If
+                End If
+
+                'get valid parent IDs
+                strSQL = "SELECT p.ProfileID, p.ProfileNumber " _
+                        & "FROM tblProfile p " _
+                        & "WHERE p.ProfileNumber IS NOT NULL;"
+
+                Dim cmdProfile As New OleDbCommand(strSQL, conData)
+                ' iLandOwnerIDs and iLandOwnerNums are filled in step, so the same index in both
+                ' lists gives a profile's ID and its number. GetInt32 needs both columns to be
+                ' integer typed.
+                Dim readerSQL As OleDbDataReader = cmdProfile.ExecuteReader
+                With readerSQL
+                    Do While .Read
+                        iLandOwnerIDs.Add(readerSQL.GetInt32(0))
+                        iLandOwnerNums.Add(readerSQL.GetInt32(1))
+
+                    Loop
+                    .Close()
+                End With
+
+                'if not overwriting, get existing IDs
+                If blnOverWrite = False Then
+                    ' Existing reach numbers are loaded only when appending. When overwriting,
+                    ' tblReach is emptied below, so an empty list is correct.
+                    strSQL = "SELECT DISTINCT r.ReachNumber " _
+                            & "FROM tblReach r " _
+                            & "WHERE r.ReachNumber IS NOT NULL"
+                    cmdProfile.CommandText = strSQL
+                    cmdProfile.Connection = conData
+                    readerSQL = cmdProfile.ExecuteReader
+                    With readerSQL
+                        Do While .Read
+                            iExistingReachIDs.Add(readerSQL.GetInt32(0))
+                        Loop
+                        .Close()
+                    End With
+                End If
+
+                'open shapefile
+                If Not shpReach.Open(strShapefilePath, Nothing) Then
+                    'error - cannot open shapefile
+                    Dim strMsg As String = "Attempt to open shapefile failed.  Please ensure you have chosen the correct template file and that it is not being used by another process."
+                    MsgBox(strMsg, MsgBoxStyle.Critical, ABORT_TITLE)
+                    If blnImportLog = True Then
+                        swOutputFile.WriteLine()
+                        swOutputFile.WriteLine(FAILMESSAGE)
+                        swOutputFile.WriteLine(strMsg)
+                    End If
+                    totalRecordCt = -1
+                    blnErrorsOccurred = True
+                    GoTo REACH_EXIT_FUNCTION
+                End If
+
+                'make sure shapefile type is correct
+                If Not (shpReach.ShapefileType = ShpfileType.SHP_POLYGON Or shpReach.ShapefileType = ShpfileType.SHP_POLYGONM Or shpReach.ShapefileType = ShpfileType.SHP_POLYGONZ) Then
+                    'error
+                    Dim strMsg As String = "The specified shapefile is not the correct shapefile type.  A file containing polygons is expected."
+                    MsgBox(strMsg, MsgBoxStyle.Critical, ABORT_TITLE)
+                    If blnImportLog = True Then
+                        swOutputFile.WriteLine()
+                        swOutputFile.WriteLine(FAILMESSAGE)
+                        swOutputFile.WriteLine(strMsg)
+                    End If
+                    totalRecordCt = -1
+                    blnErrorsOccurred = True
+                    shpReach.Close()
+                    GoTo REACH_EXIT_FUNCTION
+                End If
+
+                'if column missing, return from procedure
+                If shpReach.NumFields <> FIELDCOUNT Then
+                    'error
+                    Dim strMsg As String = "SHAPEFILE DOES NOT CONTAIN THE EXPECTED NUMBER OF ATTRIBUTE FIELDS:  " &
+                            shpReach.NumFields & " attributes were found for the Reaches template file instead of the expected number of " &
+                            FIELDCOUNT & ".  Import attempt aborted."
+                    MsgBox(strMsg, MsgBoxStyle.Critical, ABORT_TITLE)
+                    If blnImportLog = True Then
+                        swOutputFile.WriteLine()
+                        swOutputFile.WriteLine(FAILMESSAGE)
+                        swOutputFile.WriteLine(strMsg)
+                    End If
+                    totalRecordCt = -1
+                    blnErrorsOccurred = True
+                    shpReach.Close()
+                    GoTo REACH_EXIT_FUNCTION
+                End If
+
+                'delete existing records if necessary
+                If blnOverWrite = True Then
+                    'delete reach data
+
+                    strSQL = "DELETE * FROM tblReachEmergencyNourishmentAlternative"
+                    cmdInsert.CommandText = strSQL
+                    cmdInsert.ExecuteNonQuery()
+
+                    strSQL = "DELETE * FROM tblReachPlannedNourishmentAlternative"
+                    cmdInsert.CommandText = strSQL
+                    cmdInsert.ExecuteNonQuery()
+
+                    strSQL = "DELETE * FROM tblReachPlanformRate"
+                    cmdInsert.CommandText = strSQL
+                    cmdInsert.ExecuteNonQuery()
+
+                    strSQL = "DELETE * FROM tblReach"
+                    cmdInsert.CommandText = strSQL
+                    cmdInsert.ExecuteNonQuery()
+
+                End If
+
+                'get adapter for inserting
+                strSQL = "SELECT * FROM tblReach"
+                daReach = New OleDbDataAdapter(strSQL, conData)
+                dtReach = New DataTable("tblReach")
+                ' Fill gives the command builder the column schema it needs to generate the insert
+                ' command. Rows added with NewRow stay in the Added state, so Update only inserts
+                ' them.
+                daReach.Fill(dtReach)
+                cbReach = New OleDbCommandBuilder(daReach)
+                daReach.InsertCommand = cbReach.GetInsertCommand
+                daReach.DeleteCommand = cbReach.GetDeleteCommand
+                daReach.UpdateCommand = cbReach.GetUpdateCommand
+
+                'iterate through shapes to get attribute info
+                totalRecordCt = 0
+
+                ' The AndAlso chain stops at the first attribute that fails to convert, and that
+                ' record is skipped. The variables are not reset between records.
+                For IntI = 0 To shpReach.NumShapes - 1
+                    If TypeCastAttributeAsInt(profileNum, shpReach, IntI, 0, errorCollection) AndAlso TypeCastAttributeAsInt(reachNum, shpReach, IntI, 2, errorCollection) _
+                        AndAlso TypeCastAttributeAsString(reachDesc, shpReach, IntI, 3, errorCollection) AndAlso TypeCastAttributeAsDouble(length, shpReach, IntI, 4, errorCollection) _
+                        AndAlso TypeCastAttributeAsDouble(reachEroRate, shpReach, IntI, 5, errorCollection) AndAlso TypeCastAttributeAsDouble(upFillVol, shpReach, IntI, 18, errorCollection) _
+                        AndAlso TypeCastAttributeAsString(bbrwrf, shpReach, IntI, 19, errorCollection) AndAlso TypeCastAttributeAsDouble(offLShoreVol, shpReach, IntI, 20, errorCollection) _
+                        AndAlso TypeCastAttributeAsString(ractstr, shpReach, IntI, 21, errorCollection) AndAlso TypeCastAttributeAsString(pnstr, shpReach, IntI, 22, errorCollection) _
+                        AndAlso TypeCastAttributeAsString(enstr, shpReach, IntI, 23, errorCollection) AndAlso TypeCastAttributeAsDouble(dist, shpReach, IntI, 24, errorCollection) _
+                        AndAlso TypeCastAttributeAsInt(econid, shpReach, IntI, 25, errorCollection) AndAlso TypeCastAttributeAsDouble(dbltemp, shpReach, IntI, 26, errorCollection) Then
+
+                        'only import if primary key and required fields have values
+
+                        If reachDesc = "" Then
+                            errorCollection.Add(CreateValueRequiredError("ReachDesc", "Reach Description", IntI))
+                        ElseIf ractstr = "" Then
+                            'blank MT flag
+                            errorCollection.Add(CreateValueRequiredError("RActive", "Reach Active", IntI))
+                        ElseIf (ractstr.ToUpper <> "TRUE" AndAlso ractstr.ToUpper <> "FALSE") Then
+                            'value not valid boolean
+                            errorCollection.Add(CreateValueNotBooleanError("RActive", "Reach Active", ractstr, IntI))
+                        ElseIf bbrwrf = "" Then
+                            'blank MT flag
+                            errorCollection.Add(CreateValueRequiredError("BackBayF", "Back Bay Flooding Flag", IntI))
+                        ElseIf (bbrwrf.ToUpper <> "TRUE" AndAlso bbrwrf.ToUpper <> "FALSE") Then
+                            'value not valid boolean
+                            errorCollection.Add(CreateValueNotBooleanError("BackBayF", "Back Bay Flooding Flag", bbrwrf, IntI))
+                        ElseIf enstr = "" Then
+                            'blank MT flag
+                            errorCollection.Add(CreateValueRequiredError("ENourishF", "Emergency Nourishment Flag", IntI))
+                        ElseIf (enstr.ToUpper <> "TRUE" AndAlso enstr.ToUpper <> "FALSE") Then
+                            'value not valid boolean
+                            errorCollection.Add(CreateValueNotBooleanError("ENourishF", "Emergency Nourishment Flag", enstr, IntI))
+                        ElseIf pnstr = "" Then
+                            'blank MT flag
+                            errorCollection.Add(CreateValueRequiredError("PNourishF", "Planned Nourishment Flag", IntI))
+                        ElseIf (pnstr.ToUpper <> "TRUE" AndAlso pnstr.ToUpper <> "FALSE") Then
+                            'value not valid boolean
+                            errorCollection.Add(CreateValueNotBooleanError("PNourishF", "Planned Nourishment Flag", pnstr, IntI))
+                        Else
+
+                            ' The conversion results for the coordinate fields are ignored, so a
+                            ' failure here does not reject the record.
+                            TypeCastAttributeAsDouble(reachStartX, shpReach, IntI, 6, errorCollection)
+                            TypeCastAttributeAsDouble(reachStartY, shpReach, IntI, 7, errorCollection)
+
+                            TypeCastAttributeAsDouble(reachEndX, shpReach, IntI, 8, errorCollection)
+                            TypeCastAttributeAsDouble(reachEndY, shpReach, IntI, 9, errorCollection)
+
+                            TypeCastAttributeAsDouble(reachShorewardStartX, shpReach, IntI, 10, errorCollection)
+                            TypeCastAttributeAsDouble(reachShorewardStartY, shpReach, IntI, 11, errorCollection)
+
+                            TypeCastAttributeAsDouble(reachShorewardEndX, shpReach, IntI, 12, errorCollection)
+                            TypeCastAttributeAsDouble(reachShorewardEndY, shpReach, IntI, 13, errorCollection)
+
+                            TypeCastAttributeAsDouble(lBWestX, shpReach, IntI, 14, errorCollection)
+                            TypeCastAttributeAsDouble(lBWestY, shpReach, IntI, 15, errorCollection)
+
+                            TypeCastAttributeAsDouble(lBEastX, shpReach, IntI, 16, errorCollection)
+                            TypeCastAttributeAsDouble(lBEastY, shpReach, IntI, 17, errorCollection)
+
+                            ' This also catches reach numbers repeated within the same file,
+                            ' because each accepted number is added to the list below. The first
+                            ' occurrence wins.
+                            iLocIndex = iExistingReachIDs.IndexOf(CInt(reachNum))
+                            If iLocIndex > -1 Then
+                                'duplicate record
+                                errorCollection.Add(CreateDuplicateRecordError("ReachNum", "Reach Number", reachNum.ToString, IntI))
+                            Else
+
+                                'get parent record ID
+                                iLocIndex = iLandOwnerNums.IndexOf(CInt(profileNum))
+                                ' A record whose profile number is not in tblProfile is rejected.
+                                If iLocIndex = -1 Then
+                                    'failed parent record test
+                                    errorCollection.Add(CreateParentRecordNotFoundError("ProfileNum", "Profile Number", profileNum.ToString, IntI))
+                                Else
+                                    'passed parent record test
+                                    parentID = CInt(iLandOwnerIDs(iLocIndex))
+                                    Dim tstPoint As MapWinGIS.Shape
+                                    tstPoint = shpReach.Shape(IntI)
+                                    ' Shapefile polygon rings are closed, so 5 points means four
+                                    ' corners plus the repeated first point.
+                                    If tstPoint.numPoints <> 5 Then
+
+                                        errorCollection.Add(CreateInvalidNumberOfPointsError(reachNum, reachDesc, IntI, "Reach", tstPoint.numPoints))
+
+                                    Else
+                                        'get the x and ys
+                                        'if there is data
+                                        If reachStartX = 0 Then
+                                            reachStartX = tstPoint.Point(0).x
+                                        End If
+                                        If reachStartY = 0 Then
+                                            reachStartY = tstPoint.Point(0).y
+                                        End If
+                                        If reachEndX = 0 Then
+                                            reachEndX = tstPoint.Point(1).x
+                                        End If
+                                        If reachEndY = 0 Then
+                                            reachEndY = tstPoint.Point(1).y
+                                        End If
+                                        If reachShorewardStartX = 0 Then
+                                            reachShorewardStartX = tstPoint.Point(3).x
+                                        End If
+                                        If reachShorewardStartY = 0 Then
+                                            reachShorewardStartY = tstPoint.Point(3).y
+                                        End If
+                                        If reachShorewardEndX = 0 Then
+                                            reachShorewardEndX = tstPoint.Point(2).x
+                                        End If
+                                        If reachShorewardEndY = 0 Then
+                                            reachShorewardEndY = tstPoint.Point(2).y
+                                        End If
+
+                                        'add to the list of existing reach numbers
+                                        iExistingReachIDs.Add(reachNum)
+
+
+                                        rowReach = dtReach.NewRow
+
+                                        rowReach("ProfileID") = parentID
+                                        rowReach("ReachNumber") = reachNum
+
+                                        rowReach("ReachDescription") = reachDesc
+                                        rowReach("Length") = length
+                                        rowReach("HistoricErosionRate") = reachEroRate
+
+                                        rowReach("ReachStartPointEasting") = reachStartX
+                                        rowReach("ReachStartPointNorthing") = reachStartY
+                                        rowReach("ReachEndPointEasting") = reachEndX
+                                        rowReach("ReachEndPointNorthing") = reachEndY
+                                        rowReach("ReachShorewardStartPointEasting") = reachShorewardStartX
+                                        rowReach("ReachShorewardStartPointNorthing") = reachShorewardStartY
+                                        rowReach("ReachShorewardEndPointEasting") = reachShorewardEndX
+                                        rowReach("ReachShorewardEndPointNorthing") = reachShorewardEndY
+                                        rowReach("ReachSBeachLandwardBoundaryEasting") = lBWestX
+                                        rowReach("ReachSBeachLandwardBoundaryNorthing") = lBWestY
+                                        rowReach("ReachSBeachSeawardBoundaryEasting") = lBEastX
+                                        rowReach("ReachSBeachSeawardBoundaryNorthing") = lBEastY
+
+
+                                        ' Attribute 18 is stored as BermWidthRecoveryFactor and
+                                        ' attribute 20 as UplandWidth.
+                                        rowReach("BermWidthRecoveryFactor") = upFillVol
+                                        ' Validation already limited the flags to TRUE or FALSE in
+                                        ' any case, so only TRUE gives True here.
+                                        rowReach("BackBayFloodingFlag") = CBool(bbrwrf.ToUpper.Trim = "TRUE")
+
+                                        rowReach("PlannedNourishmentFlag") = CBool(pnstr.ToUpper.Trim = "TRUE")
+                                        rowReach("EmergencyNourishmentFlag") = CBool(enstr.ToUpper.Trim = "TRUE")
+                                        rowReach("UplandWidth") = offLShoreVol
+                                        rowReach("ReachActive") = CBool(ractstr.ToUpper.Trim = "TRUE")
+
+                                        rowReach("FloodingThreshold") = dist
+                                        rowReach("EconomicReachNumber") = econid
+                                        rowReach("ControlLineOffset") = dbltemp
+                                        ' The template has no fields for these two columns, so
+                                        ' they are always 0.
+                                        rowReach("LandLossContourElevation") = 0
+                                        rowReach("LandLossCost") = 0
+
+                                        dtReach.Rows.Add(rowReach)
+
+                                        totalRecordCt += 1
+                                    End If
+                                End If
+                            End If
+                        End If
+                    End If
+                Next
+
+                ' All accepted rows are written in one Update at the end. If it throws, the Catch
+                ' block returns -1 even though some rows may already have been inserted.
+                If totalRecordCt > 0 Then
+                    'insert records
+                    daReach.Update(dtReach)
+                End If
+
+                ' Any rejected record sets the error flag, even when other rows were inserted.
+                blnErrorsOccurred = (errorCollection.Count > 0)
+
+                'report errors if any
+                If blnImportLog = True Then
+                    WriteImportErrorsToLog(swOutputFile, errorCollection, "Reach", totalRecordCt)
+                End If
+            Else
+                Dim strError As String = "Could not connect to the database."
+                MsgBox(strError, MsgBoxStyle.Critical, Nothing)
+                blnErrorsOccurred = True
+                totalRecordCt = -1
+                If blnImportLog = True Then
+                    swOutputFile.WriteLine()
+                    swOutputFile.WriteLine(FAILMESSAGE)
+                    swOutputFile.WriteLine(strError)
+                End If
+            End If
+
+        Catch ex As Exception
+            WriteUnhandledError("ImportReachesFromShapefile", "modImportTemplates", ex, "")
+            blnErrorsOccurred = True
+            totalRecordCt = -1
+            If blnImportLog = True Then
+                swOutputFile.WriteLine()
+                swOutputFile.WriteLine(FAILMESSAGE)
+                swOutputFile.WriteLine("Error Message: " & ex.Message)
+            End If
+        Finally
+            ' This Finally block also runs on the GoTo exits, which close the shapefile first.
+            ' Close is then called a second time.
+            DisconnectFromData(conData)
+            shpReach.Close()
+            shpReach = Nothing
+
+            'release variables
+            conData = Nothing
+            cmdInsert = Nothing
+
+            rowReach = Nothing
+            dtReach = Nothing
+            cbReach = Nothing
+            daReach = Nothing
+
+            ' The return value is set here so that every path, including the GoTo exits, returns
+            ' totalRecordCt.
+            ImportReachesFromShapefile = totalRecordCt
+
+        End Try
+
+' The GoTo statements leave the Try block, so Finally runs before control reaches this label.
+REACH_EXIT_FUNCTION:
+
+    End Function
+#End Region
+
+#End Region
+
+End Module
