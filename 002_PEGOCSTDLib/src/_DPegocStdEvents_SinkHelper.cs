@@ -1,0 +1,91 @@
+namespace PEGOCSTDLib
+{
+    public delegate void _DPegocStdEvents_MouseUpEventHandler(short a, short b, int c, int d);
+    public delegate void _DPegocStdEvents_MouseMoveEventHandler(short a, short b, int c, int d);
+    public delegate void _DPegocStdEvents_MouseDownEventHandler(short a, short b, int c, int d);
+    public delegate void _DPegocStdEvents_KeyUpEventHandler(ref short KeyCode, short Shift);
+    public delegate void _DPegocStdEvents_KeyPressEventHandler(ref short KeyAscii);
+    public delegate void _DPegocStdEvents_KeyDownEventHandler(ref short KeyCode, short Shift);
+    public delegate void _DPegocStdEvents_DblClickEventHandler();
+    public delegate void _DPegocStdEvents_ClickEventHandler();
+    public delegate void _DPegocStdEvents_GridNumberEventHandler(ref short DblClk, ref short nType, ref short nAxis, ref double dNumber);
+    public delegate void _DPegocStdEvents_PreVScrollEventHandler();
+    public delegate void _DPegocStdEvents_PreHScrollEventHandler();
+    public delegate void _DPegocStdEvents_CustomMenuEventHandler(ref short menuindex, ref short submenuindex);
+    public delegate void _DPegocStdEvents_TableAnnotationEventHandler(ref short DblClk, ref short nIndex, ref int nRow, ref int nColumn);
+    public delegate void _DPegocStdEvents_CustomGridNumbersEventHandler(ref short a, ref short b, ref double c, ref string d);
+    public delegate void _DPegocStdEvents_XAxisEventHandler(ref short DblClk, ref short nTop, ref double Xval);
+    public delegate void _DPegocStdEvents_YAxisEventHandler(ref short DblClk, ref short nAxis, ref short nRight, ref double Yval);
+    public delegate void _DPegocStdEvents_XAxisLabelEventHandler(ref short DblClk, ref short nTop);
+    public delegate void _DPegocStdEvents_YAxisLabelEventHandler(ref short DblClk, ref short nAxis, ref short nRight);
+    public delegate void _DPegocStdEvents_MultiBottomTitleEventHandler(ref short DblClk, ref short nIndex, ref short nJustification);
+    public delegate void _DPegocStdEvents_MultiSubTitleEventHandler(ref short DblClk, ref short nIndex, ref short nJustification);
+    public delegate void _DPegocStdEvents_SubTitleEventHandler(ref short DblClk);
+    public delegate void _DPegocStdEvents_MainTitleEventHandler(ref short DblClk);
+    public delegate void _DPegocStdEvents_PopupMenuEventHandler();
+    public delegate void _DPegocStdEvents_CustomizeDlgEventHandler();
+    public delegate void _DPegocStdEvents_PreCursorMoveEventHandler();
+    public delegate void _DPegocStdEvents_HorzScrollEventHandler(ref short SBCode, ref short SBPos);
+    public delegate void _DPegocStdEvents_ZoomOutEventHandler();
+    public delegate void _DPegocStdEvents_ZoomInEventHandler();
+    public delegate void _DPegocStdEvents_VertLineAnnotHotSpotEventHandler(ref short DblClk, ref short nIndex);
+    public delegate void _DPegocStdEvents_HorzLineAnnotHotSpotEventHandler(ref short DblClk, ref short nIndex);
+    public delegate void _DPegocStdEvents_YAxisAnnotHotSpotEventHandler(ref short DblClk, ref short nIndex);
+    public delegate void _DPegocStdEvents_XAxisAnnotHotSpotEventHandler(ref short DblClk, ref short nIndex);
+    public delegate void _DPegocStdEvents_GraphAnnotHotSpotEventHandler(ref short DblClk, ref short nIndex);
+    public delegate void _DPegocStdEvents_CursorMovedEventHandler();
+    public delegate void _DPegocStdEvents_DataHotSpotEventHandler(ref short DblClk, ref int subsetindex, ref int pointindex);
+    public delegate void _DPegocStdEvents_TableHotSpotEventHandler(ref short DblClk, ref int subsetindex, ref int pointindex);
+    public delegate void _DPegocStdEvents_GraphHotSpotEventHandler(ref short DblClk, ref short nAxis, ref double Xval, ref double Yval);
+    public delegate void _DPegocStdEvents_PointHotSpotEventHandler(ref short DblClk, ref int pointindex);
+    public delegate void _DPegocStdEvents_SubsetHotSpotEventHandler(ref short DblClk, ref short subsetindex);
+    public delegate void _DPegocStdEvents_ParamUpdateEventHandler();
+    public delegate void _DPegocStdEvents_VertScrollEventHandler(ref short SBCode, ref short SBPos);
+
+    /// The sink's state: the connection cookie and one delegate per event of <code>_DPegocStdEvents</code>.
+    public sealed partial class _DPegocStdEvents_SinkHelper
+    {
+        public int m_dwCookie;
+        public _DPegocStdEvents_MouseUpEventHandler m_MouseUpDelegate;
+        public _DPegocStdEvents_MouseMoveEventHandler m_MouseMoveDelegate;
+        public _DPegocStdEvents_MouseDownEventHandler m_MouseDownDelegate;
+        public _DPegocStdEvents_KeyUpEventHandler m_KeyUpDelegate;
+        public _DPegocStdEvents_KeyPressEventHandler m_KeyPressDelegate;
+        public _DPegocStdEvents_KeyDownEventHandler m_KeyDownDelegate;
+        public _DPegocStdEvents_DblClickEventHandler m_DblClickDelegate;
+        public _DPegocStdEvents_ClickEventHandler m_ClickDelegate;
+        public _DPegocStdEvents_GridNumberEventHandler m_GridNumberDelegate;
+        public _DPegocStdEvents_PreVScrollEventHandler m_PreVScrollDelegate;
+        public _DPegocStdEvents_PreHScrollEventHandler m_PreHScrollDelegate;
+        public _DPegocStdEvents_CustomMenuEventHandler m_CustomMenuDelegate;
+        public _DPegocStdEvents_TableAnnotationEventHandler m_TableAnnotationDelegate;
+        public _DPegocStdEvents_CustomGridNumbersEventHandler m_CustomGridNumbersDelegate;
+        public _DPegocStdEvents_XAxisEventHandler m_XAxisDelegate;
+        public _DPegocStdEvents_YAxisEventHandler m_YAxisDelegate;
+        public _DPegocStdEvents_XAxisLabelEventHandler m_XAxisLabelDelegate;
+        public _DPegocStdEvents_YAxisLabelEventHandler m_YAxisLabelDelegate;
+        public _DPegocStdEvents_MultiBottomTitleEventHandler m_MultiBottomTitleDelegate;
+        public _DPegocStdEvents_MultiSubTitleEventHandler m_MultiSubTitleDelegate;
+        public _DPegocStdEvents_SubTitleEventHandler m_SubTitleDelegate;
+        public _DPegocStdEvents_MainTitleEventHandler m_MainTitleDelegate;
+        public _DPegocStdEvents_PopupMenuEventHandler m_PopupMenuDelegate;
+        public _DPegocStdEvents_CustomizeDlgEventHandler m_CustomizeDlgDelegate;
+        public _DPegocStdEvents_PreCursorMoveEventHandler m_PreCursorMoveDelegate;
+        public _DPegocStdEvents_HorzScrollEventHandler m_HorzScrollDelegate;
+        public _DPegocStdEvents_ZoomOutEventHandler m_ZoomOutDelegate;
+        public _DPegocStdEvents_ZoomInEventHandler m_ZoomInDelegate;
+        public _DPegocStdEvents_VertLineAnnotHotSpotEventHandler m_VertLineAnnotHotSpotDelegate;
+        public _DPegocStdEvents_HorzLineAnnotHotSpotEventHandler m_HorzLineAnnotHotSpotDelegate;
+        public _DPegocStdEvents_YAxisAnnotHotSpotEventHandler m_YAxisAnnotHotSpotDelegate;
+        public _DPegocStdEvents_XAxisAnnotHotSpotEventHandler m_XAxisAnnotHotSpotDelegate;
+        public _DPegocStdEvents_GraphAnnotHotSpotEventHandler m_GraphAnnotHotSpotDelegate;
+        public _DPegocStdEvents_CursorMovedEventHandler m_CursorMovedDelegate;
+        public _DPegocStdEvents_DataHotSpotEventHandler m_DataHotSpotDelegate;
+        public _DPegocStdEvents_TableHotSpotEventHandler m_TableHotSpotDelegate;
+        public _DPegocStdEvents_GraphHotSpotEventHandler m_GraphHotSpotDelegate;
+        public _DPegocStdEvents_PointHotSpotEventHandler m_PointHotSpotDelegate;
+        public _DPegocStdEvents_SubsetHotSpotEventHandler m_SubsetHotSpotDelegate;
+        public _DPegocStdEvents_ParamUpdateEventHandler m_ParamUpdateDelegate;
+        public _DPegocStdEvents_VertScrollEventHandler m_VertScrollDelegate;
+    }
+}
