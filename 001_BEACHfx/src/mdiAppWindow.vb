@@ -227,7 +227,7 @@ Partial Public Class mdiAppWindow
 
           ' The batch run goes through clsFormInstances.Explorer, not frmShowExplorer, whether or
           ' not an explorer was created just above.
-          clsFormInstances.Explorer.Run(True)
+          If clsFormInstances.Explorer IsNot Nothing Then clsFormInstances.Explorer.Run(True)
 
         Case "mnuLaunchExplorer"
           If clsFormInstances.Explorer Is Nothing And strDatabaseFilePath <> "" And strProjectName <> "" Then
@@ -248,7 +248,7 @@ Partial Public Class mdiAppWindow
         Case "mnuHelpContents"
           ' The help file is looked up relative to the executable's folder, not the current
           ' directory.
-          Help.ShowHelp(Me, Application.StartupPath & "\Help\BeachFX.chm", HelpNavigator.TableOfContents)
+          Help.ShowHelp(Me, Application.StartupPath & "\Help\BeachFX.chm")
 
         Case "mnuResultsReports"
           ' Report, graph, file viewer and animation windows are single instance; a new one opens

@@ -78,7 +78,7 @@ namespace PRIVERIO.Common
         {
             try
             {
-                switch (e.KeyValue)
+                switch ((int)e.KeyCode)
                 {
                     case (short)Keys.Up:
                         // With a dropdown open, Up moves the list selection instead of the cell.
@@ -186,7 +186,7 @@ namespace PRIVERIO.Common
                     case (short)Keys.X:
                         // X toggles checkbox cells. This dereferences ActiveCell without a null
                         // check, so the catch below reports that case.
-                        if (ugGrid.ActiveCell.StyleResolved == ColumnStyle.CheckBox)
+                        if (ugGrid.ActiveCell.StyleResolved == Infragistics.Win.UltraWinGrid.ColumnStyle.CheckBox)
                         {
                             ugGrid.PerformAction(UltraGridAction.ToggleCheckCell);
                             e.Handled = true;
@@ -248,7 +248,7 @@ namespace PRIVERIO.Common
             {
                 if (e.Control)
                 {
-                    switch (e.KeyValue)
+                    switch ((int)e.KeyCode)
                     {
                         case (short)Keys.C:
                             CopyFromGrid(ugGrid);
@@ -603,9 +603,7 @@ namespace PRIVERIO.Common
                 {
                     foreach (UltraGridCell activeCell in ugGrid.Selected.Cells)
                     {
-                        // The null check reads "Requiredb" but the value is read from "Required".
-                        // The block only runs when both properties are set.
-                        if (dtDataTable.Columns[activeCell.Column.ToString()].ExtendedProperties["Requiredb"] != null
+                        if (dtDataTable.Columns[activeCell.Column.ToString()].ExtendedProperties["Required"] != null
                             && dtDataTable.Columns[activeCell.Column.ToString()].ExtendedProperties["Required"].Equals(true))
                         {
                             MessageBox.Show("STUB: CAN NOT CUT FROM REQUIRED FIELD");
@@ -634,7 +632,7 @@ namespace PRIVERIO.Common
                 {
                     //***If entire contents of text is highlighted, we're function like CAN CUT SKIP OF REQUIRED THEN...
                     if (ugGrid.ActiveCell.SelText == ((System.String)ugGrid.ActiveCell.Text).ToString()
-                        && dtDataTable.Columns[ugGrid.ActiveCell.Column.ToString()].ExtendedProperties["Requiredb"] != null
+                        && dtDataTable.Columns[ugGrid.ActiveCell.Column.ToString()].ExtendedProperties["Required"] != null
                         && dtDataTable.Columns[ugGrid.ActiveCell.Column.ToString()].ExtendedProperties["Required"].Equals(true))
                     {
                         MessageBox.Show("STUB: CAN NOT CUT FROM REQUIRED FIELD");

@@ -1,5 +1,6 @@
+extern alias Jet;
 using System;
-using System.Data.OleDb;
+using Jet::System.Data.OleDb;
 using System.Windows.Forms;
 
 namespace SBeachImport

@@ -1,4 +1,5 @@
-using System.Data.OleDb;
+extern alias Jet;
+using Jet::System.Data.OleDb;
 
 namespace SBeachImport
 {

@@ -1,10 +1,11 @@
+extern alias Jet;
 using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Text;
 using System.Data;
 using System.IO;
-using System.Data.OleDb;
+using Jet::System.Data.OleDb;
 using System.Windows.Forms;
 using Microsoft.Win32;
 
