@@ -17,8 +17,8 @@ Public Class frmErrorMessage
 #End Region
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
-        ' Disposing closes the form, which cannot be shown again afterwards.
-        Me.Dispose()
+        ' Closing ends the modal dialog and gives the windows behind it back their input.
+        Me.Close()
     End Sub
 
     Private Sub cmdCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCopy.Click

@@ -12,3 +12,5 @@ Imports System.Runtime.InteropServices
 
 <Assembly: AssemblyVersion("1.2.0.0")>
 <Assembly: AssemblyFileVersion("1.2.0.0")>
+
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("BEACHfx.Tests")>
