@@ -290,9 +290,11 @@ Partial Module modDataControl
                     End If
                 End If
 
-                ' Runs after the IDB and ODB upgrades and before SetupLinkedTables, so the links
-                ' are built against the upgraded governor.
+                ' Runs after the IDB and ODB upgrades. Its steps reach project tables (3.0 to 3.1
+                ' updates tblFunctionType), so the links are made first and made again afterwards
+                ' against the upgraded governor.
                 If needGovOfflineUpgrade Then
+                    SetupLinkedTables(recProjectData.ProjectID)
                     If Not UpdateGovernorDatabase(globalVer) Then
                         MsgBox("An error occured while attempting to update the governor database.", MsgBoxStyle.Critical, "Update Aborted")
                         ' Clearing the path makes later calls skip every check, because the block

@@ -450,7 +450,7 @@ Module modProjectManager
                     Select Case MsgBox("Would you like to open the updated project now?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Open Project")
                         Case MsgBoxResult.Yes
                             'Reconnect
-                            checkDatabase(True)
+                            checkDatabase(intProjectID)
                             setConnectionStatus(MdiAppWindow.UltraStatusBar1, MdiAppWindow.ImageList1)
                             InitializeExplorerDisplay()
                             EnabelDisableMenuItems(MdiAppWindow.UltraToolbarsManager1, True)
