@@ -139,6 +139,7 @@ Public Class frmAnimation
 
         Try
 
+            clsFormInstances.AnimationViewer = Me
             m_strDirectoryPath = GetCurrentProjectDirectoryPath()
             LoadScenarioCombo(cboScenario)                           ' Load the Scenarios into the Scenario combo box
 
@@ -1230,7 +1231,7 @@ Public Class frmAnimation
             ' The filler is read from the application folder on every frame. If it is missing,
             ' AddImage returns False and the AVI keeps only the frames already written.
             If File.Exists(Application.StartupPath & "\FormBackgroundFiller.bmp") Then
-                imgFiller = Image.FromFile(Application.StartupPath & "\FormBackgroundFiller.bmp")
+                imgFiller = Image.FromFile(Path.Combine(Application.StartupPath, "FormBackgroundFiller.bmp"))
             Else
                 MessageBox.Show("Cannot find image 'FormBackgroundFiller.bmp'. Exiting Method.",
                                 "File Missing",

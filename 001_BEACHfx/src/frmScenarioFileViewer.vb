@@ -565,8 +565,8 @@ Public Class frmScenarioFileViewer
     ''' </summary>
     Private Sub cboScenario_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboScenario.SelectedIndexChanged
 
-        'Make sure there are scenario items in the comboBox
-        If cboScenario.Items.Count > 0 Then
+        'Make sure a scenario (not the placeholder or no row) is selected
+        If TypeOf cboScenario.SelectedItem Is clsItemData Then
 
             'Load the sea level change options for the selected Scenario
             Call PopulateSeaLevelChangeDropDownForScenario(CType(cboScenario.SelectedItem, clsItemData).IDValue, cboSLC)

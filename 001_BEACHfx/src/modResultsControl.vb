@@ -1026,7 +1026,7 @@ Module modResultsControl
             alFiles.Add(New clsOutputFile(strFileSuffixSLC & "_Memory", ".csv", "Memory"))
             alFiles.Add(New clsOutputFile(strFileSuffixSLC & "_Message", ".csv", "Message)"))
             alFiles.Add(New clsOutputFile(strFileSuffixSLC & "_MorphologyConstants", ".csv", "Morphology Constants"))
-            alFiles.Add(New clsOutputFile(strFileSuffixSLC & "_MorphologyTimeline", ".csv", "Morphology Timeline"))
+            alFiles.Add(New clsOutputFile(strFileSuffixSLC & "_MorphologyTimeLine", ".csv", "Morphology Timeline"))
             alFiles.Add(New clsOutputFile(strFileSuffixSLC & "_ProfileResponse", ".dbg", "Profile Response (.dbg)"))
             alFiles.Add(New clsOutputFile(strFileSuffixSLC, ".prn", "Project Run Summary Results (.prn)"))
             alFiles.Add(New clsOutputFile(strFileSuffixSLC & "_Rebuilding", ".csv", "Rebuilding"))
