@@ -1,4 +1,5 @@
 Imports Infragistics.Win
+Imports Infragistics.Win.UltraWinTree
 
 ''' <summary>
 ''' The navigation tree's draw filter (tvNavigationTree.DrawFilter): it marks the node under a drag
@@ -7,12 +8,22 @@ Imports Infragistics.Win
 Public Class clsUltraTreeDropHightLightDrawFilter
     Implements IUIElementDrawFilter
 
+    ' The node a drag is over; Nothing when no drag is going on, and then nothing is drawn.
+    Public Property DropHightLightNode() As UltraTreeNode
+
+    ' Only the element of the drop target is filtered, before its back colour is drawn.
     Public Function GetPhasesToFilter(ByRef drawParams As UIElementDrawParams) As DrawPhase Implements IUIElementDrawFilter.GetPhasesToFilter
-        Throw New NotImplementedException("Explorer: the navigation tree, the grid and the plan and profile views")
+        If DropHightLightNode IsNot Nothing AndAlso drawParams.Element IsNot Nothing AndAlso drawParams.Element.PrimaryContext Is DropHightLightNode Then
+            Return DrawPhase.BeforeDrawBackColor
+        End If
+        Return DrawPhase.None
     End Function
 
+    ' The drop target gets the highlight colours; the rest of its drawing goes on as usual.
     Public Function DrawElement(ByVal drawPhase As DrawPhase, ByRef drawParams As UIElementDrawParams) As Boolean Implements IUIElementDrawFilter.DrawElement
-        Throw New NotImplementedException("Explorer: the navigation tree, the grid and the plan and profile views")
+        drawParams.AppearanceData.BackColor = SystemColors.Highlight
+        drawParams.AppearanceData.ForeColor = SystemColors.HighlightText
+        Return False
     End Function
 
 End Class

@@ -22,9 +22,9 @@ Public Class frmAddScenario
                 txtScenarioName.Focus()
             Else
                 bolSaved = True
-                ' Hiding rather than closing ends the modal wait but keeps the form, so the caller
-                ' can still read bolSaved and both text boxes.
-                Me.Hide()
+                ' Setting the result rather than closing ends the modal wait but keeps the form, so
+                ' the caller can still read bolSaved and both text boxes.
+                Me.DialogResult = DialogResult.OK
             End If
         Catch ex As Exception
             WriteUnhandledError("cmdSave_Click", Me.Name, ex, "")
@@ -35,7 +35,7 @@ Public Class frmAddScenario
         'The cancel click event
         Try
             bolSaved = False
-            Me.Hide()
+            Me.DialogResult = DialogResult.Cancel
         Catch ex As Exception
             WriteUnhandledError("cmdCancel_Click", Me.Name, ex, "")
         End Try

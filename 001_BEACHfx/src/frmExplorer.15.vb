@@ -597,7 +597,7 @@ SkipDeletion:
         Return blnFoundStormOutsideRange
     End Function
 
-    Public Function HasRequiredInformationForStormResponseImport() As Boolean
+    Public Shared Function HasRequiredInformationForStormResponseImport() As Boolean
         Dim dbCon As System.Data.OleDb.OleDbConnection = Nothing
         Dim oledbCmd As System.Data.OleDb.OleDbCommand = Nothing
         Dim oledbDr As System.Data.OleDb.OleDbDataReader = Nothing

@@ -43,8 +43,10 @@ Partial Public Class frmExplorer
 
                 Case "sbtnMapInfo"
                     CurrentProcess = Processes.ID
+                    AxMap1.CursorMode = tkCursorMode.cmNone
 
                 Case "sbtnSelect"
+                    CurrentProcess = Processes.Selct
                     AxMap1.MapCursor = tkCursor.crsrArrow
                     AxMap1.CursorMode = tkCursorMode.cmNone
 
@@ -179,6 +181,7 @@ Partial Public Class frmExplorer
             'Do a mouse to screen screen for pop up
             lyr = AxMap1.GetObject(lvItems.SelectedItems(0).Index)
             P = AxMap1.PointToScreen(New System.Drawing.Point(X, Y))
+            ShowIdentifyResult(Map_IdentifyShape(AxMap1, htLayers(liTemp.Key).LayerHandle, X, Y), P)
 
 
         Catch ex As Exception

@@ -465,6 +465,7 @@ Partial Public Class frmExplorer
                     dbCMD.CommandText = strSQL
                     dbCMD.ExecuteNonQuery()
                 Next x
+                If strTableName = "tblProfile" OrElse strTableName = "tblReach" OrElse strTableName = "tblLotInventory" Then DeleteOrphanedShorelineObjects(dbCMD)
 
                 If strTableName = "tblFunctionDescriptionGroup" Then
                     x = 0

@@ -10,21 +10,117 @@ Partial Class frmImportProjectConfigurationData
         End If
         MyBase.Dispose(disposing)
     End Sub
+    Friend WithEvents gbTemplates As System.Windows.Forms.GroupBox
+    Friend WithEvents gbImportMethod As System.Windows.Forms.GroupBox
+    Friend WithEvents rbAppend As System.Windows.Forms.RadioButton
+    Friend WithEvents rbOverwrite As System.Windows.Forms.RadioButton
+    Friend WithEvents chkCreateImportLog As System.Windows.Forms.CheckBox
+    Friend WithEvents cmdImport As System.Windows.Forms.Button
+    Friend WithEvents cmdClose As System.Windows.Forms.Button
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.gbTemplates = New System.Windows.Forms.GroupBox()
+        Me.gbImportMethod = New System.Windows.Forms.GroupBox()
+        Me.rbAppend = New System.Windows.Forms.RadioButton()
+        Me.rbOverwrite = New System.Windows.Forms.RadioButton()
+        Me.chkCreateImportLog = New System.Windows.Forms.CheckBox()
+        Me.cmdImport = New System.Windows.Forms.Button()
+        Me.cmdClose = New System.Windows.Forms.Button()
+        Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.gbImportMethod.SuspendLayout()
         Me.SuspendLayout()
+        '
+        'gbTemplates
+        '
+        Me.gbTemplates.Location = New System.Drawing.Point(8, 8)
+        Me.gbTemplates.Name = "gbTemplates"
+        Me.gbTemplates.Size = New System.Drawing.Size(576, 304)
+        Me.gbTemplates.TabIndex = 0
+        Me.gbTemplates.TabStop = False
+        Me.gbTemplates.Text = "Configuration Templates (CSV)"
+        '
+        'gbImportMethod
+        '
+        Me.gbImportMethod.Controls.Add(Me.rbAppend)
+        Me.gbImportMethod.Controls.Add(Me.rbOverwrite)
+        Me.gbImportMethod.Location = New System.Drawing.Point(8, 318)
+        Me.gbImportMethod.Name = "gbImportMethod"
+        Me.gbImportMethod.Size = New System.Drawing.Size(300, 48)
+        Me.gbImportMethod.TabIndex = 1
+        Me.gbImportMethod.TabStop = False
+        Me.gbImportMethod.Text = "Import Method"
+        '
+        'rbAppend
+        '
+        Me.rbAppend.Checked = True
+        Me.rbAppend.Location = New System.Drawing.Point(12, 18)
+        Me.rbAppend.Name = "rbAppend"
+        Me.rbAppend.Size = New System.Drawing.Size(120, 20)
+        Me.rbAppend.TabIndex = 0
+        Me.rbAppend.TabStop = True
+        Me.rbAppend.Text = "Append"
+        '
+        'rbOverwrite
+        '
+        Me.rbOverwrite.Location = New System.Drawing.Point(150, 18)
+        Me.rbOverwrite.Name = "rbOverwrite"
+        Me.rbOverwrite.Size = New System.Drawing.Size(120, 20)
+        Me.rbOverwrite.TabIndex = 1
+        Me.rbOverwrite.Text = "Load/Reload"
+        '
+        'chkCreateImportLog
+        '
+        Me.chkCreateImportLog.Checked = True
+        Me.chkCreateImportLog.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.chkCreateImportLog.Location = New System.Drawing.Point(320, 336)
+        Me.chkCreateImportLog.Name = "chkCreateImportLog"
+        Me.chkCreateImportLog.Size = New System.Drawing.Size(200, 20)
+        Me.chkCreateImportLog.TabIndex = 2
+        Me.chkCreateImportLog.Text = "Create Import Log"
+        '
+        'cmdImport
+        '
+        Me.cmdImport.Location = New System.Drawing.Point(416, 376)
+        Me.cmdImport.Name = "cmdImport"
+        Me.cmdImport.Size = New System.Drawing.Size(80, 24)
+        Me.cmdImport.TabIndex = 3
+        Me.cmdImport.Text = "Import"
+        '
+        'cmdClose
+        '
+        Me.cmdClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.cmdClose.Location = New System.Drawing.Point(504, 376)
+        Me.cmdClose.Name = "cmdClose"
+        Me.cmdClose.Size = New System.Drawing.Size(80, 24)
+        Me.cmdClose.TabIndex = 4
+        Me.cmdClose.Text = "Close"
         '
         'frmImportProjectConfigurationData
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.ClientSize = New System.Drawing.Size(480, 320)
+        Me.CancelButton = Me.cmdClose
+        Me.ClientSize = New System.Drawing.Size(592, 408)
+        Me.Controls.Add(Me.gbTemplates)
+        Me.Controls.Add(Me.gbImportMethod)
+        Me.Controls.Add(Me.chkCreateImportLog)
+        Me.Controls.Add(Me.cmdImport)
+        Me.Controls.Add(Me.cmdClose)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
         Me.Name = "frmImportProjectConfigurationData"
+        Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = "Import Project Information"
+        Me.gbImportMethod.ResumeLayout(False)
         Me.ResumeLayout(False)
 
     End Sub

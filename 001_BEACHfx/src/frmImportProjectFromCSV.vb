@@ -65,7 +65,7 @@ Public Class frmImportProjectFromCSV
                 ' Any dialog result other than Cancel is taken as a selection. Cancelling clears
                 ' the path, which in turn disables Import through TextChanged.
                 If .ShowDialog(Me) <> System.Windows.Forms.DialogResult.Cancel Then
-                    txtPath.Text = .FileName
+                    txtPath.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtPath.Text = ""
                 End If

@@ -64,7 +64,7 @@ Public Class frmImportReachNourishmentAlternatives
                 ' Cancelling clears any earlier selection instead of keeping it. An empty path
                 ' then fails the check in cmdImport_Click if this item is checked.
                 If .ShowDialog(Me) <> DialogResult.Cancel Then
-                    txtPNATemplate.Text = .FileName
+                    txtPNATemplate.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtPNATemplate.Text = ""
                 End If
@@ -81,7 +81,7 @@ Public Class frmImportReachNourishmentAlternatives
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> DialogResult.Cancel Then
-                    txtENATemplate.Text = .FileName
+                    txtENATemplate.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtENATemplate.Text = ""
                 End If
@@ -97,7 +97,7 @@ Public Class frmImportReachNourishmentAlternatives
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> DialogResult.Cancel Then
-                    txtRPRTemplate.Text = .FileName
+                    txtRPRTemplate.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtRPRTemplate.Text = ""
                 End If

@@ -19,7 +19,7 @@ Public Class frmImportStorms
                 ' Any result other than Cancel is taken as a choice; on Cancel the path is
                 ' cleared, so Import is enabled only while a file is chosen.
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    Me.txtStormImportTemplate.Text = .FileName
+                    Me.txtStormImportTemplate.Text = .FileName.Replace("/"c, "\"c)
                     Me.cmdImport.Enabled = True
                 Else
                     Me.txtStormImportTemplate.Text = ""

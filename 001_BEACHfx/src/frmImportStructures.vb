@@ -27,7 +27,7 @@ Public Class frmImportStructures
                 ' Any result other than Cancel counts as a chosen file. Cancelling clears the path
                 ' and disables Import.
                 If .ShowDialog(Me) <> DialogResult.Cancel Then
-                    txtImportTemplate.Text = .FileName
+                    txtImportTemplate.Text = .FileName.Replace("/"c, "\"c)
                     cmdImport.Enabled = True
                 Else
                     txtImportTemplate.Text = ""

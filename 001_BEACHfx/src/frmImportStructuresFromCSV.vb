@@ -18,7 +18,7 @@ Public Class frmImportStructuresFromCSV
                 ' Any result other than Cancel is taken as a choice. Cancelling clears a
                 ' previously chosen path, so the user must pick the file again.
                 If (.ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel) Then
-                    Me.txtImportDETemplate.Text = .FileName
+                    Me.txtImportDETemplate.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     Me.txtImportDETemplate.Text = ""
                 End If
@@ -37,7 +37,7 @@ Public Class frmImportStructuresFromCSV
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If (.ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel) Then
-                    Me.txtImportLotsTemplate.Text = .FileName
+                    Me.txtImportLotsTemplate.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     Me.txtImportLotsTemplate.Text = ""
                 End If
@@ -54,7 +54,7 @@ Public Class frmImportStructuresFromCSV
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If (.ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel) Then
-                    Me.txtImportProfilesTemplate.Text = .FileName
+                    Me.txtImportProfilesTemplate.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     Me.txtImportProfilesTemplate.Text = ""
                 End If
@@ -72,7 +72,7 @@ Public Class frmImportStructuresFromCSV
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If (.ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel) Then
-                    Me.txtImportReachesTemplate.Text = .FileName
+                    Me.txtImportReachesTemplate.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     Me.txtImportReachesTemplate.Text = ""
                 End If

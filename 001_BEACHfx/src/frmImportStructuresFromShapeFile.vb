@@ -58,7 +58,7 @@ Public Class frmImportStructuresFromShapeFile
                 'Display the File Dialog and get the user selection
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
                     ' Any result other than Cancel takes the chosen file name.
-                    Me.txtImportReachesTemplate.Text = .FileName
+                    Me.txtImportReachesTemplate.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     ' Cancelling clears the earlier choice instead of keeping it.
                     Me.txtImportReachesTemplate.Text = ""
@@ -78,7 +78,7 @@ Public Class frmImportStructuresFromShapeFile
 
                 'Display the File Dialog and get the user selection
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    Me.txtImportLotsTemplate.Text = .FileName
+                    Me.txtImportLotsTemplate.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     Me.txtImportLotsTemplate.Text = ""
                 End If
@@ -97,7 +97,7 @@ Public Class frmImportStructuresFromShapeFile
 
                 'Display the File Dialog and get the user selection
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    Me.txtImportDETemplate.Text = .FileName
+                    Me.txtImportDETemplate.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     Me.txtImportDETemplate.Text = ""
                 End If

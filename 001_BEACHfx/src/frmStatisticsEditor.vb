@@ -126,6 +126,7 @@ Public Class frmStatisticsEditor
             lbItem.Key = "Emergency"
             lbItem.Settings.AppearancesLarge.ActiveAppearance.Image = ilIcons.Images(1)
             lbItem.Settings.AppearancesLarge.Appearance.Image = ilIcons.Images(0)
+            ulegroup.Items.Add(lbItem)
 
             ulegroup.Expanded = True
             ulExplorer.Groups.Add(ulegroup)

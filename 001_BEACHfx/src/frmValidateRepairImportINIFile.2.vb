@@ -11,7 +11,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtINIFilePath_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtINIFilePath_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtINIFilePath.TextChanged
 
         ' A new formatter replaces the previous one each time the path text changes in repair
         ' mode. Any exception is logged and not rethrown, so a failure part way leaves the button
@@ -60,7 +60,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtArmorTypes_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtArmorTypes_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtArmorTypes.TextChanged
 
         ' An empty path disables the button at once without asking WarningFlagsDisplayed, since
         ' this category's own warning is being shown.
@@ -102,7 +102,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtConstructionTypes_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtConstructionTypes_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtConstructionTypes.TextChanged
 
         Try
 
@@ -139,7 +139,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtDamageElementTypes_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtDamageElementTypes_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtDamageElementTypes.TextChanged
 
         Try
 
@@ -175,7 +175,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtFoundationTypes_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtFoundationTypes_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtFoundationTypes.TextChanged
 
         Try
 
@@ -211,7 +211,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtEmergencyNourishmentAlts_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtEmergencyNourishmentAlts_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtEmergencyNourishmentAlts.TextChanged
 
         Try
 
@@ -246,7 +246,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtPlannedNourishmentAlts_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtPlannedNourishmentAlts_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPlannedNourishmentAlts.TextChanged
 
         Try
 
@@ -281,7 +281,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtStormSeasons_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtStormSeasons_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtStormSeasons.TextChanged
 
         Try
 
@@ -317,7 +317,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtOutputLevels_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtOutputLevels_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtOutputLevels.TextChanged
 
         Try
 
@@ -352,7 +352,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtConfigurationSettings_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtConfigurationSettings_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtConfigurationSettings.TextChanged
 
         Try
 
@@ -387,7 +387,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtPNA_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtPNA_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPNA.TextChanged
 
         Try
 
@@ -422,7 +422,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtENA_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtENA_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtENA.TextChanged
 
         Try
 
@@ -457,7 +457,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtRPR_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtRPR_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtRPR.TextChanged
 
         Try
 
@@ -492,7 +492,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtProfiles_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtProfiles_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtProfiles.TextChanged
 
         Try
 
@@ -527,7 +527,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtReaches_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtReaches_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtReaches.TextChanged
 
         Try
 
@@ -562,7 +562,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtLots_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtLots_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtLots.TextChanged
 
         Try
 
@@ -597,7 +597,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtDamageElements_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtDamageElements_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtDamageElements.TextChanged
 
         Try
 
@@ -632,7 +632,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtStorms_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtStorms_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtStorms.TextChanged
 
         Try
 
@@ -667,7 +667,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtSpecificStorms_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtSpecificStorms_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSpecificStorms.TextChanged
 
         Try
 
@@ -702,7 +702,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtDamageFunctions_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtDamageFunctions_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtDamageFunctions.TextChanged
 
         Try
 
@@ -737,7 +737,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtDamageFunctionMatrix_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtDamageFunctionMatrix_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtDamageFunctionMatrix.TextChanged
 
         Try
 
@@ -772,7 +772,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtScenarios_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtScenarios_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtScenarios.TextChanged
 
         Try
 
@@ -807,7 +807,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtSubmergedProfiles_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtSubmergedProfiles_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSubmergedProfiles.TextChanged
 
         Try
 
@@ -842,7 +842,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub txtBlackoutWindows_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtBlackoutWindows_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtBlackoutWindows.TextChanged
 
         Try
 
@@ -877,7 +877,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' folder is chosen and a fixed file name is appended. 1 means repair, where an existing .ini
     ''' file is chosen. Any other value only shows an error message.
     ''' </summary>
-    Private Sub cmdLocateINIFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdLocateINIFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLocateINIFile.Click
         Try
             If CurrentFormType = 0 Then
                 'Let the user select the path in which the INI file will be created on the system.
@@ -913,7 +913,7 @@ Partial Public Class frmValidateRepairImportINIFile
                     .FilterIndex = 1
 
                     'show the dialog
-                    If .ShowDialog(Me) <> DialogResult.Cancel Then txtINIFilePath.Text = .FileName
+                    If .ShowDialog(Me) <> DialogResult.Cancel Then txtINIFilePath.Text = .FileName.Replace("/"c, "\"c)
                 End With
             Else
                 ' Reached only when CurrentFormType is neither 0 nor 1. The path text box is left
@@ -933,7 +933,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub cmdLocateArmorTypesTemplate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdLocateArmorTypesTemplate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLocateArmorTypesTemplate.Click
         ' Every template browse handler follows this pattern, differing only in title and target
         ' text box.
         Try
@@ -950,7 +950,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 If .ShowDialog(Me) <> DialogResult.Cancel Then
                     ' This handler touches only the text box. The warning label and the write
                     ' button are updated in txtArmorTypes_TextChanged.
-                    txtArmorTypes.Text = .FileName
+                    txtArmorTypes.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     ' A cancelled dialog clears any path chosen before, so the category counts as
                     ' missing again. The .ini browse instead keeps its current path on cancel.
@@ -968,7 +968,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub cmdLocateConstructionTypes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdLocateConstructionTypes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLocateConstructionTypes.Click
         Try
             With OpenFileDialog1
                 'Set the control attributes
@@ -979,7 +979,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
                 'show the dialog
                 If .ShowDialog(Me) <> DialogResult.Cancel Then
-                    txtConstructionTypes.Text = .FileName
+                    txtConstructionTypes.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     ' Cancelling clears the earlier Construction Types choice and marks it
                     ' missing.
@@ -996,7 +996,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub cmdLocateDamageElementTypes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdLocateDamageElementTypes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLocateDamageElementTypes.Click
         Try
             With OpenFileDialog1
                 'Set the control attributes
@@ -1007,7 +1007,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
                 'show the dialog
                 If .ShowDialog(Me) <> DialogResult.Cancel Then
-                    txtDamageElementTypes.Text = .FileName
+                    txtDamageElementTypes.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     ' Cancelling clears the earlier Damage Element Types choice and marks it
                     ' missing.
@@ -1024,7 +1024,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub cmdLocateFoundationTypes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdLocateFoundationTypes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLocateFoundationTypes.Click
         Try
             With OpenFileDialog1
                 'Set the control attributes
@@ -1035,7 +1035,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
                 'show the dialog
                 If .ShowDialog(Me) <> DialogResult.Cancel Then
-                    txtFoundationTypes.Text = .FileName
+                    txtFoundationTypes.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     ' Cancelling clears the earlier Foundation Types choice and marks it missing.
                     txtFoundationTypes.Text = ""
@@ -1051,7 +1051,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     ''' <param name="sender">Control that fired this event.</param>
     ''' <param name="e">Any arguments that are associated with this event.</param>
-    Private Sub cmdLocateEmergencyNourishmentAlts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdLocateEmergencyNourishmentAlts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLocateEmergencyNourishmentAlts.Click
         Try
             With OpenFileDialog1
                 'Set the control attributes
@@ -1062,7 +1062,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
                 'show the dialog
                 If .ShowDialog(Me) <> DialogResult.Cancel Then
-                    txtEmergencyNourishmentAlts.Text = .FileName
+                    txtEmergencyNourishmentAlts.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     ' Cancelling clears the earlier Emergency Nourishment choice and marks it
                     ' missing.

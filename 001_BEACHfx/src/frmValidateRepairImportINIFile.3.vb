@@ -8,7 +8,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
 #Region "   ... Private Subs ..."
 
-    Private Sub cmdLocatePlannedNourishmentAlts_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocatePlannedNourishmentAlts_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocatePlannedNourishmentAlts.Click
 
         Try
             ' One OpenFileDialog is shared by every locate button. Title and filter are therefore
@@ -21,7 +21,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 ' Any result other than Cancel takes the chosen file name. Cancelling clears a
                 ' path chosen earlier, and an empty box then stops cmdWriteFile from writing.
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtPlannedNourishmentAlts.Text = .FileName
+                    txtPlannedNourishmentAlts.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtPlannedNourishmentAlts.Text = ""
                 End If
@@ -34,7 +34,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateStormSeasons_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateStormSeasons_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateStormSeasons.Click
 
         Try
             With OpenFileDialog1
@@ -42,7 +42,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtStormSeasons.Text = .FileName
+                    txtStormSeasons.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtStormSeasons.Text = ""
                 End If
@@ -53,7 +53,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateOutputLevels_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateOutputLevels_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateOutputLevels.Click
 
         Try
             With OpenFileDialog1
@@ -61,7 +61,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtOutputLevels.Text = .FileName
+                    txtOutputLevels.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtOutputLevels.Text = ""
                 End If
@@ -72,7 +72,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateConfigurationSettings_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateConfigurationSettings_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateConfigurationSettings.Click
 
         Try
             With OpenFileDialog1
@@ -80,7 +80,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtConfigurationSettings.Text = .FileName
+                    txtConfigurationSettings.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtConfigurationSettings.Text = ""
                 End If
@@ -91,7 +91,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocatePNATemplate_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocatePNATemplate_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocatePNATemplate.Click
 
         Try
             With OpenFileDialog1
@@ -99,7 +99,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtPNA.Text = .FileName
+                    txtPNA.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtPNA.Text = ""
                 End If
@@ -110,7 +110,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateENATemplate_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateENATemplate_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateENATemplate.Click
 
         Try
             With OpenFileDialog1
@@ -118,7 +118,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtENA.Text = .FileName
+                    txtENA.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtENA.Text = ""
                 End If
@@ -129,7 +129,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateRPRTemplate_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateRPRTemplate_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateRPRTemplate.Click
 
         Try
             With OpenFileDialog1
@@ -137,7 +137,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtRPR.Text = .FileName
+                    txtRPR.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtRPR.Text = ""
                 End If
@@ -148,7 +148,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateProfiles_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateProfiles_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateProfiles.Click
 
         Try
             With OpenFileDialog1
@@ -156,7 +156,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtProfiles.Text = .FileName
+                    txtProfiles.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtProfiles.Text = ""
                 End If
@@ -167,7 +167,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateReaches_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateReaches_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateReaches.Click
 
         Try
             With OpenFileDialog1
@@ -175,7 +175,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtReaches.Text = .FileName
+                    txtReaches.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtReaches.Text = ""
                 End If
@@ -186,7 +186,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateLots_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateLots_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateLots.Click
 
         Try
             With OpenFileDialog1
@@ -194,7 +194,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtLots.Text = .FileName
+                    txtLots.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtLots.Text = ""
                 End If
@@ -205,7 +205,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateDamageElements_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateDamageElements_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateDamageElements.Click
 
         Try
             With OpenFileDialog1
@@ -213,7 +213,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtDamageElements.Text = .FileName
+                    txtDamageElements.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtDamageElements.Text = ""
                 End If
@@ -224,7 +224,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateStorms_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateStorms_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateStorms.Click
 
         Try
             With OpenFileDialog1
@@ -232,7 +232,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtStorms.Text = .FileName
+                    txtStorms.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtStorms.Text = ""
                 End If
@@ -243,7 +243,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateSpecificStorms_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateSpecificStorms_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateSpecificStorms.Click
 
         Try
             With OpenFileDialog1
@@ -251,7 +251,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtSpecificStorms.Text = .FileName
+                    txtSpecificStorms.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtSpecificStorms.Text = ""
                 End If
@@ -262,7 +262,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateDamageFunctions_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateDamageFunctions_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateDamageFunctions.Click
 
         Try
             With OpenFileDialog1
@@ -270,7 +270,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtDamageFunctions.Text = .FileName
+                    txtDamageFunctions.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtDamageFunctions.Text = ""
                 End If
@@ -281,7 +281,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateDamageFunctionMatrix_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateDamageFunctionMatrix_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateDamageFunctionMatrix.Click
 
         Try
             With OpenFileDialog1
@@ -289,7 +289,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtDamageFunctionMatrix.Text = .FileName
+                    txtDamageFunctionMatrix.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtDamageFunctionMatrix.Text = ""
                 End If
@@ -300,7 +300,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateScenarios_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateScenarios_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateScenarios.Click
 
         Try
             With OpenFileDialog1
@@ -308,7 +308,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtScenarios.Text = .FileName
+                    txtScenarios.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtScenarios.Text = ""
                 End If
@@ -319,7 +319,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateSubmergedProfiles_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateSubmergedProfiles_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateSubmergedProfiles.Click
 
         Try
             With OpenFileDialog1
@@ -327,7 +327,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtSubmergedProfiles.Text = .FileName
+                    txtSubmergedProfiles.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtSubmergedProfiles.Text = ""
                 End If
@@ -338,7 +338,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
     End Sub
 
-    Private Sub cmdLocateBlackoutWindows_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLocateBlackoutWindows_Click(sender As System.Object, e As System.EventArgs) Handles cmdLocateBlackoutWindows.Click
 
         Try
             With OpenFileDialog1
@@ -346,7 +346,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 .Filter = "CSV (Comma delimited) File (*.csv)|*.csv"
                 .FilterIndex = 1
                 If .ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
-                    txtBlackoutWindows.Text = .FileName
+                    txtBlackoutWindows.Text = .FileName.Replace("/"c, "\"c)
                 Else
                     txtBlackoutWindows.Text = ""
                 End If
@@ -362,7 +362,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' file, then updates the owning import window. Any failure is logged through
     ''' WriteUnhandledError rather than raised to the caller.
     ''' </summary>
-    Private Sub cmdWriteFile_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdWriteFile_Click(sender As System.Object, e As System.EventArgs) Handles cmdWriteFile.Click
 
         ' Reused for each box in turn. It holds the position of the last backslash in the text
         ' being split.
@@ -527,7 +527,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' Closes without writing. INIFileFormatter and the owner's path and Import button are left as
     ''' they were.
     ''' </summary>
-    Private Sub cmdCancel_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdCancel_Click(sender As System.Object, e As System.EventArgs) Handles cmdCancel.Click
 
         Try
             Me.Close()

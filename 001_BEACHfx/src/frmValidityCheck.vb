@@ -31,11 +31,17 @@ Public Class frmValidityCheck
 
         Try
 
-            Dim clsValidation As clsValidityCheckThread = New clsValidityCheckThread(Me.rtbValidityCheckResults)
+            ' A shown box can't be written from another thread (Mono's X11 driver hangs): the check
+            ' writes into a box of its own, copied into the dialog's when the check ends.
+            Dim rtbCheck As New RichTextBox
+            Dim clsValidation As clsValidityCheckThread = New clsValidityCheckThread(rtbCheck)
 
             ' The check runs on its own thread so the dialog stays responsive. The reference is
             ' kept so Close, Save and Copy can test IsAlive.
-            thrValidation = New Thread(AddressOf clsValidation.ValidateDatabase)
+            thrValidation = New Thread(Sub()
+                                           clsValidation.ValidateDatabase()
+                                           Me.Invoke(New MethodInvoker(Sub() rtbValidityCheckResults.Rtf = rtbCheck.Rtf))
+                                       End Sub)
 
             thrValidation.Start()
 

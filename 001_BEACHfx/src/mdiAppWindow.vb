@@ -283,8 +283,8 @@ Partial Public Class mdiAppWindow
 
           If strDatabaseFilePath <> "" And strProjectName <> "" Then
 
-            ' This reads frmShowExplorer, which is set only when this window creates the explorer,
-            ' in Load or from the Launch menu.
+            ' The check is Shared and reads only the project's tables, so it runs whether or not
+            ' frmShowExplorer was set (it is only when this window creates the explorer).
             If Me.frmShowExplorer.HasRequiredInformationForStormResponseImport = False Then
               MessageBox.Show(Me, "Profiles, Reaches, and Storms must be defined prior to importing SBeach files.", "Attention", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
               Exit Sub

@@ -541,6 +541,14 @@ namespace Infragistics.Win.UltraWinGrid
                 BeginInvoke((Action)(() => { if (row.Index < RowList.Count && RowList[row.Index] == row) ActiveRow = row; }));
         }
 
+        /// <summary>When the focus leaves the grid, the active row's pending edits are written.</summary>
+        protected override void OnLeave(EventArgs e)
+        {
+            var row = ActiveRow;
+            if (EndEdit() && row != null) CommitRow(row);
+            base.OnLeave(e);
+        }
+
         /// <summary>Before another row becomes active, the active row's pending edits are written.</summary>
         bool LeaveRowFor(UltraGridRow target)
         {

@@ -27,6 +27,7 @@ namespace Infragistics.Win.Misc
 			{
 				this.dropDown = new ToolStripDropDown { Padding = Padding.Empty };
 				this.PopupControl.Visible = true;
+				this.PopupControl.Location = Point.Empty; // Mono's host keeps the control's old place inside the drop-down
 				ToolStripControlHost host = new ToolStripControlHost(this.PopupControl) { Margin = Padding.Empty, Padding = Padding.Empty, AutoSize = false, Size = this.PopupControl.Size };
 				this.dropDown.Items.Add(host);
 			}
