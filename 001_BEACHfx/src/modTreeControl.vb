@@ -14,7 +14,7 @@ Public Module modTreeControl
     ''' Rebuilds the whole tree: the Study root, the scenarios, the profiles with their reaches, lots
     ''' and damage elements, the damage function types and functions and the project's lists. On a
     ''' project load (blnProjectLoad) nothing is selected; after an import the node that was active
-    ''' is selected again when it still exists.
+    ''' is active and selected again when it still exists, else the Study root.
     ''' </summary>
     Public Sub LoadShorelineObjects(ByRef tvTree As UltraTree, ByVal blnProjectLoad As Boolean)
         Dim cnData As New OleDbConnection
@@ -116,10 +116,13 @@ Public Module modTreeControl
 
             tnRoot.Expanded = True
 
-            'Reselect the node that was active before the rebuild
-            If strActiveKey <> "" AndAlso tvTree.GetNodeByKey(strActiveKey) IsNot Nothing Then
-                tvTree.GetNodeByKey(strActiveKey).BringIntoView()
-                tvTree.GetNodeByKey(strActiveKey).Selected = True
+            'After an import, activate again the node that was active before the rebuild, else the Study root
+            If Not blnProjectLoad Then
+                Dim tnActive As UltraTreeNode = If(strActiveKey <> "", tvTree.GetNodeByKey(strActiveKey), Nothing)
+                If tnActive Is Nothing Then tnActive = tnRoot
+                tnActive.BringIntoView()
+                tvTree.ActiveNode = tnActive
+                tnActive.Selected = True
             End If
         Catch ex As Exception
             WriteUnhandledError("LoadShorelineObjects", "modTreeControl", ex, strSQL)
