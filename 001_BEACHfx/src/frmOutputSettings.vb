@@ -22,6 +22,11 @@ Public Class frmOutputSettings
         ReadGridSettings(ugDataGrid, "xmlOutputControlGridSettings")
     End Sub
 
+    ' The settings are a fixed list: their rows are edited, never deleted.
+    Private Sub ugDataGrid_BeforeRowsDeleted(ByVal sender As Object, ByVal e As BeforeRowsDeletedEventArgs) Handles ugDataGrid.BeforeRowsDeleted
+        e.Cancel = True
+    End Sub
+
     Private Sub cmdSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSave.Click
         Me.Cursor = Cursors.WaitCursor
         frmConfigurationSettings.SaveSettingsGrid(ugDataGrid, daData)
