@@ -10,7 +10,7 @@ Public Class ImportExportTests
 
     ' One profile with a reach, a lot and a damage element, two storms (one also a specific storm),
     ' a scenario, a two-point submerged profile, a damage function of the seeded type 1, and the reach's
-    ' planned and emergency nourishment alternatives and planform rate.
+    ' planned and emergency nourishment alternatives and planform rate, and a row of the damage function matrix.
     Private Shared ReadOnly SourceRows() As String = {
         "INSERT INTO tblProfile (ProfileNumber, ProfileDescription, DefaultDuneHeight, DefaultDuneWidth, DefaultBermWidth, DefaultBermHeight, DuneSlope, ForeSlope, UplandElevation, DepthOfClosure, ProfileActive) VALUES (1, 'P1', 14, 40, 60, 6, 0.5, 0.05, 10, -20, -1)",
         "INSERT INTO tblReach (ProfileID, ReachNumber, ReachDescription, Length, HistoricErosionRate, BermWidthRecoveryFactor, UplandWidth, ReachActive, ReachStartPointEasting, ReachStartPointNorthing, ReachEndPointEasting, ReachEndPointNorthing) VALUES (1, 7, 'R7', 1000, 1.5, 0.5, 150, -1, 1000, 1000, 2000, 1000)",
@@ -24,7 +24,8 @@ Public Class ImportExportTests
         "INSERT INTO tblFunctionGrouped (FunctionDescriptionGroupID, X, YMin, YMostLikely, YMax) VALUES (1, 0, 0, 0, 0), (1, 10, 0.1, 0.5, 0.9)",
         "INSERT INTO tblReachPlannedNourishmentAlternative (PlannedNourishmentAlternativeID, ReachID, UnitPlacementCost, ProcessingOrder, TemplateBermWidth) VALUES (1, 1, 11, 1, 70)",
         "INSERT INTO tblReachEmergencyNourishmentAlternative (EmergencyNourishmentAlternativeID, ReachID, UnitPlacementCost, EmergencyTemplateBermWidth) VALUES (1, 1, 13, 50)",
-        "INSERT INTO tblReachPlanformRate (PlannedNourishmentAlternativeID, ReachID, NourishmentCycle, BermWidthChangeRate) VALUES (1, 1, 2, -1.5)"}
+        "INSERT INTO tblReachPlanformRate (PlannedNourishmentAlternativeID, ReachID, NourishmentCycle, BermWidthChangeRate) VALUES (1, 1, 2, -1.5)",
+        "INSERT INTO tblDamageFunctionLookupGrouped (DamageTypeID, DamageElementTypeID, DamageComponentCodeID, FoundationTypeID, ConstructionTypeID, ArmorTypeID, FunctionDescriptionGroupID) VALUES (3, 1, 1, 1, 1, 1, 1)"}
 
     ' What a project holds, read without its ID columns (they are renumbered by an import).
     Private Shared ReadOnly Contents() As String = {
@@ -39,7 +40,8 @@ Public Class ImportExportTests
         "SELECT g.FunctionDescriptionGroupName, f.X, f.YMin, f.YMostLikely, f.YMax FROM tblFunctionGrouped f INNER JOIN tblFunctionDescriptionGroup g ON f.FunctionDescriptionGroupID = g.FunctionDescriptionGroupID ORDER BY f.X",
         "SELECT r.ReachNumber, a.UnitPlacementCost, a.TemplateBermWidth FROM tblReachPlannedNourishmentAlternative a INNER JOIN tblReach r ON a.ReachID = r.ReachID",
         "SELECT r.ReachNumber, a.UnitPlacementCost, a.EmergencyTemplateBermWidth FROM tblReachEmergencyNourishmentAlternative a INNER JOIN tblReach r ON a.ReachID = r.ReachID",
-        "SELECT r.ReachNumber, a.NourishmentCycle, a.BermWidthChangeRate FROM tblReachPlanformRate a INNER JOIN tblReach r ON a.ReachID = r.ReachID"}
+        "SELECT r.ReachNumber, a.NourishmentCycle, a.BermWidthChangeRate FROM tblReachPlanformRate a INNER JOIN tblReach r ON a.ReachID = r.ReachID",
+        "SELECT t.DamageTypeCode, g.FunctionDescriptionGroupName FROM (tblDamageFunctionLookupGrouped m INNER JOIN tblDamageType t ON m.DamageTypeID = t.DamageTypeID) INNER JOIN tblFunctionDescriptionGroup g ON m.FunctionDescriptionGroupID = g.FunctionDescriptionGroupID"}
 
     ''' <summary>Closes the modeless summaries and logs (frmCustormMsgBox) an import left open and returns their text.</summary>
     Private Shared Function CloseImportLogs() As String

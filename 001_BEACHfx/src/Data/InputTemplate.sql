@@ -409,10 +409,11 @@ INSERT INTO tblEmergencyNourishmentAlternative (EmergencyNourishmentAlternativeI
 
 INSERT INTO tblLotType (LotTypeID, LotTypeCode, LotTypeNumber, LotTypeDescription) VALUES (1, 'R', 1, 'Residential'), (2, 'V', 2, 'Vacant');
 
--- Damage types and components; the function type of a damage function is named
+-- Damage types and components (the matrix export writes a type's description and its import looks
+-- it up among the codes, so the two are alike); the function type of a damage function is named
 -- <DamageTypeID>Damage<DamageComponentID> (frmExplorer.8.vb).
 INSERT INTO tblDamageType (DamageTypeID, DamageTypeNumber, DamageTypeCode, DamageTypeDescription) VALUES
-    (1, 1, 'EROSION', 'Erosion'), (2, 2, 'WAVE', 'Wave attack'), (3, 3, 'FLOODING', 'Flooding');
+    (1, 1, 'EROSION', 'EROSION'), (2, 2, 'WAVE', 'WAVE'), (3, 3, 'FLOODING', 'FLOODING');
 INSERT INTO tblDamageComponent (DamageComponentID, DamageComponentNumber, DamageComponentCode, DamageComponentDescription) VALUES
     (1, 1, 'STRUCTURE', 'Structure'), (2, 2, 'CONTENTS', 'Contents');
 INSERT INTO tblFunctionType (FunctionTypeName, FunctionTypeDescription, XAxis, YAxis) VALUES
