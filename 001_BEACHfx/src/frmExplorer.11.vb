@@ -232,6 +232,14 @@ Partial Public Class frmExplorer
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Closing the form validates as .NET does, the active control only. Mono's close validates
+    ''' every box, also those of a scenario that is not shown, and so refused the close.
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return Validate(True)
+    End Function
+
     Private Sub frmExplorer_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Try
 

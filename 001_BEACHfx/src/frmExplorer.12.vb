@@ -499,6 +499,11 @@ Partial Public Class frmExplorer
                 tnRightClickSelectedNode = oTreeNode
             End If
 
+            ' A submenu shows when the node's case showed one of its items (see HideMenuItems).
+            For Each oMenuItem As MenuItem In cmTreeViewMenu.MenuItems
+                If oMenuItem.MenuItems.Count > 0 Then oMenuItem.Visible = oMenuItem.MenuItems.Cast(Of MenuItem).Any(Function(oChild) oChild.Visible)
+            Next
+
 
         Catch ex As Exception
             ' Logs the failure under this method and form name, with no extra text.
@@ -523,12 +528,15 @@ Partial Public Class frmExplorer
         'This shortcute works because all the popup menus have only one level of children,
         'meaning there are no sub children.
         For Each oMenuItem As MenuItem In cmTreeViewMenu.MenuItems
+            ' Mono shows or hides all the items of a submenu whenever the submenu itself is shown
+            ' or hidden, which would undo the node's choice. So a submenu is left visible here, and
+            ' the MouseDown handler hides it afterwards when none of its items was chosen.
+            oMenuItem.Visible = oMenuItem.MenuItems.Count > 0
             ' Children are walked one level down only. A grandchild item added later would never
             ' be hidden here and would keep its visibility from an earlier menu.
             For Each oMenuItemChild As MenuItem In oMenuItem.MenuItems
                 oMenuItemChild.Visible = False
             Next
-            oMenuItem.Visible = False
         Next
 
     End Sub

@@ -157,6 +157,7 @@ Partial Public Class frmExplorer
         Try
 
             Dim intBaseYear As Integer = 0
+            If RefusedAgain(txtBaseYear, e) Then Exit Sub
 
             ' The empty case is tested first so that IsNumeric and the conversion only see entered
             ' text. Setting e.Cancel keeps focus in the box.
@@ -175,6 +176,7 @@ Partial Public Class frmExplorer
                     e.Cancel = True
                 End If
             End If
+            NoteRefusal(txtBaseYear, e)
 
             'If user cancels midway(Press Esc), Undo all changes to the field
             If e.Cancel = True Then
@@ -196,6 +198,7 @@ Partial Public Class frmExplorer
         Try
 
             Dim intStartYear As Integer = 0
+            If RefusedAgain(txtStartYear, e) Then Exit Sub
 
             If txtStartYear.Text = "" Then
                 MsgBox("The start year cannot be empty.", MsgBoxStyle.Exclamation, "Invalid Data Entry")
@@ -212,6 +215,7 @@ Partial Public Class frmExplorer
                     e.Cancel = True
                 End If
             End If
+            NoteRefusal(txtStartYear, e)
 
             'If user cancels midway(Press Esc), Undo all changes to the field
             If e.Cancel = True Then

@@ -104,7 +104,25 @@ Partial Public Class frmExplorer
 
 #Region " Validating Events "
 
+    ' Under Mono the main window validates the focused box again each time it is activated, as after
+    ' every message box. A box's refused text is kept here so that its refusal is shown once.
+    Private txtRefusedBox As TextBox = Nothing
+    Private strRefusedText As String = ""
+
+    ''' <summary>True, with e cancelled, when the box still holds the text it was last refused.</summary>
+    Private Function RefusedAgain(ByVal txtBox As TextBox, ByVal e As System.ComponentModel.CancelEventArgs) As Boolean
+        If txtBox Is txtRefusedBox AndAlso txtBox.Text = strRefusedText Then e.Cancel = True
+        Return e.Cancel
+    End Function
+
+    ''' <summary>Keeps the box's text when its check refused it.</summary>
+    Private Sub NoteRefusal(ByVal txtBox As TextBox, ByVal e As System.ComponentModel.CancelEventArgs)
+        txtRefusedBox = If(e.Cancel, txtBox, Nothing)
+        strRefusedText = txtBox.Text
+    End Sub
+
     Private Sub txtWidthOfActiveProfile_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles txtWidthOfActiveProfile.Validating
+        If RefusedAgain(txtWidthOfActiveProfile, e) Then Exit Sub
         ' Cancelling keeps focus in the box until the entry passes. Text of only spaces is not
         ' empty, so it falls through to the numeric check and fails there.
         If Me.txtWidthOfActiveProfile.Text = "" Then
@@ -120,9 +138,11 @@ Partial Public Class frmExplorer
                 e.Cancel = True
             End Try
         End If
+        NoteRefusal(txtWidthOfActiveProfile, e)
     End Sub
 
     Private Sub txtVolumeOfErodedMaterial_Validating(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles txtVolumeOfErodedMaterial.Validating
+        If RefusedAgain(txtVolumeOfErodedMaterial, e) Then Exit Sub
         If Me.txtVolumeOfErodedMaterial.Text = "" Then
             MessageBox.Show("Value cannot be empty!", "Attention", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             e.Cancel = True
@@ -138,6 +158,7 @@ Partial Public Class frmExplorer
                 e.Cancel = True
             End Try
         End If
+        NoteRefusal(txtVolumeOfErodedMaterial, e)
     End Sub
 
     Private Sub txtWidthOfActiveProfile_Validated(sender As Object, e As System.EventArgs) Handles txtWidthOfActiveProfile.Validated

@@ -33,6 +33,7 @@ Partial Class frmExplorer
                 rdData = cmdData.ExecuteReader
 
                 If rdData.Read Then
+                    panScenario.Visible = True
                     txtScenarioID.Text = CStr(intScenarioID)
                     txtScenaroName.Text = FieldText(rdData("ScenarioName"))
                     txtScenarioDescription.Text = FieldText(rdData("ScenarioDescription"))

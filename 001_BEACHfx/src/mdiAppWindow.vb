@@ -587,6 +587,14 @@ Partial Public Class mdiAppWindow
 
   End Sub
 
+  ''' <summary>
+  ''' Closing validates as .NET does, the active control only. Mono's close validates every box of
+  ''' every window, the explorer's hidden scenario boxes too, and so refused File > Exit.
+  ''' </summary>
+  Public Overrides Function ValidateChildren() As Boolean
+    Return Validate(True)
+  End Function
+
   Private Sub mdiAppWindow_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
     Try
       ' Settings are written only once a database path has been set.

@@ -652,6 +652,9 @@ Module modProjectManager
                 ' project.
                 Explorer.pgProfileView.Visible = False
                 Explorer.pgPlanView.Visible = False
+                ' So is the Scenario tab's scenario, until a scenario of this project is shown.
+                Explorer.panScenario.Visible = False
+                Explorer.txtScenarioID.Text = ""
             End If
         ElseIf Not Explorer Is Nothing Then
             Explorer.Close()

@@ -22,6 +22,7 @@ Public Module modTreeControl
         Dim strActiveKey As String = ""
         Dim dtData As DataTable
         Dim tnRoot As clsTreeNodeHeader
+        Dim blnRebuild As Boolean = tvTree.Nodes.Count > 0
 
         Try
             If Not blnProjectLoad AndAlso tvTree.ActiveNode IsNot Nothing Then strActiveKey = tvTree.ActiveNode.Key
@@ -116,8 +117,9 @@ Public Module modTreeControl
 
             tnRoot.Expanded = True
 
-            'After an import, activate again the node that was active before the rebuild, else the Study root
-            If Not blnProjectLoad Then
+            'A rebuild activates the Study root, or after an import the node that was active before it; the first
+            'build leaves the node to the explorer's restored session
+            If blnRebuild Then
                 Dim tnActive As UltraTreeNode = If(strActiveKey <> "", tvTree.GetNodeByKey(strActiveKey), Nothing)
                 If tnActive Is Nothing Then tnActive = tnRoot
                 tnActive.BringIntoView()

@@ -17,13 +17,8 @@ Public Class ExplorerProject
     Private ReadOnly m_frmMdi As mdiAppWindow = clsFormInstances.MdiAppWindow
 
     Public Sub New(ByVal ParamArray strAnswers() As String)
-        For Each strFile As String In {"InputTemplate.idb", "SRDTemplate.sdb", "OutputTemplate.odb"}
-            File.Copy(Path.Combine(Application.StartupPath, "Data", "Template", strFile), Path.Combine(Gov.Folder, "Bay" & Path.GetExtension(strFile)))
-        Next
-        Gov.Scalar("INSERT INTO tblProjects (ProjectName, InputDatabasePath, OutputDatabasePath, SRDPath) VALUES (?, ?, ?, ?)",
-                   "Bay", Gov.Folder & "\Bay.idb", Gov.Folder & "\Bay.odb", Gov.Folder & "\Bay.sdb")
         Answers = New MessageBoxAnswers(strAnswers)
-        Assert.True(checkDatabase(CInt(Gov.Scalar("SELECT ProjectsID FROM tblProjects"))))
+        Assert.True(checkDatabase(AddProject("Bay")))
 
         Gov.Scalar("INSERT INTO tblProfile (ProfileNumber, ProfileDescription, DefaultDuneHeight, DefaultDuneWidth, DefaultBermWidth, DefaultBermHeight, DuneSlope, ForeSlope, UplandElevation, DepthOfClosure, SubmergedProfileParameter) " &
                    "VALUES (1, 'North', 12, 30, 50, 6, 0.25, 0.1, 8, 20, 0.1)")
@@ -50,6 +45,16 @@ Public Class ExplorerProject
         ShowExplorer()
     End Sub
 
+    ''' <summary>Adds a project made from the shipped templates to the governor and returns its ProjectsID.</summary>
+    Public Function AddProject(ByVal strName As String) As Integer
+        For Each strFile As String In {"InputTemplate.idb", "SRDTemplate.sdb", "OutputTemplate.odb"}
+            File.Copy(Path.Combine(Application.StartupPath, "Data", "Template", strFile), Path.Combine(Gov.Folder, strName & Path.GetExtension(strFile)))
+        Next
+        Gov.Scalar("INSERT INTO tblProjects (ProjectName, InputDatabasePath, OutputDatabasePath, SRDPath) VALUES (?, ?, ?, ?)",
+                   strName, Gov.Folder & "\" & strName & ".idb", Gov.Folder & "\" & strName & ".odb", Gov.Folder & "\" & strName & ".sdb")
+        Return CInt(Gov.Scalar("SELECT ProjectsID FROM tblProjects WHERE ProjectName = ?", strName))
+    End Function
+
     Public Sub ShowExplorer()
         Explorer = New frmExplorer(New Infragistics.Win.UltraWinStatusBar.UltraStatusBar, New ImageList)
         m_lstExplorers.Add(Explorer)
@@ -67,9 +72,23 @@ Public Class ExplorerProject
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Right-clicks the node with key strKey: the tree's MouseDown handler chooses the menu's items.</summary>
+    Public Sub RightClick(ByVal strKey As String)
+        Node(strKey).BringIntoView()
+        Dim tvTree As TreeView = Explorer.tvNavigationTree
+        Dim rctNode As Drawing.Rectangle = AllNodes(tvTree.Nodes).First(Function(tn) tn.Tag Is Node(strKey)).Bounds
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+            .Invoke(tvTree, {New MouseEventArgs(MouseButtons.Right, 1, rctNode.X + 2, rctNode.Y + rctNode.Height \ 2, 0)})
+    End Sub
+
+    Private Shared Function AllNodes(ByVal tnNodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
+        Return tnNodes.Cast(Of TreeNode)().SelectMany(Function(tn) New TreeNode() {tn}.Concat(AllNodes(tn.Nodes)))
+    End Function
+
     ''' <summary>Clicks an item of the tree's context menu as shown on the node with key strKey.</summary>
     Public Sub ClickMenu(ByVal strKey As String, ByVal mnuItem As MenuItem)
-        GetType(frmExplorer).GetField("tnRightClickSelectedNode", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(Explorer, Node(strKey))
+        RightClick(strKey)
+        Assert.True(mnuItem.Visible)
         mnuItem.PerformClick()
         Application.DoEvents()
     End Sub
@@ -83,10 +102,8 @@ Public Class ExplorerProject
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' A close the scenario tab's checks refuse leaves the form open: dispose of every explorer shown.
         For Each frm As frmExplorer In m_lstExplorers
             If Not frm.IsDisposed Then frm.Close()
-            If Not frm.IsDisposed Then frm.Dispose()
         Next
         clsFormInstances.Explorer = Nothing
         clsFormInstances.MdiAppWindow.Dispose()

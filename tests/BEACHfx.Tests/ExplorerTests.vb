@@ -105,6 +105,18 @@ Public Class ExplorerTests
             Assert.Contains(prj.Answers.Shown, Function(s) s.Contains("Value must be unique!"))
             Assert.Equal(2, prj.Count("SELECT ProfileNumber FROM tblProfile WHERE ProfileID = 2"))
 
+            ' Typed in the cell: the refusal shows once and the cell goes back to its number.
+            Dim ugGrid As UltraGrid = prj.Explorer.ugDataGrid
+            Dim dgvView As DataGridView = ugGrid.Controls.OfType(Of DataGridView)().First()
+            Dim intShown As Integer = prj.Answers.Shown.Count
+            prj.GridRow("ProfileID", 2).Cells("ProfileNumber").Activate()
+            ugGrid.PerformAction(UltraGridAction.EnterEditMode)
+            dgvView.EditingControl.Text = "1"
+            ugGrid.PerformAction(UltraGridAction.ExitEditMode)
+            ugGrid.PerformAction(UltraGridAction.ExitEditMode)
+            Assert.Equal(intShown + 1, prj.Answers.Shown.Count)
+            Assert.Equal("2", dgvView.CurrentCell.FormattedValue.ToString)
+
             prj.SelectNode("Scenario")
             prj.GridRow("ScenarioName", "Base").Cells("StartYear").Value = 2030
             Assert.Contains(prj.Answers.Shown, Function(s) s.Contains("Start year cannot be greater than the base year!"))
@@ -136,6 +148,11 @@ Public Class ExplorerTests
     <Fact>
     Public Sub ADeletedReachOrLotGoesWithItsChildren()
         Using prj As New ExplorerProject("Yes", "Yes")
+            ' A reach's menu offers to delete the reach, not a lot.
+            prj.RightClick("Reach 1")
+            Assert.True(prj.Explorer.mnuDeleteReach.Visible)
+            Assert.False(prj.Explorer.mnuDeleteLot.Visible)
+
             ' Through the menu: lot 1 and its two damage elements.
             prj.ClickMenu("Lot 1", prj.Explorer.mnuDeleteLot)
             Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblLotInventory WHERE LotID = 1"))
@@ -202,10 +219,29 @@ Public Class ExplorerTests
             Dim strKey As String = "Reach 1|" & CInt(enuTreeNodeHeaderType.Lots)
             prj.SelectNode(strKey)
             prj.Explorer.Close()
+            ' The close goes through though the hidden scenario boxes are empty.
+            Assert.Null(clsFormInstances.Explorer)
+            Assert.DoesNotContain(prj.Answers.Shown, Function(s) s.Contains("The base year cannot be empty."))
 
             prj.ShowExplorer()
             Assert.True(prj.Node(strKey).Selected)
             Assert.Equal("Lot|R1", prj.Explorer.ugDataGrid.Tag)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OpeningAnotherProjectShowsItsStudyAndNoScenarioOfTheFirst()
+        Using prj As New ExplorerProject()
+            prj.SelectNode("Scenario 1")
+            ' As the Project Manager's Open does.
+            Assert.True(checkDatabase(prj.AddProject("Cove")))
+            InitializeExplorerDisplay()
+
+            Assert.Same(prj.Node("Study"), prj.Explorer.tvNavigationTree.ActiveNode)
+            Assert.Equal("Cove", prj.Node("Study").Text)
+            Assert.Null(prj.Node("Scenario 1"))
+            Assert.Equal("", prj.Explorer.txtScenarioID.Text)
+            Assert.Empty(prj.Answers.Shown)
         End Using
     End Sub
 

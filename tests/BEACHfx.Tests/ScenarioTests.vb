@@ -92,6 +92,17 @@ Public Class ScenarioTests
                 frm.txtStartMonth.SelectedText = "13"
                 Assert.Equal("6", frm.txtStartMonth.Text)
 
+                ' A refused volume is reported once, however often the box is validated again (Mono
+                ' does so each time the window is activated).
+                frm.txtVolumeOfErodedMaterial.Text = "0.5"
+                For intTry As Integer = 1 To 2
+                    Dim e As New System.ComponentModel.CancelEventArgs
+                    GetType(Control).GetMethod("OnValidating", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm.txtVolumeOfErodedMaterial, {e})
+                    Assert.True(e.Cancel)
+                Next
+                Assert.Single(answers.Shown, Function(s) s.Contains("Value must > 1.0"))
+                frm.txtVolumeOfErodedMaterial.Text = "1"
+
                 frm.txtStartMonth.Text = "9"
                 frm.txtStartYear.Text = "2030"
                 frm.cmdSave.PerformClick()

@@ -518,7 +518,15 @@ namespace Infragistics.Win.UltraWinGrid
                 return;
             }
             if (ValueList.SameValue(v, cell.Value) && (v is DBNull) == (cell.Value is DBNull)) return;
-            if (!RaiseBeforeCellUpdate(cell, v)) { e.Cancel = true; return; }
+            if (!RaiseBeforeCellUpdate(cell, v))
+            {
+                // A refused update is reported once, and the cell goes back to its old value, as on a cancelled update of the real grid.
+                rejectedCell = cell;
+                rejectedText = text;
+                if (View.EditingControl != null) View.EditingControl.Text = DisplayText(cell, cell.Value);
+                e.Cancel = true;
+                return;
+            }
             pendingCell = cell;
             pendingValue = v;
         }
