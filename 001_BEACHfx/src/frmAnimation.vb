@@ -1309,7 +1309,12 @@ Public Class frmAnimation
             If Timer1.Enabled = True Then
                 btnRun.PerformClick()
             End If
-            m_intTimeIndex -= 1
+            ' Events at the shown time are all stepped over: the profile search would move forward
+            ' again to the last of them.
+            Dim dblShownTime As Double = m_arTime(m_intTimeIndex)
+            Do
+                m_intTimeIndex -= 1
+            Loop While m_intTimeIndex >= 0 AndAlso m_arTime(m_intTimeIndex) = dblShownTime
             If (m_intTimeIndex < 0) Then
                 ' Stepping before the first event wraps to the last.
                 m_intTimeIndex = m_arTime.Count - 1

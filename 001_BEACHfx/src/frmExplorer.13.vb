@@ -305,6 +305,7 @@ Partial Public Class frmExplorer
                     ComAgent.Connection = conn
                     ComAgent.CommandText = strSql
                     ComAgent.ExecuteNonQuery()
+                    DeleteOrphanedShorelineObjects(ComAgent)
 
                     'Delete the planned nourishment alternatives whose reach
                     'no longer exists
@@ -331,8 +332,8 @@ Partial Public Class frmExplorer
                     ComAgent.ExecuteNonQuery()
 
                     ' The active node is moved to the header before the profile node is removed,
-                    ' so it never points into the removed subtree.
-                    If tnRightClickSelectedNode.IsAncestorOf(tvNavigationTree.ActiveNode) Then
+                    ' so it never points into the removed subtree, the profile itself included.
+                    If tnRightClickSelectedNode Is tvNavigationTree.ActiveNode OrElse tnRightClickSelectedNode.IsAncestorOf(tvNavigationTree.ActiveNode) Then
                         tvNavigationTree.ActiveNode = tnHeader
                         tvNavigationTree.ActiveNode.Selected = True
                     End If
@@ -494,6 +495,7 @@ Partial Public Class frmExplorer
                     ComAgent.Connection = conn
                     ComAgent.CommandText = strSql
                     ComAgent.ExecuteNonQuery()
+                    DeleteOrphanedShorelineObjects(ComAgent)
 
                     'Delete the planned nourishment alternatives of the reach
 
@@ -515,8 +517,8 @@ Partial Public Class frmExplorer
                     ComAgent.ExecuteNonQuery()
 
                     ' The active node is moved to the header before the reach node is removed, so
-                    ' it never points into the removed subtree.
-                    If tnRightClickSelectedNode.IsAncestorOf(tvNavigationTree.ActiveNode) Then
+                    ' it never points into the removed subtree, the reach itself included.
+                    If tnRightClickSelectedNode Is tvNavigationTree.ActiveNode OrElse tnRightClickSelectedNode.IsAncestorOf(tvNavigationTree.ActiveNode) Then
                         tvNavigationTree.ActiveNode = tnHeader
                         tvNavigationTree.ActiveNode.Selected = True
                     End If

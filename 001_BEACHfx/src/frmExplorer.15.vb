@@ -229,9 +229,10 @@ Partial Public Class frmExplorer
                 Select Case MsgBox("Are you sure you want to delete the selected scenario?", _
                                    MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Delete Scenario?")
                     Case MsgBoxResult.Yes
-                        ' The database row is deleted first, then the results, then the generated
-                        ' files. The tree node is removed last, after all the work that uses the
-                        ' scenario ID.
+                        ' The generated files are deleted first, while their scenario name can still
+                        ' be looked up, then the database row, then the results. The tree node is
+                        ' removed last, after all the work that uses the scenario ID.
+                        RemoveAllScenarioGeneratedFiles(intScenarioID)
                         strSQL = "Delete * From tblScenario Where ScenarioID = " & intScenarioID
                         With cmdDelete
                             .CommandText = strSQL
@@ -240,7 +241,6 @@ Partial Public Class frmExplorer
                         End With
                         'Remove all sea level change versions of this scenario from the microsat
                         RemoveScenarioFromODB(intScenarioID)
-                        RemoveAllScenarioGeneratedFiles(intScenarioID)
                         'Now that we've done all of the things that we need to do with the 
                         '  values, remove the scenario node from the tree
                         tvNavigationTree.SelectedNodes.Item(0).Remove()

@@ -459,6 +459,9 @@ Partial Public Class frmExplorer
             If connectToData(dbConn) Then
                 dbCMD.Connection = dbConn
 
+                ' A scenario's generated files are found through its name, so they go before its row.
+                If strTableName = "tblScenario" Then Array.ForEach(intIDsToDelete, AddressOf RemoveAllScenarioGeneratedFiles)
+
                 For x = 0 To intIDsToDelete.Length - 1
 
                     strSQL = "Delete * from " & strTableName & " where " & strPrimaryKey & " = " & intIDsToDelete(x)
@@ -527,13 +530,12 @@ Partial Public Class frmExplorer
                 ElseIf strTableName = "tblScenario" Then
 
                     'delete scenario data from the old results database 
-                    'and all generated scenario files
+                    '(the generated scenario files went before the rows)
                     For Each id As Integer In intIDsToDelete
                         ' Scenario data is also held outside this database, so each ID is removed
-                        ' from the results database and its generated files. This runs only after
-                        ' every table delete above has run.
+                        ' from the results database. This runs only after every table delete above
+                        ' has run.
                         RemoveScenarioFromODB(id)
-                        RemoveAllScenarioGeneratedFiles(id)
                     Next
 
                 End If

@@ -1000,14 +1000,14 @@ Public Class frmImportProjectFromCSV
     'Occurs on click of cmdCreateRepairFile
     '******************************************************************************
     Private Sub cmdCreateRepairFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCreateRepairFile.Click
-        ' Without a path, the validator is built with no file. Owner is set only when a path is
-        ' given.
+        ' Without a path, the validator is built with no file. Either way this dialog is its
+        ' owner, which takes the path of the file it writes.
         If txtPath.Text = "" Then
             frmValidateINI = New frmValidateRepairImportINIFile()
         Else
             frmValidateINI = New frmValidateRepairImportINIFile(txtPath.Text)
-            frmValidateINI.Owner = Me
         End If
+        frmValidateINI.Owner = Me
 
         ' ShowValidateForm decides whether the form is shown at all. It opens modeless, and when
         ' warning flags are displayed its write button is disabled.

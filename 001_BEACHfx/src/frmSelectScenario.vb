@@ -617,7 +617,8 @@ Public Class frmSelectScenario
                 'ask if user wants to delete
                 Select Case MsgBox("Are you sure you want to delete the selected scenario?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "Delete Scenario?")
                     Case MsgBoxResult.Yes
-                        'delete record
+                        'delete the generated files while the scenario's name can be looked up, then the record
+                        Call RemoveAllScenarioGeneratedFiles(intID)
                         strSQL = "Delete * From tblScenario Where ScenarioID = " & intID
 
                         'set properties of command object
@@ -627,7 +628,6 @@ Public Class frmSelectScenario
 
                         'delete the associated result from the ODB database. 
                         Call RemoveScenarioFromODB(intID)
-                        Call RemoveAllScenarioGeneratedFiles(intID)
 
                         'reset list
                         FillComboBoxes()

@@ -2781,7 +2781,7 @@ Module modExportTemplates
                 ' no rows leaves a header-only file and returns 0.
                 For Each myRow In dtExport.Rows
                     i = 0
-                    Do While i < dtExport.Columns.Count - 1
+                    Do While i < dtExport.Columns.Count
                         ' String cells are trimmed, have embedded double quotes doubled, and are
                         ' wrapped in quotes, so commas and quotes inside text survive CSV parsing.
                         ' Example: the text say "hi", ok becomes "say ""hi"", ok".
@@ -2806,8 +2806,8 @@ Module modExportTemplates
                         End If
                         i = i + 1
                     Loop
-                    ' Write the last column
-                    sbData.Append(myRow(dtExport.Columns.Count - 1))
+                    ' The last column is written as the others are, without its trailing comma
+                    sbData.Length -= 1
                     swExport.WriteLine(sbData.ToString)
                     sbData.Length = 0
                     intNumberOfRecords = intNumberOfRecords + 1

@@ -53,7 +53,7 @@ Module modFormControl
                     mnuMenu.Tools("mnuFileViewer").SharedProps.Enabled = True
                     mnuMenu.Tools("mnuFileImport").SharedProps.Enabled = True
                     mnuMenu.Tools("mnuFileExport").SharedProps.Enabled = True
-                    mnuMenu.Tools("mnuFileSendMapToImage").SharedProps.Enabled = False
+                    ' Send Map To Image is left as the explorer's map set it (ToggleSendMapToImageOption).
                 Case strProjectName = "" AndAlso strDatabaseFilePath = ""  'Others
                     mnuMenu.Tools("mnuFileProjectManager").SharedProps.Enabled = False
                     mnuMenu.Tools("mnuLaunchExplorer").SharedProps.Enabled = False

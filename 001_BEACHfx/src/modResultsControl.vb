@@ -899,7 +899,7 @@ Module modResultsControl
             alFiles.Add(New clsOutputFile(strFileSuffixSLC & "_PlannedNourishment", ".csv", "Planned Nourishment (Cycle)"))
             alFiles.Add(New clsOutputFile(strFileSuffixSLC & "_PlannedNourishmentReach", ".csv", "Planned Nourishment (Reach)"))
             ' This is the only entry in this category that is not a .csv file.
-            alFiles.Add(New clsOutputFile(strFileSuffixSLC & "_ENdbg", ".dbg", "Emergency Nourishment Debug"))
+            alFiles.Add(New clsOutputFile(strFileSuffixSLC & "_EmergencyNourishment", ".dbg", "Emergency Nourishment Debug"))
         Catch ex As Exception
             WriteUnhandledError("GetScenarioFileNamesForNourishmentCategory", "modResultsControl", ex)
         End Try
@@ -1016,7 +1016,7 @@ Module modResultsControl
             alFiles.Add(New clsOutputFile(strFileSuffixSLC & "_CoordinateChecks", ".txt", "Coordinate Checks (txt)"))
             ' These entries carry the suffix alone, so the file name is the scenario name, the
             ' suffix and the extension, such as a .dbg file directly after "_L". The other .dbg
-            ' entries are distinguished by _ENdbg and _ProfileResponse.
+            ' entries are distinguished by _EmergencyNourishment and _ProfileResponse.
             alFiles.Add(New clsOutputFile(strFileSuffixSLC, ".dbg", "Debug Messages (.dbg)"))
             alFiles.Add(New clsOutputFile(strFileSuffixSLC, ".ech", "Echo of Input Data (.ech)"))
             alFiles.Add(New clsOutputFile(strFileSuffixSLC, ".evn", "Event Output (.evn)"))

@@ -147,7 +147,7 @@ Public Class ExplorerTests
 
     <Fact>
     Public Sub ADeletedReachOrLotGoesWithItsChildren()
-        Using prj As New ExplorerProject("Yes", "Yes")
+        Using prj As New ExplorerProject("Yes", "Yes", "Yes")
             ' A reach's menu offers to delete the reach, not a lot.
             prj.RightClick("Reach 1")
             Assert.True(prj.Explorer.mnuDeleteReach.Visible)
@@ -165,7 +165,18 @@ Public Class ExplorerTests
             Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblReach WHERE ReachID = 1"))
             Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblLotInventory"))
             Assert.Null(prj.Node("Reach 1"))
-            Assert.Equal(2, prj.Answers.Shown.Count)
+
+            ' Through the menu, the reach itself active while the grid shows another list: reach B and its lot.
+            prj.Gov.Scalar("INSERT INTO tblLotInventory (ReachID, LotExternalID, LotDescription) VALUES (2, '3', 'Lot 3')")
+            prj.Gov.Scalar("INSERT INTO tblDamageElementInventory (LotID, DamageElementExternalID, DEDescription) SELECT MAX(LotID), '3', 'Shed' FROM tblLotInventory")
+            LoadShorelineObjects(prj.Explorer.tvNavigationTree, False)
+            prj.SelectNode("Profiles")
+            prj.Explorer.tvNavigationTree.ActiveNode = prj.Node("Reach 2")
+            prj.ClickMenu("Reach 2", prj.Explorer.mnuDeleteReach)
+            Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblLotInventory"))
+            Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblDamageElementInventory"))
+            Assert.Same(prj.Node("Pr 1|" & CInt(enuTreeNodeHeaderType.Reaches)), prj.Explorer.tvNavigationTree.ActiveNode)
+            Assert.Equal(3, prj.Answers.Shown.Count)
         End Using
     End Sub
 

@@ -25,7 +25,8 @@ Public Class ImportExportTests
         "INSERT INTO tblReachPlannedNourishmentAlternative (PlannedNourishmentAlternativeID, ReachID, UnitPlacementCost, ProcessingOrder, TemplateBermWidth) VALUES (1, 1, 11, 1, 70)",
         "INSERT INTO tblReachEmergencyNourishmentAlternative (EmergencyNourishmentAlternativeID, ReachID, UnitPlacementCost, EmergencyTemplateBermWidth) VALUES (1, 1, 13, 50)",
         "INSERT INTO tblReachPlanformRate (PlannedNourishmentAlternativeID, ReachID, NourishmentCycle, BermWidthChangeRate) VALUES (1, 1, 2, -1.5)",
-        "INSERT INTO tblDamageFunctionLookupGrouped (DamageTypeID, DamageElementTypeID, DamageComponentCodeID, FoundationTypeID, ConstructionTypeID, ArmorTypeID, FunctionDescriptionGroupID) VALUES (3, 1, 1, 1, 1, 1, 1)"}
+        "INSERT INTO tblDamageFunctionLookupGrouped (DamageTypeID, DamageElementTypeID, DamageComponentCodeID, FoundationTypeID, ConstructionTypeID, ArmorTypeID, FunctionDescriptionGroupID) VALUES (3, 1, 1, 1, 1, 1, 1)",
+        "INSERT INTO tblArmorType (ArmorTypeNumber, ArmorTypeCode, ArmorTypeDescription) VALUES (5, 'SW', 'Seawall, concrete')"}
 
     ' What a project holds, read without its ID columns (they are renumbered by an import).
     Private Shared ReadOnly Contents() As String = {
@@ -41,6 +42,7 @@ Public Class ImportExportTests
         "SELECT r.ReachNumber, a.UnitPlacementCost, a.TemplateBermWidth FROM tblReachPlannedNourishmentAlternative a INNER JOIN tblReach r ON a.ReachID = r.ReachID",
         "SELECT r.ReachNumber, a.UnitPlacementCost, a.EmergencyTemplateBermWidth FROM tblReachEmergencyNourishmentAlternative a INNER JOIN tblReach r ON a.ReachID = r.ReachID",
         "SELECT r.ReachNumber, a.NourishmentCycle, a.BermWidthChangeRate FROM tblReachPlanformRate a INNER JOIN tblReach r ON a.ReachID = r.ReachID",
+        "SELECT ArmorTypeNumber, ArmorTypeCode, ArmorTypeDescription FROM tblArmorType ORDER BY ArmorTypeNumber",
         "SELECT t.DamageTypeCode, g.FunctionDescriptionGroupName FROM (tblDamageFunctionLookupGrouped m INNER JOIN tblDamageType t ON m.DamageTypeID = t.DamageTypeID) INNER JOIN tblFunctionDescriptionGroup g ON m.FunctionDescriptionGroupID = g.FunctionDescriptionGroupID"}
 
     ''' <summary>Closes the modeless summaries and logs (frmCustormMsgBox) an import left open and returns their text.</summary>

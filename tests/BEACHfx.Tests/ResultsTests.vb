@@ -30,6 +30,7 @@ Public Class ResultsTests
         Using run As New ResultsProject(), answers As New MessageBoxAnswers("Yes")
             Dim strDamage As String = run.WriteFile("_Damage.csv", "Iteration,Reach", "1,7")
             Dim strEcho As String = run.WriteFile(".ech", "echo")
+            Dim strENDebug As String = run.WriteFile("_EmergencyNourishment.dbg", "debug")
             run.AddStatistic(33, 7, 1, 2, 3)
             Dim frm As New frmScenarioFileViewer
             frm.Show()
@@ -37,7 +38,7 @@ Public Class ResultsTests
             frm.btnRemoveScenario.PerformClick()
             Assert.Single(answers.Shown)
 
-            Assert.False(File.Exists(strDamage) OrElse File.Exists(strEcho))
+            Assert.False(File.Exists(strDamage) OrElse File.Exists(strEcho) OrElse File.Exists(strENDebug))
             Assert.Equal(0, CInt(run.Gov.Scalar("SELECT COUNT(*) FROM tblOutputScenarioRuns")))
             Assert.Equal(0, CInt(run.Gov.Scalar("SELECT COUNT(*) FROM tblOutputStatistics")))
             Assert.Equal({"-- EMPTY --"}, Texts(frm.cboScenario))
@@ -104,6 +105,31 @@ Public Class ResultsTests
             Assert.True(intStructure < lstTexts.IndexOf("Contents damage"))
             Assert.DoesNotContain("Emergency nourishment count", lstTexts)
             Assert.Equal("1,500.00", lstTexts(lstTexts.IndexOf("Reach total") + 1))
+            Assert.Empty(answers.Shown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnimationStepsBackOverEventsThatShareATime()
+        Using run As New ResultsProject(), answers As New MessageBoxAnswers()
+            ' A storm and an emergency nourishment on day 200
+            run.WriteFile("_MorphologyTimeLine.csv", "Iteration,Reach,Time,Date,EventType,UplandWidth,DuneHeight,DuneWidth,DuneSlope,BermWidth,LandLoss,SeaLevelRise",
+                          "1,7,0,2000-06-01,INIT,150,14,40,0.5,60,0,0", "1,7,200,2000-12-18,STRM,150,13,30,0.5,20,0,0",
+                          "1,7,200,2000-12-18,ENOR,150,14,40,0.5,50,0,0", "1,7,400,2001-07-06,STRM,150,13,35,0.5,40,0,0", "1,7,730,2002-06-01,YEAR,148,14,40,0.5,45,2,0.01")
+            run.WriteFile("_MorphologyConstants.csv", "Reach,Profile,UplandElevation,DuneSlope,BermElevation,ForeshoreSlope", "7,1,10,0.5,6,0.05")
+            Dim frm As New frmAnimation
+            frm.Show()
+            frm.cboReach.SelectedIndex = 0
+            frm.cboIteration.SelectedIndex = 0
+            Dim fldTime As Reflection.FieldInfo = GetType(frmAnimation).GetField("m_dblRealTimeCounter", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+
+            frm.btnStepNextEvent.PerformClick()
+            frm.btnStepNextEvent.PerformClick()
+            Assert.Equal(400.0, CDbl(fldTime.GetValue(frm)))
+            frm.btnStepPrevEvent.PerformClick()
+            Assert.Equal(200.0, CDbl(fldTime.GetValue(frm)))
+            frm.btnStepPrevEvent.PerformClick()
+            Assert.True(CDbl(fldTime.GetValue(frm)) < 1)
             Assert.Empty(answers.Shown)
         End Using
     End Sub

@@ -217,9 +217,13 @@ Public Class ScenarioTests
                 Assert.Equal(3, CInt(prj.Gov.Scalar(String.Format(strScenario, "StartMonth"), intNewID)))
                 Assert.Equal(40, CInt(prj.Gov.Scalar(String.Format(strScenario, "Iterations"), intNewID)))
 
+                ' A run's output file of the deleted scenario goes with it.
+                Dim strRunFile As String = Path.Combine(prj.Gov.Folder, "Base Case_L_Reach.csv")
+                File.WriteAllText(strRunFile, "Iteration,Reach")
                 frm.cboScenarios.SelectedIndex = 0
                 frm.cmdDelete.PerformClick()
                 frm.Close()
+                Assert.False(File.Exists(strRunFile))
 
                 Assert.Contains(answers.Shown, Function(s) s.Contains("Are you sure you want to delete the selected scenario?"))
                 Assert.Equal("With Fill", prj.Gov.Scalar("SELECT ScenarioName FROM tblScenario"))

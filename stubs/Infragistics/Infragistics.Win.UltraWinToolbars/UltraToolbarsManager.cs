@@ -6,6 +6,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinToolbars
@@ -119,6 +120,19 @@ namespace Infragistics.Win.UltraWinToolbars
 		}
 
 		protected override void OnLayout(LayoutEventArgs levent) { base.OnLayout(levent); this.FitToToolbars(); }
+
+		// The controls placed over the area (the map tab's coordinates label) stay in front of it, as their place before it
+		// in the container's controls says; Mono leaves the later window on top, so once shown they are raised again in order.
+		protected override void OnVisibleChanged(EventArgs e)
+		{
+			base.OnVisibleChanged(e);
+			if (!this.Visible || !this.IsHandleCreated) return;
+			this.BeginInvoke((MethodInvoker)(() =>
+			{
+				Control[] before = this.Parent.Controls.Cast<Control>().TakeWhile(c => c != this).ToArray();
+				for (int i = before.Length - 1; i >= 0; i--) before[i].BringToFront();
+			}));
+		}
 	}
 
 	/// <summary>Stand-in: owns the tools, the toolbars and their option sets; builds WinForms strips for them.</summary>
@@ -257,7 +271,9 @@ namespace Infragistics.Win.UltraWinToolbars
 				item.ToolTipText = p.ToolTipText != "" ? p.ToolTipText : p.Caption.Replace("&", "");
 				Image image = (p.AppearancesSmall.AppearanceIfSet ?? p.AppearancesLarge.AppearanceIfSet)?.Image as Image;
 				if (item.Image != image) item.Image = image;
-				if (item is ToolStripButton b) b.DisplayStyle = image != null && p.Caption != "" ? ToolStripItemDisplayStyle.ImageAndText : image != null ? ToolStripItemDisplayStyle.Image : ToolStripItemDisplayStyle.Text;
+				// On a toolbar, a tool with an image shows the image alone (its caption is the tooltip), as the real toolbar's
+				// default display style does; the toolbar is then as narrow as the form's layout expects.
+				if (item is ToolStripButton b) b.DisplayStyle = image != null ? ToolStripItemDisplayStyle.Image : ToolStripItemDisplayStyle.Text;
 				if (pair.Value is StateButtonTool state)
 				{
 					if (item is ToolStripButton sb) sb.Checked = state.Checked;
