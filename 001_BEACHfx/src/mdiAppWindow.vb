@@ -146,6 +146,8 @@ Partial Public Class mdiAppWindow
       toolbar.Tools.Add(popExplorer)
       popExplorer.Tools.Add(Me.UltraToolbarsManager1.Tools("mnuLaunchExplorer"))
       popExplorer.Tools.Add(Me.UltraToolbarsManager1.Tools("mnuLaunchBatch"))
+      popExplorer.Tools.Add(Me.UltraToolbarsManager1.Tools("mnuLaunchLookupEditor"))
+      popExplorer.Tools.Add(Me.UltraToolbarsManager1.Tools("mnuLaunchScenarioManager"))
 
       Dim popResults As New PopupMenuTool("mnuResults")
       popResults.SharedProps.Caption = "&Results"

@@ -46,15 +46,22 @@ namespace Gigasoft.ProEssentials
         private readonly PeChart chart;
         internal PeDialog(PeChart chart) { this.chart = chart; }
 
-        /// <summary>Prints the chart on one page (a width and height above 0, in hundredths of an inch, size it),
-        /// after the print dialog when <paramref name="showDialog"/> is True.</summary>
+        /// <summary>Prints the chart's picture on screen on one page, fitted into the margins (or a width and height above 0,
+        /// in hundredths of an inch), after the print dialog when <paramref name="showDialog"/> is True.</summary>
         public bool Print(bool showDialog, int width, int height)
         {
             using (var doc = new PrintDocument())
             {
                 doc.DocumentName = chart.PeString.MainTitle;
-                doc.PrintPage += (s, e) => chart.Render(e.Graphics, width > 0 && height > 0
-                    ? new Rectangle(e.MarginBounds.Location, new Size(width, height)) : e.MarginBounds, false);
+                doc.PrintPage += (s, e) =>
+                {
+                    var area = width > 0 && height > 0 ? new Rectangle(e.MarginBounds.Location, new Size(width, height)) : e.MarginBounds;
+                    using (var img = chart.PeFunction.Image.BitmapToImage(chart.Width, chart.Height))
+                    {
+                        float scale = Math.Min((float)area.Width / img.Width, (float)area.Height / img.Height);
+                        e.Graphics.DrawImage(img, area.X, area.Y, img.Width * scale, img.Height * scale);
+                    }
+                };
                 if (showDialog)
                     using (var dlg = new PrintDialog { Document = doc, UseEXDialog = true })
                         if (dlg.ShowDialog() != DialogResult.OK) return false;

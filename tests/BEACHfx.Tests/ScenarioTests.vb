@@ -156,6 +156,17 @@ Public Class ScenarioTests
     End Sub
 
     <Fact>
+    Public Sub LaunchMenuOffersTheLookupEditorAndTheScenarioManager()
+        Using answers As New MessageBoxAnswers(), frm As New mdiAppWindow()
+            GetType(mdiAppWindow).GetMethod("InitializeToolbarsManager", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm, Nothing)
+            Dim popLaunch = CType(frm.UltraToolbarsManager1.Tools("mnuLaunch"), Infragistics.Win.UltraWinToolbars.PopupMenuTool)
+            Assert.Equal({"mnuLaunchExplorer", "mnuLaunchBatch", "mnuLaunchLookupEditor", "mnuLaunchScenarioManager"},
+                         popLaunch.Tools.Cast(Of Infragistics.Win.UltraWinToolbars.ToolBase)().Select(Function(t) t.Key).ToArray())
+            Assert.Empty(answers.Shown)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LookupEditorLoadsEachTableAndSavesAnEdit()
         Using prj As New ScenarioProject(), answers As New MessageBoxAnswers()
             prj.Gov.Scalar("INSERT INTO tblArmorType (ArmorTypeNumber, ArmorTypeCode, ArmorTypeDescription) VALUES (1, 'RV', 'Revetment')")
