@@ -1309,12 +1309,14 @@ Public Class frmAnimation
             If Timer1.Enabled = True Then
                 btnRun.PerformClick()
             End If
-            ' Events at the shown time are all stepped over: the profile search would move forward
-            ' again to the last of them.
-            Dim dblShownTime As Double = m_arTime(m_intTimeIndex)
-            Do
+            ' Steps back from the time shown (the life-cycle cursor, in years), which after Seek or Run
+            ' lies between events, to the last event before it. Events at the shown time are all
+            ' stepped over: the profile search would move forward again to the last of them.
+            Dim dblShownYear As Double = pgLifeCycle.PeAnnotation.Line.XAxis(0)
+            m_intTimeIndex = m_arTime.Count - 1
+            Do While m_intTimeIndex >= 0 AndAlso m_arTime(m_intTimeIndex) / 365.25 >= dblShownYear
                 m_intTimeIndex -= 1
-            Loop While m_intTimeIndex >= 0 AndAlso m_arTime(m_intTimeIndex) = dblShownTime
+            Loop
             If (m_intTimeIndex < 0) Then
                 ' Stepping before the first event wraps to the last.
                 m_intTimeIndex = m_arTime.Count - 1

@@ -292,7 +292,7 @@ Partial Public Class frmExplorer
                     ' after the active node moves to the header.
                     bolTreeViewDeletion = True
                     For Each tmpRow In ugDataGrid.Rows
-                        If tmpRow.Cells("ProfileID").Value = lngProfileID Then
+                        If Not IsDBNull(tmpRow.Cells("ProfileID").Value) AndAlso tmpRow.Cells("ProfileID").Value = lngProfileID Then
                             tmpRow.Delete()
                         End If
                     Next
@@ -483,7 +483,7 @@ Partial Public Class frmExplorer
                     ' after the active node moves to the header.
                     bolTreeViewDeletion = True
                     For Each tmpRow In ugDataGrid.Rows
-                        If tmpRow.Cells("ReachID").Value = lngReachID Then
+                        If Not IsDBNull(tmpRow.Cells("ReachID").Value) AndAlso tmpRow.Cells("ReachID").Value = lngReachID Then
                             tmpRow.Delete()
                         End If
                     Next

@@ -373,12 +373,13 @@ Public Class frmSRDStatistics
                 yPos = topMargin + (lineNum * myFont.GetHeight(e.Graphics))
                 e.Graphics.DrawString(line, myFont, myBrush, leftMargin, yPos, New StringFormat())
                 lineNum += 1
-                line = myReader.ReadLine()
+                ' A full page leaves the next line in the reader for the next page.
+                If lineNum < nMaxLinesPerPage Then line = myReader.ReadLine()
             End While
 
-            ' A non-Nothing line means the reader still had text when the page filled, so
-            ' PrintPage is raised again for another page.
-            If line IsNot Nothing Then
+            ' Text left in the reader when the page filled means PrintPage is raised again for
+            ' another page.
+            If myReader.Peek() <> -1 Then
                 e.HasMorePages = True
             Else
                 e.HasMorePages = False

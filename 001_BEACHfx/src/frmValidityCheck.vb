@@ -207,11 +207,12 @@ Public Class frmValidityCheck
                 e.Graphics.DrawString(sLine, myFont, myBrush, fltLeftMargin, fltYPos, New StringFormat)
 
                 intCount += 1
-                sLine = myReader.ReadLine()
+                ' A full page leaves the next line in the reader for the next page.
+                If intCount < fltLines Then sLine = myReader.ReadLine()
             End While
 
             'do we need another page?
-            If (sLine IsNot Nothing) Then
+            If (myReader.Peek() <> -1) Then
                 e.HasMorePages = True
             Else
                 e.HasMorePages = False

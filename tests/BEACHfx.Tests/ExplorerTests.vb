@@ -181,6 +181,25 @@ Public Class ExplorerTests
     End Sub
 
     <Fact>
+    Public Sub TreeDeletesOfRowsTheGridListsLeaveTheGridsQuestion()
+        Using prj As New ExplorerProject("Yes", "Yes", "Yes")
+            ' The grids list the rows above their blank row for a new one.
+            prj.SelectNode("Profiles")
+            prj.ClickMenu("Pr 2", prj.Explorer.mnuDeleteProfile)
+            Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblProfile WHERE ProfileID = 2"))
+            Assert.Single(prj.Answers.Shown)
+            prj.SelectNode("Pr 1|" & CInt(enuTreeNodeHeaderType.Reaches))
+            prj.ClickMenu("Reach 1", prj.Explorer.mnuDeleteReach)
+            Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblReach WHERE ReachID = 1"))
+            Assert.Equal(2, prj.Answers.Shown.Count)
+
+            ' A Delete in the grid asks its question again.
+            prj.GridRow("ReachID", 2).Delete()
+            Assert.Contains("Deleting 1 row(s). Continue ?", prj.Answers.Shown.Last())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AddedLotsAndDamageElementsAppearUnderTheirParents()
         Using prj As New ExplorerProject()
             prj.ClickMenu("Reach 2", prj.Explorer.mnuAddLot)

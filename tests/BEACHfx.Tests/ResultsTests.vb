@@ -110,7 +110,7 @@ Public Class ResultsTests
     End Sub
 
     <Fact>
-    Public Sub AnimationStepsBackOverEventsThatShareATime()
+    Public Sub AnimationStepsBackOverEventsThatShareATimeAndFromASoughtTime()
         Using run As New ResultsProject(), answers As New MessageBoxAnswers()
             ' A storm and an emergency nourishment on day 200
             run.WriteFile("_MorphologyTimeLine.csv", "Iteration,Reach,Time,Date,EventType,UplandWidth,DuneHeight,DuneWidth,DuneSlope,BermWidth,LandLoss,SeaLevelRise",
@@ -130,6 +130,19 @@ Public Class ResultsTests
             Assert.Equal(200.0, CDbl(fldTime.GetValue(frm)))
             frm.btnStepPrevEvent.PerformClick()
             Assert.True(CDbl(fldTime.GetValue(frm)) < 1)
+            ' After Seek or Run the time shown lies between events: Prev goes to the last event before it.
+            frm.txtSeekPosition.Text = "1"
+            frm.btnSeek.PerformClick()
+            frm.btnStepPrevEvent.PerformClick()
+            Assert.Equal(200.0, CDbl(fldTime.GetValue(frm)))
+            ' Run's frames, 30 days apart from day 0: the 14th shows day 390, the counter is then at 420.
+            frm.txtSeekPosition.Text = "0"
+            frm.btnSeek.PerformClick()
+            For intFrame As Integer = 1 To 14
+                GetType(frmAnimation).GetMethod("Timer1_Tick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
+            Next
+            frm.btnStepPrevEvent.PerformClick()
+            Assert.Equal(200.0, CDbl(fldTime.GetValue(frm)))
             Assert.Empty(answers.Shown)
         End Using
     End Sub

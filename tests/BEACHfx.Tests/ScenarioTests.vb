@@ -219,9 +219,9 @@ Public Class ScenarioTests
                 frm.txtStartYear.Text = "2010"
                 frm.txtStartMonth.Text = "3"
                 frm.txtIterations.Text = "40"
-                ' Both alternatives must be chosen before a save (SaveScenario's own rule).
-                frm.cboPlannedNourishment.SelectedIndex = 0
-                frm.cboEmergencyNourishment.SelectedIndex = 0
+                ' A scenario added here takes the template's "Null" alternatives.
+                Assert.Equal("Null", frm.cboPlannedNourishment.Text)
+                Assert.Equal("Null", frm.cboEmergencyNourishment.Text)
                 frm.cmdSave.PerformClick()
                 Dim strScenario As String = "SELECT {0} FROM tblScenario WHERE ScenarioID = ?"
                 Assert.Equal(2010, CInt(prj.Gov.Scalar(String.Format(strScenario, "StartYear"), intNewID)))
@@ -264,4 +264,43 @@ Public Class ScenarioTests
             Assert.Contains("ERROR: No Lots Found.", strReport)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub PrintsOfTheDataCheckAndTheStatisticsDrawEveryLineOnceAcrossPageBreaks()
+        ' Needs a printer (Mono's printing refuses a document without one): .ci/run sets up the PDF printer.
+        Using prj As New ScenarioProject(), answers As New MessageBoxAnswers()
+            Dim strLines() As String = Enumerable.Range(1, 150).Select(Function(i) "Line " & i & " Upland Min=-30 Max=0").ToArray()
+            Dim frmCheck As New frmValidityCheck
+            frmCheck.Show()
+            ScenarioProject.WaitFor(Function() frmCheck.rtbValidityCheckResults.Text.Contains("End of Validity Check"))
+            frmCheck.rtbValidityCheckResults.Text = String.Join(vbLf, strLines)
+            Dim frmStatistics As New frmSRDStatistics
+            frmStatistics.Show()
+            frmStatistics.rtbSRDStatistics.Text = String.Join(vbLf, strLines)
+
+            For Each prtPrint In {Tuple.Create(frmCheck.prDoc, frmCheck.cmdPrint), Tuple.Create(frmStatistics.prDoc, frmStatistics.cmdPrint)}
+                Dim ctlPreview As New Drawing.Printing.PreviewPrintController
+                prtPrint.Item1.PrintController = ctlPreview
+                prtPrint.Item2.PerformClick()
+                Dim intPageLines() As Integer = ctlPreview.GetPreviewPageInfo().Select(Function(p) InkLines(p.Image)).ToArray()
+                Assert.True(intPageLines.Length > 1)
+                Assert.Equal(150, intPageLines.Sum())
+            Next
+            frmCheck.Close()
+            frmStatistics.Close()
+            Assert.Empty(answers.Shown)
+        End Using
+    End Sub
+
+    ''' <summary>The number of lines of text drawn on a page: the bands of rows that hold dark pixels.</summary>
+    Private Shared Function InkLines(ByVal bmpPage As Drawing.Bitmap) As Integer
+        Dim intLines As Integer = 0, blnInk As Boolean = False
+        For intY As Integer = 0 To bmpPage.Height - 1
+            Dim intRow As Integer = intY
+            Dim blnRowInk As Boolean = Enumerable.Range(0, bmpPage.Width).Any(Function(x) bmpPage.GetPixel(x, intRow).GetBrightness() < 0.5)
+            If blnRowInk AndAlso Not blnInk Then intLines += 1
+            blnInk = blnRowInk
+        Next
+        Return intLines
+    End Function
 End Class
