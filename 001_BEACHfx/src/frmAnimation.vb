@@ -1312,7 +1312,9 @@ Public Class frmAnimation
             ' Steps back from the time shown (the life-cycle cursor, in years), which after Seek or Run
             ' lies between events, to the last event before it. Events at the shown time are all
             ' stepped over: the profile search would move forward again to the last of them.
-            Dim dblShownYear As Double = pgLifeCycle.PeAnnotation.Line.XAxis(0)
+            ' After a load the cursor stands at 0.01 while the profile shows the counter's time 0; during
+            ' Run the counter is a step ahead of the cursor. The earlier of the two is the time shown.
+            Dim dblShownYear As Double = Math.Min(pgLifeCycle.PeAnnotation.Line.XAxis(0), m_dblRealTimeCounter / 365.25)
             m_intTimeIndex = m_arTime.Count - 1
             Do While m_intTimeIndex >= 0 AndAlso m_arTime(m_intTimeIndex) / 365.25 >= dblShownYear
                 m_intTimeIndex -= 1

@@ -123,6 +123,10 @@ Public Class ResultsTests
             frm.cboIteration.SelectedIndex = 0
             Dim fldTime As Reflection.FieldInfo = GetType(frmAnimation).GetField("m_dblRealTimeCounter", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
 
+            ' Right after the load the profile shows time 0: Prev wraps to the last event, Next back to the first.
+            frm.btnStepPrevEvent.PerformClick()
+            Assert.Equal(730.0, CDbl(fldTime.GetValue(frm)))
+            frm.btnStepNextEvent.PerformClick()
             frm.btnStepNextEvent.PerformClick()
             frm.btnStepNextEvent.PerformClick()
             Assert.Equal(400.0, CDbl(fldTime.GetValue(frm)))
