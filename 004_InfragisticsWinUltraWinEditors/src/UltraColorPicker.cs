@@ -660,9 +660,9 @@ namespace Infragistics.Win.UltraWinEditors
 			if ( this.ColorPickerEditor.IsInEditMode )
 				return this.ColorPickerEditor.ShouldSerializeColor( );
 
-			// Compared with DefaultColor rather than a fixed value, so a colour equal to the
-			// default is not written by the designer.
-			return this.colorValue != this.defaultColorValue;
+			// Compared with the field's initial value, so any colour the field would not
+			// start with on reload is written by the designer.
+			return this.colorValue != SystemColors.Control;
 		}
 		#endregion ShouldSerializeColor
 
