@@ -106,6 +106,7 @@ namespace Infragistics.Win.UltraWinEditors
 			{
                 // Any assignment through Value makes the control non-empty, even when the new
                 // value equals the old one.
+                bool wasNull = this.valueIsNull;
                 this.valueIsNull = false;
 				if ( this.Editor.IsInEditMode )
 				{
@@ -126,9 +127,9 @@ namespace Infragistics.Win.UltraWinEditors
 					// Optimization: test new value for difference.
 					decimal newDecimal = Convert.ToDecimal(value,this.FormatProvider);
 
-					// The comparison uses the getter, which reads 0 while empty, so assigning 0 to
-					// an empty control changes nothing but the empty flag.
-					if ( newDecimal != this.Value )
+					// The getter reads 0 while empty, so a control that was empty always takes the
+					// update, even when the new value is 0.
+					if ( wasNull || newDecimal != this.Value )
 					{									
 						// Only the display-mode path checks the range; values set during edit mode
 						// are stored without a check.
@@ -233,8 +234,8 @@ namespace Infragistics.Win.UltraWinEditors
 			}
 			set
 			{
-                // Only a null reference takes this branch; DBNull goes to the else branch.
-                if (value == null)
+                // A null reference or DBNull takes this branch.
+                if (value == null || value == System.DBNull.Value)
                 {
                     if (!this.valueIsNull)
                     {
@@ -254,8 +255,8 @@ namespace Infragistics.Win.UltraWinEditors
 				{
 					try
 					{
-						// Within this branch value is never null, so only DBNull marks the control
-						// empty here, without repainting or raising ValueChanged.
+						// Within this branch value is neither null nor DBNull, so the conversion
+						// below always runs.
 						if ( value == null || value == System.DBNull.Value )
 						{
 							this.valueIsNull = true;
