@@ -1,3 +1,5 @@
+using System.Globalization;
+using System.Threading;
 using Infragistics.Win.UltraWinEditors.UltraWinCalc;
 using Xunit;
 
@@ -24,6 +26,22 @@ namespace UltraWinEditors.Tests
 
             Assert.False(engine.HasErrorOccurred);
             Assert.Equal(30m, engine.DisplayValue);
+        }
+
+        // Under a culture whose decimal separator is a comma, 5 / 2 = * 2 = carries on from 2.5 and gives 5.
+        [Fact]
+        public void ChainedResultKeepsItsDecimalsUnderACommaCulture()
+        {
+            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                Assert.Equal(5m, Press("5", Op("/"), "2", Equal, Op("*"), "2", Equal).DisplayValue);
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = culture;
+            }
         }
 
         // 8 / 0 = fails: the engine enters its error state, shows the failure text and ignores digits until cleared.

@@ -441,7 +441,7 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 
 					myDouble += aDouble;
 
-					this.MemoryValue.Key = myDouble.ToString();
+					this.MemoryValue.Key = myDouble.ToString( this.FormatProvider );
 				}
 			}
 			catch
@@ -468,7 +468,7 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 				}
 			
 				memNumber += number;
-				this.MemoryValue.Key = memNumber.ToString();
+				this.MemoryValue.Key = memNumber.ToString( this.FormatProvider );
 			}
 			catch
 			{
@@ -514,7 +514,7 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 
 		public void MemoryStore( decimal number )
 		{
-			this.memoryValue.Key = number.ToString();
+			this.memoryValue.Key = number.ToString( this.FormatProvider );
 		}
 
 		public void MemoryStore( string stringValue )
@@ -1312,11 +1312,10 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 								// the current value.
 								this.ButtonArrayList.Clear();
 
-								// The result is formatted with the current culture, while every
-								// parse in this class uses the invariant culture, so the stored
-								// key and later parses agree only when the culture uses "." as its
-								// decimal separator.
-								CalculatorButton button = new CalculatorButton( curValue.ToString(), CalculatorButtonType.Numeric );
+								// The result is formatted with the invariant culture, matching
+								// every parse in this class, so the stored key always uses "."
+								// as its decimal separator.
+								CalculatorButton button = new CalculatorButton( Convert.ToString( curValue, this.FormatProvider ), CalculatorButtonType.Numeric );
 
 								this.ButtonArrayList.Insert( 0, button );
 								this.calculationPerformed = true;
