@@ -54,8 +54,8 @@ namespace PRIVERIO.Common
         int IComparer.Compare(object x, object y)
         {
 
-            // Starts at 1, so any column type not handled below compares x as greater.
-            int RetVal = 1;
+            // Starts at 0, so any column type not handled below compares as equal.
+            int RetVal = 0;
             UltraGridCell xgrd = (UltraGridCell)x;
             UltraGridCell ygrd = (UltraGridCell)y;
 
