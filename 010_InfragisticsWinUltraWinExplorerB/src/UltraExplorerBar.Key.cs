@@ -106,14 +106,14 @@ namespace Infragistics.Win.UltraWinExplorerBar
 					UltraExplorerBarStates.ActiveGroupOrItemExists | UltraExplorerBarStates.ExplorerBarMode | UltraExplorerBarStates.ActiveGroupOrItemIsLastCurrentlyVisibleGroupOrItem,
 					0,
 					0));
-			// This row requires only an active item and not listbar mode, so it can also match in
-			// explorer-bar mode alongside the rows around it.
+			// Listbar fallback for Page Down, like the one for Page Up: it has no "last visible"
+			// requirement, so it also matches when the listbar scroll row above does.
 			this.Add(
 					new UltraExplorerBarKeyActionMapping(
 					Keys.Next,
 					UltraExplorerBarAction.ActivateLastCurrentlyVisibleItem,
 					UltraExplorerBarStates.InEditMode,
-					UltraExplorerBarStates.ActiveItemExists,
+					UltraExplorerBarStates.ActiveItemExists | UltraExplorerBarStates.ListbarMode,
 					0,
 					0));
 			// Disallows the "last visible" flag that the explorer-bar scroll row requires, so the
