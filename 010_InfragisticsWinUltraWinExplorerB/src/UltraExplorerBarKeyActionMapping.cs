@@ -69,8 +69,8 @@ namespace Infragistics.Win.UltraWinExplorerBar
 		public UltraExplorerBarStates StateDisallowed
 		{
 			get	{ return ( UltraExplorerBarStates) base.StateDisallowed; }
-			// The base keeps the state mask as a number, so flag values must fit in an int.
-			set	{ base.StateDisallowed = (int) value; }
+			// The base keeps the state mask as a number, so flag values are passed as a long.
+			set	{ base.StateDisallowed = (long) value; }
 		}
 		/// <summary>
 		/// Bitmask representing states required for this mapping to be applicable.
@@ -81,7 +81,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
 			get	{ return ( UltraExplorerBarStates) base.StateRequired; }
 			// Same conversion as StateDisallowed; a mapping applies only when all required state
 			// bits are present.
-			set {	base.StateRequired = (int) value; }
+			set {	base.StateRequired = (long) value; }
 		}
 		#endregion // Public Methods and Properties
 	}
