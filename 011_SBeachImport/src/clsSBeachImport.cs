@@ -530,11 +530,11 @@ namespace SBeachImport
                             dblX = Convert.ToDouble(arLine[0]);
                             dblY = Convert.ToDouble(arLine[1]);
                             // The first point below zero elevation marks the shoreline. It throws
-                            // if that is the very first point, since count - 1 is then -1.
+                            // if that is the very first point, since the index is then -1.
                             if (dblY < 0)
                             {
                                 //get the index of the shoreline point
-                                this.m_intShorelineDistanceIndex = count - 1;
+                                this.m_intShorelineDistanceIndex = p_lstX.Count - 1;
                                 this.m_dblMaxShorelineDistance = p_lstX[this.m_intShorelineDistanceIndex];
 
                                 //only get the first distance value - we will subtract the first distance value from all values in the list
@@ -616,9 +616,9 @@ namespace SBeachImport
                 if (p_lstInitial[i] > p_dblUplandElevation)
                 {
                     //check for special case where transect is flat and below pre-storm upland elevation at seaward end
-                    if (p_lstX[i - 1] == p_dblUplandElevation)
+                    if (i == 0 || p_lstInitial[i - 1] == p_dblUplandElevation)
                     {
-                        Xval = p_lstX[i - 1];
+                        Xval = p_lstX[Math.Max(i - 1, 0)];
                         break;
                     }
                     //interpolate x value where elevation transects the upland elevation
@@ -1350,6 +1350,8 @@ namespace SBeachImport
                 {
                     rstStormResponseDamageParameterType = db.OpenRecordset("SELECT * FROM tblStormResponseDamageParameterType WHERE 0 = 1");
                     rstStormResponseDamageParameterType.AddNew();
+                    intStormResponseDamageParameterTypeID = Convert.ToInt32(rstStormResponseDamageParameterType.Fields["StormResponseDamageParameterTypeID"].Value);
+                    rstStormResponseDamageParameterType.Fields["StormResponseDamageParameterTypeNumber"].Value = 4;
                     rstStormResponseDamageParameterType.Fields["StormResponseDamageParameterTypeCode"].Value = "BermWChang";
                     rstStormResponseDamageParameterType.Fields["StormResponseDamageParameterTypeDescription"].Value = "Amount the berm width has changed";
                     rstStormResponseDamageParameterType.Update();
@@ -1381,9 +1383,11 @@ namespace SBeachImport
 
                 if (intStormResponseDamageParameterTypeID == 0)
                 {
-                    strMessage = "Insert Into tblStormResponseDamageParameterType (StormResponseDamageParameterTypeCode, StormResponseDamageParameterTypeDescription ) Values ('BermWChang' ,'Amount the berm width has changed')";
+                    strMessage = "Insert Into tblStormResponseDamageParameterType (StormResponseDamageParameterTypeNumber, StormResponseDamageParameterTypeCode, StormResponseDamageParameterTypeDescription ) Values (4, 'BermWChang' ,'Amount the berm width has changed')";
                     oleDBCmd.CommandText = strMessage;
                     oleDBCmd.ExecuteNonQuery();
+                    oleDBCmd.CommandText = "SELECT @@IDENTITY;";
+                    intStormResponseDamageParameterTypeID = Convert.ToInt32(oleDBCmd.ExecuteScalar());
                 }
 
                 if (p_intResponseType > 0)

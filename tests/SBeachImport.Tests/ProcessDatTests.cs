@@ -76,28 +76,32 @@ namespace SBeachImport.Tests
 
         // One SBeach profile block: a header naming profile P1 (dune height 5, dune width 10, berm width 15)
         // and storm S001 that levels the dune, then the initial, final, minimum and maximum profiles and the wave and water maxima.
-        private static void WriteDat(string path)
+        // With qnbLine the initial block opens with a "#QNB" marker line, which its point count includes.
+        private static void WriteDat(string path, bool qnbLine)
         {
             double[] x = Enumerable.Range(0, 21).Select(i => i * 5.0).ToArray();
             Func<double, double> initial = v => v <= 20 ? 3 : v <= 30 ? 3 + (v - 20) * 0.2 : v <= 45 ? 5 - (v - 30) * 0.2 : v <= 60 ? 2 : 2 - (v - 60) * 0.1;
             Func<double, double> final = v => v <= 30 ? 3.1 : 3.1 - (v - 30) * 0.1;
             var sb = new StringBuilder();
-            Action<string, Func<double, double>> block = (head, f) =>
+            Action<string, Func<double, double>, bool> block = (head, f, marker) =>
             {
-                sb.AppendLine(head).AppendLine(x.Length.ToString());
+                sb.AppendLine(head).AppendLine((x.Length + (marker ? 1 : 0)).ToString());
+                if (marker) sb.AppendLine("#QNB");
                 foreach (var v in x) sb.AppendLine(string.Format(CultureInfo.InvariantCulture, "  {0:0.00}  {1:0.000}", v, f(v)));
             };
-            block("Initial Profile P1_5_10_15 S001", initial);
-            block("Final Profile", final);
-            block("Min Profile", v => Math.Min(initial(v), final(v)));
-            block("Max Prof", initial);
-            block("Max Wave Height", v => v < 40 ? 0 : 1 + (v - 40) * 0.02);
-            block("Max Water Elevation", v => v < 40 ? 0 : 2.5);
+            block("Initial Profile P1_5_10_15 S001", initial, qnbLine);
+            block("Final Profile", final, false);
+            block("Min Profile", v => Math.Min(initial(v), final(v)), false);
+            block("Max Prof", initial, false);
+            block("Max Wave Height", v => v < 40 ? 0 : 1 + (v - 40) * 0.02, false);
+            block("Max Water Elevation", v => v < 40 ? 0 : 2.5, false);
             File.WriteAllText(path, sb.ToString());
         }
 
-        [Fact]
-        public void ProcessDatWritesStormResponsesThroughTheLinks()
+        [Theory]
+        [InlineData(false)]
+        [InlineData(true)]
+        public void ProcessDatWritesStormResponsesThroughTheLinks(bool qnbLine)
         {
             string dir = Path.Combine(Path.GetTempPath(), "sbeach" + Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(Path.Combine(dir, "dat"));
@@ -114,7 +118,7 @@ namespace SBeachImport.Tests
                     // a response left from an earlier import, which the overwrite empties
                     Exec(conn, "INSERT INTO tblStormResponse (StormID, ProfileID) VALUES (?, ?)", 99, 99);
                 }
-                WriteDat(Path.Combine(dir, "dat", "run1.dat"));
+                WriteDat(Path.Combine(dir, "dat", "run1.dat"), qnbLine);
 
                 var import = new clsSBeachImport { upbFile = new UltraProgressBar(), upbOverall = new UltraProgressBar(), lblFileName = new Label() };
                 // a failed import shows a message box before it throws: close it, so the failure reaches the test
@@ -161,6 +165,16 @@ namespace SBeachImport.Tests
             {
                 Directory.Delete(dir, true);
             }
+        }
+
+        // The seaward end of the upland is where the initial profile first rises above the upland elevation,
+        // interpolated between the points around it; a profile that starts above it gives its first distance.
+        [Fact]
+        public void SeawardEndOfUplandIsWhereTheInitialProfileCrossesTheUplandElevation()
+        {
+            var x = new System.Collections.Generic.List<double> { 0, 5, 10 };
+            Assert.Equal(7.5, clsSBeachImport.FindPreStormSeawardEndOfUplandElevation(x, new System.Collections.Generic.List<double> { 2, 4, 6 }, 5));
+            Assert.Equal(0, clsSBeachImport.FindPreStormSeawardEndOfUplandElevation(x, new System.Collections.Generic.List<double> { 6, 4, 2 }, 5));
         }
     }
 }
