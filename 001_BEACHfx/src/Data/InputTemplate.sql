@@ -411,7 +411,7 @@ INSERT INTO tblLotType (LotTypeID, LotTypeCode, LotTypeNumber, LotTypeDescriptio
 
 -- Damage types and components (the matrix export writes a type's description and its import looks
 -- it up among the codes, so the two are alike); the function type of a damage function is named
--- <DamageTypeID>Damage<DamageComponentID> (frmExplorer.8.vb).
+-- <DamageTypeID>Damage<DamageComponentID> (frmExplorer.GridLayout.vb).
 INSERT INTO tblDamageType (DamageTypeID, DamageTypeNumber, DamageTypeCode, DamageTypeDescription) VALUES
     (1, 1, 'EROSION', 'EROSION'), (2, 2, 'WAVE', 'WAVE'), (3, 3, 'FLOODING', 'FLOODING');
 INSERT INTO tblDamageComponent (DamageComponentID, DamageComponentNumber, DamageComponentCode, DamageComponentDescription) VALUES
