@@ -525,7 +525,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
 		/// </summary>
 		protected override Infragistics.Win.KeyActionMappingsBase.ActionStateMappingsCollection CreateActionStateMappingsCollection()
 		{
-			// Each entry pairs an action with two raw state flag values; an entry with 0, 0 places
+			// Each entry pairs an action with the states it disallows and requires; an entry with 0, 0 places
 			// no extra state condition on its action. Any action added to UltraExplorerBarAction
 			// needs an entry here, or it takes no part in this validity table.
 			return new ActionStateMappingsCollection (
@@ -534,38 +534,38 @@ namespace Infragistics.Win.UltraWinExplorerBar
 					new ActionStateMapping( UltraExplorerBarAction.ScrollPageDown, 0,0),
                     new ActionStateMapping(UltraExplorerBarAction.ScrollToTop, 0, 0),
                     new ActionStateMapping(UltraExplorerBarAction.ScrollToBottom, 0, 0),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateGroupContainingActiveItem, 0, 16 ),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateGroupContainingActiveItem, 0, (long)UltraExplorerBarStates.ActiveItemExists ),
 					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstGroup, 0, 0),
 					new ActionStateMapping( UltraExplorerBarAction.ActivateLastGroup, 0, 0),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateNextGroup, 0, 512),
-					new ActionStateMapping( UltraExplorerBarAction.ActivatePreviousGroup, 0, 512),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateNextItem, 0, 16),
-					new ActionStateMapping( UltraExplorerBarAction.ActivatePreviousItem, 0, 16),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateNextGroupOrItem, 0, 512),
-					new ActionStateMapping( UltraExplorerBarAction.ActivatePreviousGroupOrItem, 0, 512 ),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateNextGroup, 0, (long)UltraExplorerBarStates.ActiveGroupOrItemExists),
+					new ActionStateMapping( UltraExplorerBarAction.ActivatePreviousGroup, 0, (long)UltraExplorerBarStates.ActiveGroupOrItemExists),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateNextItem, 0, (long)UltraExplorerBarStates.ActiveItemExists),
+					new ActionStateMapping( UltraExplorerBarAction.ActivatePreviousItem, 0, (long)UltraExplorerBarStates.ActiveItemExists),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateNextGroupOrItem, 0, (long)UltraExplorerBarStates.ActiveGroupOrItemExists),
+					new ActionStateMapping( UltraExplorerBarAction.ActivatePreviousGroupOrItem, 0, (long)UltraExplorerBarStates.ActiveGroupOrItemExists ),
 					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstItemInFirstGroup, 0, 0),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstItemInActiveGroup, 0, 1 ),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstItemInSameGroup, 0, 512 ),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstItemInNextGroup, 0, 512 ),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstItemInPreviousGroup, 0, 512 ),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstItemInActiveGroup, 0, (long)UltraExplorerBarStates.ActiveGroupExists ),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstItemInSameGroup, 0, (long)UltraExplorerBarStates.ActiveGroupOrItemExists ),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstItemInNextGroup, 0, (long)UltraExplorerBarStates.ActiveGroupOrItemExists ),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstItemInPreviousGroup, 0, (long)UltraExplorerBarStates.ActiveGroupOrItemExists ),
 					new ActionStateMapping( UltraExplorerBarAction.ActivateLastItemInLastGroup, 0, 0 ),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateLastItemInActiveGroup, 0, 1 ),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateLastItemInSameGroup, 0, 512 ),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateLastItemInNextGroup, 0, 512 ),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateLastItemInPreviousGroup, 0, 512 ),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstGroupOrItem, 0, 67108864),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateLastGroupOrItem, 0, 67108864),
-					new ActionStateMapping( UltraExplorerBarAction.TabPreviousFromActiveGroupOrItem, 0, 512 ),
-					new ActionStateMapping( UltraExplorerBarAction.TabNextFromActiveGroupOrItem, 0, 512 ),
-					new ActionStateMapping( UltraExplorerBarAction.ClickActiveGroup, 0, 1 ),
-					new ActionStateMapping( UltraExplorerBarAction.ClickActiveItem, 0, 16 ),
-					new ActionStateMapping( UltraExplorerBarAction.EditActiveGroup, 0, 1 ),
-					new ActionStateMapping( UltraExplorerBarAction.EditActiveItem, 0, 16 ),
-					new ActionStateMapping( UltraExplorerBarAction.ExitEditMode, 0, 524288 ),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstCurrentlyVisibleItem, 134217728, 0 ),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateLastCurrentlyVisibleItem, 268435456, 0 ),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstCurrentlyVisibleGroupOrItem, 536870912, 0 ),
-					new ActionStateMapping( UltraExplorerBarAction.ActivateLastCurrentlyVisibleGroupOrItem, 1073741824, 0 )
+					new ActionStateMapping( UltraExplorerBarAction.ActivateLastItemInActiveGroup, 0, (long)UltraExplorerBarStates.ActiveGroupExists ),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateLastItemInSameGroup, 0, (long)UltraExplorerBarStates.ActiveGroupOrItemExists ),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateLastItemInNextGroup, 0, (long)UltraExplorerBarStates.ActiveGroupOrItemExists ),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateLastItemInPreviousGroup, 0, (long)UltraExplorerBarStates.ActiveGroupOrItemExists ),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstGroupOrItem, 0, (long)UltraExplorerBarStates.ActivateableGroupOrItemExists),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateLastGroupOrItem, 0, (long)UltraExplorerBarStates.ActivateableGroupOrItemExists),
+					new ActionStateMapping( UltraExplorerBarAction.TabPreviousFromActiveGroupOrItem, 0, (long)UltraExplorerBarStates.ActiveGroupOrItemExists ),
+					new ActionStateMapping( UltraExplorerBarAction.TabNextFromActiveGroupOrItem, 0, (long)UltraExplorerBarStates.ActiveGroupOrItemExists ),
+					new ActionStateMapping( UltraExplorerBarAction.ClickActiveGroup, 0, (long)UltraExplorerBarStates.ActiveGroupExists ),
+					new ActionStateMapping( UltraExplorerBarAction.ClickActiveItem, 0, (long)UltraExplorerBarStates.ActiveItemExists ),
+					new ActionStateMapping( UltraExplorerBarAction.EditActiveGroup, 0, (long)UltraExplorerBarStates.ActiveGroupExists ),
+					new ActionStateMapping( UltraExplorerBarAction.EditActiveItem, 0, (long)UltraExplorerBarStates.ActiveItemExists ),
+					new ActionStateMapping( UltraExplorerBarAction.ExitEditMode, 0, (long)UltraExplorerBarStates.InEditMode ),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstCurrentlyVisibleItem, (long)UltraExplorerBarStates.ActiveItemIsFirstCurrentlyVisibleItemInGroup, 0 ),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateLastCurrentlyVisibleItem, (long)UltraExplorerBarStates.ActiveItemIsLastCurrentlyVisibleItemInGroup, 0 ),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateFirstCurrentlyVisibleGroupOrItem, (long)UltraExplorerBarStates.ActiveGroupOrItemIsFirstCurrentlyVisibleGroupOrItem, 0 ),
+					new ActionStateMapping( UltraExplorerBarAction.ActivateLastCurrentlyVisibleGroupOrItem, (long)UltraExplorerBarStates.ActiveGroupOrItemIsLastCurrentlyVisibleGroupOrItem, 0 )
 				}
 			);
 		}
