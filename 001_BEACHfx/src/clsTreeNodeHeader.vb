@@ -79,13 +79,13 @@ Public Class clsTreeNodeHeader
                 Case enuTreeNodeHeaderType.SubmergedProfiles
                     ShowTableInGrid(daData, ugDataGrid, "SELECT * FROM tblSubmergedProfile WHERE ProfileID = " & Me.ProfileID & " ORDER BY X;", _
                                     "tblSubmergedProfile", "SubPr|PR" & Me.ProfileID, "Detailed Submerged Profile: " & Me.Parent.Text, "ProfileID", Me.ProfileID)
-                Case enuTreeNodeHeaderType.ProjectRasterDatasetGrids
+                Case enuTreeNodeHeaderType.ReachPlannedNourishment
                     ShowTableInGrid(daData, ugDataGrid, "SELECT * FROM tblReachPlannedNourishmentAlternative WHERE ReachID = " & Me.ReachID & " ORDER BY ProcessingOrder;", _
                                     "tblReachPlannedNourishmentAlternative", "PNAReach|R" & Me.ReachID, "Planned Nourishment Alternatives: " & Me.Parent.Text, "ReachID", Me.ReachID)
-                Case enuTreeNodeHeaderType.ReachRasterDataSet
+                Case enuTreeNodeHeaderType.ReachEmergencyNourishment
                     ShowTableInGrid(daData, ugDataGrid, "SELECT * FROM tblReachEmergencyNourishmentAlternative WHERE ReachID = " & Me.ReachID & " ORDER BY PriorityOrder;", _
                                     "tblReachEmergencyNourishmentAlternative", "ENAReach|R" & Me.ReachID, "Emergency Nourishment Alternatives: " & Me.Parent.Text, "ReachID", Me.ReachID)
-                Case enuTreeNodeHeaderType.Reach
+                Case enuTreeNodeHeaderType.ReachPlanformRate
                     ShowTableInGrid(daData, ugDataGrid, "SELECT * FROM tblReachPlanformRate WHERE ReachID = " & Me.ReachID & " ORDER BY NourishmentCycle;", _
                                     "tblReachPlanformRate", "RPRReach|R" & Me.ReachID, "Reach Planform Rates: " & Me.Parent.Text, "ReachID", Me.ReachID)
                 Case Else
@@ -98,19 +98,19 @@ Public Class clsTreeNodeHeader
                         Case enuTreeNodeHeaderType.ReachPlannedNourishmentAll : strTable = "tblReachPlannedNourishmentAlternative" : strTag = "PNAReachAll" : strOrder = "ReachID, ProcessingOrder"
                         Case enuTreeNodeHeaderType.ReachEmergencyNourishmentAll : strTable = "tblReachEmergencyNourishmentAlternative" : strTag = "ENAReachAll" : strOrder = "ReachID, PriorityOrder"
                         Case enuTreeNodeHeaderType.ReachPlanformRateAll : strTable = "tblReachPlanformRate" : strTag = "RPRReachAll" : strOrder = "ReachID, NourishmentCycle"
-                        Case enuTreeNodeHeaderType.ProjectConfigurationData : strTable = "tblPlannedNourishmentAlternative" : strTag = "PNA" : strOrder = "PlannedNourishmentAlternativeName"
-                        Case enuTreeNodeHeaderType.ProjectDefinitions : strTable = "tblEmergencyNourishmentAlternative" : strTag = "ENA" : strOrder = "EmergencyNourishmentAlternativeName"
-                        Case enuTreeNodeHeaderType.HazusConfigurations : strTable = "tblNourishmentBlackoutWindows" : strTag = "NourishmentBlackoutWindows" : strOrder = "BlackoutWindowStartMonth, BlackoutWindowStartDay"
-                        Case enuTreeNodeHeaderType.MonteCarloConfigurations : strTable = "tblArmorType" : strTag = "ArmorTypes" : strOrder = "ArmorTypeNumber"
-                        Case enuTreeNodeHeaderType.ProjectConstants : strTable = "tblConstructionType" : strTag = "ConstructionType" : strOrder = "ConstructionTypeNumber"
-                        Case enuTreeNodeHeaderType.ProjectGrids : strTable = "tblDamageElementType" : strTag = "DamageElementType" : strOrder = "DamageElementTypeNumber"
-                        Case enuTreeNodeHeaderType.ProjectFilenames : strTable = "tblFoundationType" : strTag = "FoundationType" : strOrder = "FoundationTypeNumber"
-                        Case enuTreeNodeHeaderType.ProjectImportFilenames : strTable = "tblLotType" : strTag = "LotTypes" : strOrder = "LotTypeNumber"
-                        Case enuTreeNodeHeaderType.ProjectRasterDataSource : strTable = "tblDamageType" : strTag = "DamageTypes" : strOrder = "DamageTypeNumber"
-                        Case enuTreeNodeHeaderType.ProjectDefaultElevationSourceNames : strTable = "tblDamageComponent" : strTag = "DamageComponents" : strOrder = "DamageComponentNumber"
-                        Case enuTreeNodeHeaderType.DefinedExposureGroups : strTable = "tblStormSeason" : strTag = "StormSeasons" : strOrder = "StormSeasonStartMonth, StormSeasonStartDay"
-                        Case enuTreeNodeHeaderType.ProjectStormData : strTable = "tblOutputControl" : strTag = "OutputControl" : strOrder = "SortOrder"
-                        Case enuTreeNodeHeaderType.DuneCrestDefinitionTypes : strTable = "tblConfigurationSettings" : strTag = "ConfigSettings" : strOrder = "Tag"
+                        Case enuTreeNodeHeaderType.PlannedNourishmentAlternatives : strTable = "tblPlannedNourishmentAlternative" : strTag = "PNA" : strOrder = "PlannedNourishmentAlternativeName"
+                        Case enuTreeNodeHeaderType.EmergencyNourishmentAlternatives : strTable = "tblEmergencyNourishmentAlternative" : strTag = "ENA" : strOrder = "EmergencyNourishmentAlternativeName"
+                        Case enuTreeNodeHeaderType.NourishmentBlackoutWindows : strTable = "tblNourishmentBlackoutWindows" : strTag = "NourishmentBlackoutWindows" : strOrder = "BlackoutWindowStartMonth, BlackoutWindowStartDay"
+                        Case enuTreeNodeHeaderType.ArmorTypes : strTable = "tblArmorType" : strTag = "ArmorTypes" : strOrder = "ArmorTypeNumber"
+                        Case enuTreeNodeHeaderType.ConstructionTypes : strTable = "tblConstructionType" : strTag = "ConstructionType" : strOrder = "ConstructionTypeNumber"
+                        Case enuTreeNodeHeaderType.DamageElementTypes : strTable = "tblDamageElementType" : strTag = "DamageElementType" : strOrder = "DamageElementTypeNumber"
+                        Case enuTreeNodeHeaderType.FoundationTypes : strTable = "tblFoundationType" : strTag = "FoundationType" : strOrder = "FoundationTypeNumber"
+                        Case enuTreeNodeHeaderType.LotTypes : strTable = "tblLotType" : strTag = "LotTypes" : strOrder = "LotTypeNumber"
+                        Case enuTreeNodeHeaderType.DamageTypes : strTable = "tblDamageType" : strTag = "DamageTypes" : strOrder = "DamageTypeNumber"
+                        Case enuTreeNodeHeaderType.DamageComponents : strTable = "tblDamageComponent" : strTag = "DamageComponents" : strOrder = "DamageComponentNumber"
+                        Case enuTreeNodeHeaderType.StormSeasons : strTable = "tblStormSeason" : strTag = "StormSeasons" : strOrder = "StormSeasonStartMonth, StormSeasonStartDay"
+                        Case enuTreeNodeHeaderType.OutputControl : strTable = "tblOutputControl" : strTag = "OutputControl" : strOrder = "SortOrder"
+                        Case enuTreeNodeHeaderType.ConfigurationSettings : strTable = "tblConfigurationSettings" : strTag = "ConfigSettings" : strOrder = "Tag"
                     End Select
                     If strTable = "" Then
                         ugDataGrid.Visible = False

@@ -364,129 +364,129 @@ Partial Public Class frmExplorer
                             ' Every project configuration header below maps to the same export and
                             ' import pair. The actual content exported or imported is not chosen
                             ' here.
-                            Case enuTreeNodeHeaderType.ProjectConfigurationData
+                            Case enuTreeNodeHeaderType.PlannedNourishmentAlternatives
                                 mnuExport.Visible = True
                                 mnuExportProjectInformation.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportProjectConfigurationData.Visible = True
 
-                            Case enuTreeNodeHeaderType.ProjectDefinitions
+                            Case enuTreeNodeHeaderType.EmergencyNourishmentAlternatives
                                 mnuExport.Visible = True
                                 mnuExportProjectInformation.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportProjectConfigurationData.Visible = True
 
-                            Case enuTreeNodeHeaderType.HazusConfigurations
+                            Case enuTreeNodeHeaderType.NourishmentBlackoutWindows
                                 mnuExport.Visible = True
                                 mnuExportProjectInformation.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportProjectConfigurationData.Visible = True
 
-                            Case enuTreeNodeHeaderType.MonteCarloConfigurations
+                            Case enuTreeNodeHeaderType.ArmorTypes
                                 mnuExport.Visible = True
                                 mnuExportProjectInformation.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportProjectConfigurationData.Visible = True
 
-                            Case enuTreeNodeHeaderType.ProjectConstants
+                            Case enuTreeNodeHeaderType.ConstructionTypes
                                 mnuExport.Visible = True
                                 mnuExportProjectInformation.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportProjectConfigurationData.Visible = True
 
-                            Case enuTreeNodeHeaderType.ProjectGrids
+                            Case enuTreeNodeHeaderType.DamageElementTypes
                                 mnuExport.Visible = True
                                 mnuExportProjectInformation.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportProjectConfigurationData.Visible = True
 
-                            Case enuTreeNodeHeaderType.ProjectFilenames
+                            Case enuTreeNodeHeaderType.FoundationTypes
                                 mnuExport.Visible = True
                                 mnuExportProjectInformation.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportProjectConfigurationData.Visible = True
 
-                            Case enuTreeNodeHeaderType.ProjectImportFilenames
+                            Case enuTreeNodeHeaderType.LotTypes
                                 mnuExport.Visible = True
                                 mnuExportProjectInformation.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportProjectConfigurationData.Visible = True
 
-                            Case enuTreeNodeHeaderType.ProjectRasterDataSource
+                            Case enuTreeNodeHeaderType.DamageTypes
                                 mnuExport.Visible = True
                                 mnuExportProjectInformation.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportProjectConfigurationData.Visible = True
 
-                            Case enuTreeNodeHeaderType.ProjectDefaultElevationSourceNames
+                            Case enuTreeNodeHeaderType.DamageComponents
                                 mnuExport.Visible = True
                                 mnuExportProjectInformation.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportProjectConfigurationData.Visible = True
 
-                            Case enuTreeNodeHeaderType.DefinedExposureGroups
+                            Case enuTreeNodeHeaderType.StormSeasons
                                 mnuExport.Visible = True
                                 mnuExportProjectInformation.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportProjectConfigurationData.Visible = True
 
-                            Case enuTreeNodeHeaderType.ProjectStormData
+                            Case enuTreeNodeHeaderType.OutputControl
                                 mnuExport.Visible = True
                                 mnuExportProjectInformation.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportProjectConfigurationData.Visible = True
 
-                            Case enuTreeNodeHeaderType.DuneCrestDefinitionTypes
+                            Case enuTreeNodeHeaderType.ConfigurationSettings
                                 mnuExport.Visible = True
                                 mnuExportProjectInformation.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportProjectConfigurationData.Visible = True
 
-                            Case enuTreeNodeHeaderType.ProjectAnalysisOptions
+                            Case enuTreeNodeHeaderType.ProjectConfiguration
                                 mnuExport.Visible = True
                                 mnuExportProjectInformation.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportProjectConfigurationData.Visible = True
 
-                            ' These raster and reach headers all map to the reach nourishment
+                            ' These reach headers all map to the reach nourishment
                             ' alternative export and import. mnuNourishmentAltsForReaches is shown
                             ' together with the Export parent.
-                            Case enuTreeNodeHeaderType.ProjectRasterDatasetGrids
+                            Case enuTreeNodeHeaderType.ReachPlannedNourishment
                                 mnuExport.Visible = True
                                 mnuNourishmentAltsForReaches.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportReachNourishmentAltData.Visible = True
 
-                            Case enuTreeNodeHeaderType.ProjectRasterDatasetGridsFromXMLConfigFile
+                            Case enuTreeNodeHeaderType.ReachNourishmentAlternatives
                                 mnuExport.Visible = True
                                 mnuNourishmentAltsForReaches.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportReachNourishmentAltData.Visible = True
 
-                            Case enuTreeNodeHeaderType.ReachRasterDataSet
+                            Case enuTreeNodeHeaderType.ReachEmergencyNourishment
                                 mnuExport.Visible = True
                                 mnuNourishmentAltsForReaches.Visible = True
 
                                 mnuImport.Visible = True
                                 mnuImportReachNourishmentAltData.Visible = True
 
-                            Case enuTreeNodeHeaderType.Reach
+                            Case enuTreeNodeHeaderType.ReachPlanformRate
                                 mnuExport.Visible = True
                                 mnuNourishmentAltsForReaches.Visible = True
 

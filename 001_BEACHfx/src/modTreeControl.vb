@@ -52,9 +52,9 @@ Public Module modTreeControl
             strSQL = "SELECT ReachID, ProfileID, ReachDescription, ReachActive FROM tblReach ORDER BY ReachNumber;"
             For Each row As DataRow In FillTable(cnData, strSQL).Rows
                 Dim tnReach As New clsReach(tvTree, TextOf(row("ReachDescription")), CInt(row("ReachID")), CInt(row("ProfileID")), FlagOf(row("ReachActive")))
-                Dim tnENA As New clsTreeNodeHeader(tvTree, "Emergency Nourishment Alternative", enuTreeNodeHeaderType.ReachRasterDataSet, 0, tnReach.ReachID, tnReach.ProfileID)
-                Dim tnPNA As New clsTreeNodeHeader(tvTree, "Planned Nourishment Alternative", enuTreeNodeHeaderType.ProjectRasterDatasetGrids, 0, tnReach.ReachID, tnReach.ProfileID)
-                Dim tnRPR As New clsTreeNodeHeader(tvTree, "Reach Planform Rate", enuTreeNodeHeaderType.Reach, 0, tnReach.ReachID, tnReach.ProfileID)
+                Dim tnENA As New clsTreeNodeHeader(tvTree, "Emergency Nourishment Alternative", enuTreeNodeHeaderType.ReachEmergencyNourishment, 0, tnReach.ReachID, tnReach.ProfileID)
+                Dim tnPNA As New clsTreeNodeHeader(tvTree, "Planned Nourishment Alternative", enuTreeNodeHeaderType.ReachPlannedNourishment, 0, tnReach.ReachID, tnReach.ProfileID)
+                Dim tnRPR As New clsTreeNodeHeader(tvTree, "Reach Planform Rate", enuTreeNodeHeaderType.ReachPlanformRate, 0, tnReach.ReachID, tnReach.ProfileID)
                 Dim tnLots As New clsTreeNodeHeader(tvTree, "Lots", enuTreeNodeHeaderType.Lots, 0, tnReach.ReachID, tnReach.ProfileID)
             Next
 
@@ -92,25 +92,25 @@ Public Module modTreeControl
             Dim tnStorms As New clsTreeNodeHeader(tvTree, "Storms", enuTreeNodeHeaderType.Storms, 0, 0, 0, tnRoot)
             Dim tnSpecific As New clsTreeNodeHeader(tvTree, "Specific Storms", enuTreeNodeHeaderType.SpecificStorms, 0, 0, 0, tnRoot)
 
-            Dim tnNourishment As New clsTreeNodeHeader(tvTree, "Reach Nourishment Alternatives", enuTreeNodeHeaderType.ProjectRasterDatasetGridsFromXMLConfigFile, 0, 0, 0, tnRoot)
+            Dim tnNourishment As New clsTreeNodeHeader(tvTree, "Reach Nourishment Alternatives", enuTreeNodeHeaderType.ReachNourishmentAlternatives, 0, 0, 0, tnRoot)
             Dim tnPNAAll As New clsTreeNodeHeader(tvTree, "Planned Nourishment (All Reaches)", enuTreeNodeHeaderType.ReachPlannedNourishmentAll, 0, 0, 0, tnNourishment)
             Dim tnENAAll As New clsTreeNodeHeader(tvTree, "Emergency Nourishment (All Reaches)", enuTreeNodeHeaderType.ReachEmergencyNourishmentAll, 0, 0, 0, tnNourishment)
             Dim tnRPRAll As New clsTreeNodeHeader(tvTree, "Planform Rates (All Reaches)", enuTreeNodeHeaderType.ReachPlanformRateAll, 0, 0, 0, tnNourishment)
 
-            Dim tnConfiguration As New clsTreeNodeHeader(tvTree, "Project Configuration", enuTreeNodeHeaderType.ProjectAnalysisOptions, 0, 0, 0, tnRoot)
-            Dim aHeaders(,) As Object = {{"Planned Nourishment Alternatives", enuTreeNodeHeaderType.ProjectConfigurationData}, _
-                                         {"Emergency Nourishment Alternatives", enuTreeNodeHeaderType.ProjectDefinitions}, _
-                                         {"Nourishment Blackout Windows", enuTreeNodeHeaderType.HazusConfigurations}, _
-                                         {"Armor Types", enuTreeNodeHeaderType.MonteCarloConfigurations}, _
-                                         {"Construction Types", enuTreeNodeHeaderType.ProjectConstants}, _
-                                         {"Damage Element Types", enuTreeNodeHeaderType.ProjectGrids}, _
-                                         {"Foundation Types", enuTreeNodeHeaderType.ProjectFilenames}, _
-                                         {"Lot Types", enuTreeNodeHeaderType.ProjectImportFilenames}, _
-                                         {"Damage Types", enuTreeNodeHeaderType.ProjectRasterDataSource}, _
-                                         {"Damage Components", enuTreeNodeHeaderType.ProjectDefaultElevationSourceNames}, _
-                                         {"Storm Seasons", enuTreeNodeHeaderType.DefinedExposureGroups}, _
-                                         {"Output Control", enuTreeNodeHeaderType.ProjectStormData}, _
-                                         {"Configuration Settings", enuTreeNodeHeaderType.DuneCrestDefinitionTypes}}
+            Dim tnConfiguration As New clsTreeNodeHeader(tvTree, "Project Configuration", enuTreeNodeHeaderType.ProjectConfiguration, 0, 0, 0, tnRoot)
+            Dim aHeaders(,) As Object = {{"Planned Nourishment Alternatives", enuTreeNodeHeaderType.PlannedNourishmentAlternatives}, _
+                                         {"Emergency Nourishment Alternatives", enuTreeNodeHeaderType.EmergencyNourishmentAlternatives}, _
+                                         {"Nourishment Blackout Windows", enuTreeNodeHeaderType.NourishmentBlackoutWindows}, _
+                                         {"Armor Types", enuTreeNodeHeaderType.ArmorTypes}, _
+                                         {"Construction Types", enuTreeNodeHeaderType.ConstructionTypes}, _
+                                         {"Damage Element Types", enuTreeNodeHeaderType.DamageElementTypes}, _
+                                         {"Foundation Types", enuTreeNodeHeaderType.FoundationTypes}, _
+                                         {"Lot Types", enuTreeNodeHeaderType.LotTypes}, _
+                                         {"Damage Types", enuTreeNodeHeaderType.DamageTypes}, _
+                                         {"Damage Components", enuTreeNodeHeaderType.DamageComponents}, _
+                                         {"Storm Seasons", enuTreeNodeHeaderType.StormSeasons}, _
+                                         {"Output Control", enuTreeNodeHeaderType.OutputControl}, _
+                                         {"Configuration Settings", enuTreeNodeHeaderType.ConfigurationSettings}}
             For intIndex As Integer = 0 To aHeaders.GetUpperBound(0)
                 Dim tnList As New clsTreeNodeHeader(tvTree, CStr(aHeaders(intIndex, 0)), CInt(aHeaders(intIndex, 1)), 0, 0, 0, tnConfiguration)
             Next
