@@ -34,10 +34,10 @@ Partial Module modImportTemplates
         Dim rowReach As DataRow = Nothing
 
         'get lists of ids for all parent tables so we don't have to save the tables
-        Dim iLandOwnerIDs As ArrayList = Nothing
-        Dim iLandOwnerNums As ArrayList = Nothing
+        Dim iProfileIDs As ArrayList = Nothing
+        Dim iProfileNums As ArrayList = Nothing
 
-        Dim iExistingReachIDs As ArrayList
+        Dim iExistingReachNums As ArrayList
         Dim iLocIndex As Integer = -1
 
         Dim errorCollection As Collection = Nothing
@@ -55,24 +55,24 @@ Partial Module modImportTemplates
         Dim reachShorewardStartY As Double = 0
         Dim reachShorewardEndX As Double = 0
         Dim reachShorewardEndY As Double = 0
-        Dim lBWestX As Double = 0
-        Dim lBWestY As Double = 0
-        Dim lBEastX As Double = 0
-        Dim lBEastY As Double = 0
+        Dim landwardBoundaryX As Double = 0
+        Dim landwardBoundaryY As Double = 0
+        Dim seawardBoundaryX As Double = 0
+        Dim seawardBoundaryY As Double = 0
         Dim profileNum As Integer = 0
         Dim reachNum As Integer = 0
         Dim reachDesc As String = ""
         Dim length As Double = 0
         Dim reachEroRate As Double = 0
-        Dim upFillVol As Double = 0
-        Dim offLShoreVol As Double = 0
-        Dim dist As Double = 0
-        Dim bbrwrf As String = ""
-        Dim ractstr As String = ""
-        Dim pnstr As String = ""
-        Dim enstr As String = ""
-        Dim econid As Integer = 0
-        Dim dbltemp As Double = 0
+        Dim bermWidthRecoveryFactor As Double = 0
+        Dim uplandWidth As Double = 0
+        Dim floodingThreshold As Double = 0
+        Dim backBayFloodingStr As String = ""
+        Dim reachActiveStr As String = ""
+        Dim plannedNourishStr As String = ""
+        Dim emergencyNourishStr As String = ""
+        Dim economicReachNum As Integer = 0
+        Dim controlLineOffset As Double = 0
 
 
         Try
@@ -83,9 +83,9 @@ Partial Module modImportTemplates
                 cmdInsert = New OleDbCommand
                 cmdInsert.Connection = conData
 
-                iLandOwnerIDs = New ArrayList
-                iLandOwnerNums = New ArrayList
-                iExistingReachIDs = New ArrayList
+                iProfileIDs = New ArrayList
+                iProfileNums = New ArrayList
+                iExistingReachNums = New ArrayList
 
                 'write to log
                 If blnImportLog = True Then
@@ -109,14 +109,14 @@ Partial Module modImportTemplates
                         & "WHERE p.ProfileNumber IS NOT NULL;"
 
                 Dim cmdProfile As New OleDbCommand(strSQL, conData)
-                ' iLandOwnerIDs and iLandOwnerNums are filled in step, so the same index in both
+                ' iProfileIDs and iProfileNums are filled in step, so the same index in both
                 ' lists gives a profile's ID and its number. GetInt32 needs both columns to be
                 ' integer typed.
                 Dim readerSQL As OleDbDataReader = cmdProfile.ExecuteReader
                 With readerSQL
                     Do While .Read
-                        iLandOwnerIDs.Add(readerSQL.GetInt32(0))
-                        iLandOwnerNums.Add(readerSQL.GetInt32(1))
+                        iProfileIDs.Add(readerSQL.GetInt32(0))
+                        iProfileNums.Add(readerSQL.GetInt32(1))
 
                     Loop
                     .Close()
@@ -134,7 +134,7 @@ Partial Module modImportTemplates
                     readerSQL = cmdProfile.ExecuteReader
                     With readerSQL
                         Do While .Read
-                            iExistingReachIDs.Add(readerSQL.GetInt32(0))
+                            iExistingReachNums.Add(readerSQL.GetInt32(0))
                         Loop
                         .Close()
                     End With
@@ -232,40 +232,40 @@ Partial Module modImportTemplates
                 For IntI = 0 To shpReach.NumShapes - 1
                     If TypeCastAttributeAsInt(profileNum, shpReach, IntI, 0, errorCollection) AndAlso TypeCastAttributeAsInt(reachNum, shpReach, IntI, 2, errorCollection) _
                         AndAlso TypeCastAttributeAsString(reachDesc, shpReach, IntI, 3, errorCollection) AndAlso TypeCastAttributeAsDouble(length, shpReach, IntI, 4, errorCollection) _
-                        AndAlso TypeCastAttributeAsDouble(reachEroRate, shpReach, IntI, 5, errorCollection) AndAlso TypeCastAttributeAsDouble(upFillVol, shpReach, IntI, 18, errorCollection) _
-                        AndAlso TypeCastAttributeAsString(bbrwrf, shpReach, IntI, 19, errorCollection) AndAlso TypeCastAttributeAsDouble(offLShoreVol, shpReach, IntI, 20, errorCollection) _
-                        AndAlso TypeCastAttributeAsString(ractstr, shpReach, IntI, 21, errorCollection) AndAlso TypeCastAttributeAsString(pnstr, shpReach, IntI, 22, errorCollection) _
-                        AndAlso TypeCastAttributeAsString(enstr, shpReach, IntI, 23, errorCollection) AndAlso TypeCastAttributeAsDouble(dist, shpReach, IntI, 24, errorCollection) _
-                        AndAlso TypeCastAttributeAsInt(econid, shpReach, IntI, 25, errorCollection) AndAlso TypeCastAttributeAsDouble(dbltemp, shpReach, IntI, 26, errorCollection) Then
+                        AndAlso TypeCastAttributeAsDouble(reachEroRate, shpReach, IntI, 5, errorCollection) AndAlso TypeCastAttributeAsDouble(bermWidthRecoveryFactor, shpReach, IntI, 18, errorCollection) _
+                        AndAlso TypeCastAttributeAsString(backBayFloodingStr, shpReach, IntI, 19, errorCollection) AndAlso TypeCastAttributeAsDouble(uplandWidth, shpReach, IntI, 20, errorCollection) _
+                        AndAlso TypeCastAttributeAsString(reachActiveStr, shpReach, IntI, 21, errorCollection) AndAlso TypeCastAttributeAsString(plannedNourishStr, shpReach, IntI, 22, errorCollection) _
+                        AndAlso TypeCastAttributeAsString(emergencyNourishStr, shpReach, IntI, 23, errorCollection) AndAlso TypeCastAttributeAsDouble(floodingThreshold, shpReach, IntI, 24, errorCollection) _
+                        AndAlso TypeCastAttributeAsInt(economicReachNum, shpReach, IntI, 25, errorCollection) AndAlso TypeCastAttributeAsDouble(controlLineOffset, shpReach, IntI, 26, errorCollection) Then
 
                         'only import if primary key and required fields have values
 
                         If reachDesc = "" Then
                             errorCollection.Add(CreateValueRequiredError("ReachDesc", "Reach Description", IntI))
-                        ElseIf ractstr = "" Then
+                        ElseIf reachActiveStr = "" Then
                             'blank MT flag
                             errorCollection.Add(CreateValueRequiredError("RActive", "Reach Active", IntI))
-                        ElseIf (ractstr.ToUpper <> "TRUE" AndAlso ractstr.ToUpper <> "FALSE") Then
+                        ElseIf (reachActiveStr.ToUpper <> "TRUE" AndAlso reachActiveStr.ToUpper <> "FALSE") Then
                             'value not valid boolean
-                            errorCollection.Add(CreateValueNotBooleanError("RActive", "Reach Active", ractstr, IntI))
-                        ElseIf bbrwrf = "" Then
+                            errorCollection.Add(CreateValueNotBooleanError("RActive", "Reach Active", reachActiveStr, IntI))
+                        ElseIf backBayFloodingStr = "" Then
                             'blank MT flag
                             errorCollection.Add(CreateValueRequiredError("BackBayF", "Back Bay Flooding Flag", IntI))
-                        ElseIf (bbrwrf.ToUpper <> "TRUE" AndAlso bbrwrf.ToUpper <> "FALSE") Then
+                        ElseIf (backBayFloodingStr.ToUpper <> "TRUE" AndAlso backBayFloodingStr.ToUpper <> "FALSE") Then
                             'value not valid boolean
-                            errorCollection.Add(CreateValueNotBooleanError("BackBayF", "Back Bay Flooding Flag", bbrwrf, IntI))
-                        ElseIf enstr = "" Then
+                            errorCollection.Add(CreateValueNotBooleanError("BackBayF", "Back Bay Flooding Flag", backBayFloodingStr, IntI))
+                        ElseIf emergencyNourishStr = "" Then
                             'blank MT flag
                             errorCollection.Add(CreateValueRequiredError("ENourishF", "Emergency Nourishment Flag", IntI))
-                        ElseIf (enstr.ToUpper <> "TRUE" AndAlso enstr.ToUpper <> "FALSE") Then
+                        ElseIf (emergencyNourishStr.ToUpper <> "TRUE" AndAlso emergencyNourishStr.ToUpper <> "FALSE") Then
                             'value not valid boolean
-                            errorCollection.Add(CreateValueNotBooleanError("ENourishF", "Emergency Nourishment Flag", enstr, IntI))
-                        ElseIf pnstr = "" Then
+                            errorCollection.Add(CreateValueNotBooleanError("ENourishF", "Emergency Nourishment Flag", emergencyNourishStr, IntI))
+                        ElseIf plannedNourishStr = "" Then
                             'blank MT flag
                             errorCollection.Add(CreateValueRequiredError("PNourishF", "Planned Nourishment Flag", IntI))
-                        ElseIf (pnstr.ToUpper <> "TRUE" AndAlso pnstr.ToUpper <> "FALSE") Then
+                        ElseIf (plannedNourishStr.ToUpper <> "TRUE" AndAlso plannedNourishStr.ToUpper <> "FALSE") Then
                             'value not valid boolean
-                            errorCollection.Add(CreateValueNotBooleanError("PNourishF", "Planned Nourishment Flag", pnstr, IntI))
+                            errorCollection.Add(CreateValueNotBooleanError("PNourishF", "Planned Nourishment Flag", plannedNourishStr, IntI))
                         Else
 
                             ' The conversion results for the coordinate fields are ignored, so a
@@ -282,30 +282,30 @@ Partial Module modImportTemplates
                             TypeCastAttributeAsDouble(reachShorewardEndX, shpReach, IntI, 12, errorCollection)
                             TypeCastAttributeAsDouble(reachShorewardEndY, shpReach, IntI, 13, errorCollection)
 
-                            TypeCastAttributeAsDouble(lBWestX, shpReach, IntI, 14, errorCollection)
-                            TypeCastAttributeAsDouble(lBWestY, shpReach, IntI, 15, errorCollection)
+                            TypeCastAttributeAsDouble(landwardBoundaryX, shpReach, IntI, 14, errorCollection)
+                            TypeCastAttributeAsDouble(landwardBoundaryY, shpReach, IntI, 15, errorCollection)
 
-                            TypeCastAttributeAsDouble(lBEastX, shpReach, IntI, 16, errorCollection)
-                            TypeCastAttributeAsDouble(lBEastY, shpReach, IntI, 17, errorCollection)
+                            TypeCastAttributeAsDouble(seawardBoundaryX, shpReach, IntI, 16, errorCollection)
+                            TypeCastAttributeAsDouble(seawardBoundaryY, shpReach, IntI, 17, errorCollection)
 
                             ' This also catches reach numbers repeated within the same file,
                             ' because each accepted number is added to the list below. The first
                             ' occurrence wins.
-                            iLocIndex = iExistingReachIDs.IndexOf(CInt(reachNum))
+                            iLocIndex = iExistingReachNums.IndexOf(reachNum)
                             If iLocIndex > -1 Then
                                 'duplicate record
                                 errorCollection.Add(CreateDuplicateRecordError("ReachNum", "Reach Number", reachNum.ToString, IntI))
                             Else
 
                                 'get parent record ID
-                                iLocIndex = iLandOwnerNums.IndexOf(CInt(profileNum))
+                                iLocIndex = iProfileNums.IndexOf(profileNum)
                                 ' A record whose profile number is not in tblProfile is rejected.
                                 If iLocIndex = -1 Then
                                     'failed parent record test
                                     errorCollection.Add(CreateParentRecordNotFoundError("ProfileNum", "Profile Number", profileNum.ToString, IntI))
                                 Else
                                     'passed parent record test
-                                    parentID = CInt(iLandOwnerIDs(iLocIndex))
+                                    parentID = CInt(iProfileIDs(iLocIndex))
                                     Dim tstPoint As MapWinGIS.Shape
                                     tstPoint = shpReach.Shape(IntI)
                                     ' Shapefile polygon rings are closed, so 5 points means four
@@ -343,7 +343,7 @@ Partial Module modImportTemplates
                                         End If
 
                                         'add to the list of existing reach numbers
-                                        iExistingReachIDs.Add(reachNum)
+                                        iExistingReachNums.Add(reachNum)
 
 
                                         rowReach = dtReach.NewRow
@@ -363,27 +363,27 @@ Partial Module modImportTemplates
                                         rowReach("ReachShorewardStartPointNorthing") = reachShorewardStartY
                                         rowReach("ReachShorewardEndPointEasting") = reachShorewardEndX
                                         rowReach("ReachShorewardEndPointNorthing") = reachShorewardEndY
-                                        rowReach("ReachSBeachLandwardBoundaryEasting") = lBWestX
-                                        rowReach("ReachSBeachLandwardBoundaryNorthing") = lBWestY
-                                        rowReach("ReachSBeachSeawardBoundaryEasting") = lBEastX
-                                        rowReach("ReachSBeachSeawardBoundaryNorthing") = lBEastY
+                                        rowReach("ReachSBeachLandwardBoundaryEasting") = landwardBoundaryX
+                                        rowReach("ReachSBeachLandwardBoundaryNorthing") = landwardBoundaryY
+                                        rowReach("ReachSBeachSeawardBoundaryEasting") = seawardBoundaryX
+                                        rowReach("ReachSBeachSeawardBoundaryNorthing") = seawardBoundaryY
 
 
                                         ' Attribute 18 is stored as BermWidthRecoveryFactor and
                                         ' attribute 20 as UplandWidth.
-                                        rowReach("BermWidthRecoveryFactor") = upFillVol
+                                        rowReach("BermWidthRecoveryFactor") = bermWidthRecoveryFactor
                                         ' Validation already limited the flags to TRUE or FALSE in
                                         ' any case, so only TRUE gives True here.
-                                        rowReach("BackBayFloodingFlag") = CBool(bbrwrf.ToUpper.Trim = "TRUE")
+                                        rowReach("BackBayFloodingFlag") = (backBayFloodingStr.ToUpper.Trim = "TRUE")
 
-                                        rowReach("PlannedNourishmentFlag") = CBool(pnstr.ToUpper.Trim = "TRUE")
-                                        rowReach("EmergencyNourishmentFlag") = CBool(enstr.ToUpper.Trim = "TRUE")
-                                        rowReach("UplandWidth") = offLShoreVol
-                                        rowReach("ReachActive") = CBool(ractstr.ToUpper.Trim = "TRUE")
+                                        rowReach("PlannedNourishmentFlag") = (plannedNourishStr.ToUpper.Trim = "TRUE")
+                                        rowReach("EmergencyNourishmentFlag") = (emergencyNourishStr.ToUpper.Trim = "TRUE")
+                                        rowReach("UplandWidth") = uplandWidth
+                                        rowReach("ReachActive") = (reachActiveStr.ToUpper.Trim = "TRUE")
 
-                                        rowReach("FloodingThreshold") = dist
-                                        rowReach("EconomicReachNumber") = econid
-                                        rowReach("ControlLineOffset") = dbltemp
+                                        rowReach("FloodingThreshold") = floodingThreshold
+                                        rowReach("EconomicReachNumber") = economicReachNum
+                                        rowReach("ControlLineOffset") = controlLineOffset
                                         ' The template has no fields for these two columns, so
                                         ' they are always 0.
                                         rowReach("LandLossContourElevation") = 0
