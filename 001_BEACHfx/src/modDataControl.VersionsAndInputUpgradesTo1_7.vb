@@ -16,7 +16,7 @@ Partial Module modDataControl
         Dim objUpdateProjects As UpdateProjects = Nothing
         Dim strSelect As String = ""
         Dim strConnection As String = ""
-        Dim intDBVersion As Single = 0
+        Dim sglDBVersion As Single = 0
         CheckProjectVersions = False
         Dim blnReturn As Boolean = False
 
@@ -42,8 +42,8 @@ Partial Module modDataControl
                     ' IIf evaluates all of its arguments, so ExecuteScalar runs twice here. An
                     ' empty version table gives DBNull, which becomes 0 and is classed as older
                     ' than current.
-                    intDBVersion = IIf(Not IsDBNull(cmdDB.ExecuteScalar), cmdDB.ExecuteScalar, 0)
-                    objUpdateProjects.InputVersion = intDBVersion
+                    sglDBVersion = IIf(Not IsDBNull(cmdDB.ExecuteScalar), cmdDB.ExecuteScalar, 0)
+                    objUpdateProjects.InputVersion = sglDBVersion
 
                     ' The update flag means 0 = same as current (input 3.6), 1 = older and needs
                     ' upgrading, 2 = newer than this program. The first true case wins.
@@ -51,12 +51,12 @@ Partial Module modDataControl
                         ' The Single literals matter. A stored 3.6 held in a Single equals 3.6F,
                         ' but widened to Double it would not equal the literal 3.6 (3.5999999… vs
                         ' 3.6).
-                        Case intDBVersion = 3.6F
-                            objUpdateProjects.InputUpdate = 0
-                        Case intDBVersion < 3.6F
-                            objUpdateProjects.InputUpdate = 1
-                        Case intDBVersion > 3.6F
-                            objUpdateProjects.InputUpdate = 2
+                        Case sglDBVersion = INPUT_OUTPUT_VERSION_SUPPORT_CURRENT
+                            objUpdateProjects.InputUpdate = UpdateType.Update_Not_Needed
+                        Case sglDBVersion < INPUT_OUTPUT_VERSION_SUPPORT_CURRENT
+                            objUpdateProjects.InputUpdate = UpdateType.Update_Needed
+                        Case sglDBVersion > INPUT_OUTPUT_VERSION_SUPPORT_CURRENT
+                            objUpdateProjects.InputUpdate = UpdateType.Version_Newer_Than_UI_Expects
                     End Select
                 Catch ex As Exception
                     ' A failure on one file is recorded but does not stop checking the other files
@@ -77,16 +77,16 @@ Partial Module modDataControl
 
                     cmdDB.Connection = connDB
                     cmdDB.CommandText = strSelect
-                    intDBVersion = IIf(Not IsDBNull(cmdDB.ExecuteScalar), cmdDB.ExecuteScalar, 0)
-                    objUpdateProjects.SRDVersion = intDBVersion
+                    sglDBVersion = IIf(Not IsDBNull(cmdDB.ExecuteScalar), cmdDB.ExecuteScalar, 0)
+                    objUpdateProjects.SRDVersion = sglDBVersion
 
                     Select Case True
-                        Case intDBVersion = 1.2F
-                            objUpdateProjects.SRDUpdate = 0
-                        Case intDBVersion < 1.2F
-                            objUpdateProjects.SRDUpdate = 1
-                        Case intDBVersion > 1.2F
-                            objUpdateProjects.SRDUpdate = 2
+                        Case sglDBVersion = 1.2F
+                            objUpdateProjects.SRDUpdate = UpdateType.Update_Not_Needed
+                        Case sglDBVersion < 1.2F
+                            objUpdateProjects.SRDUpdate = UpdateType.Update_Needed
+                        Case sglDBVersion > 1.2F
+                            objUpdateProjects.SRDUpdate = UpdateType.Version_Newer_Than_UI_Expects
                     End Select
 
                 Catch ex As Exception
@@ -104,16 +104,16 @@ Partial Module modDataControl
 
                     cmdDB.Connection = connDB
                     cmdDB.CommandText = strSelect
-                    intDBVersion = IIf(Not IsDBNull(cmdDB.ExecuteScalar), cmdDB.ExecuteScalar, 0)
-                    objUpdateProjects.OutputVersion = intDBVersion
+                    sglDBVersion = IIf(Not IsDBNull(cmdDB.ExecuteScalar), cmdDB.ExecuteScalar, 0)
+                    objUpdateProjects.OutputVersion = sglDBVersion
 
                     Select Case True
-                        Case intDBVersion = 1.8F
-                            objUpdateProjects.OutputUpdate = 0
-                        Case intDBVersion < 1.8F
-                            objUpdateProjects.OutputUpdate = 1
-                        Case intDBVersion > 1.8F
-                            objUpdateProjects.OutputUpdate = 2
+                        Case sglDBVersion = 1.8F
+                            objUpdateProjects.OutputUpdate = UpdateType.Update_Not_Needed
+                        Case sglDBVersion < 1.8F
+                            objUpdateProjects.OutputUpdate = UpdateType.Update_Needed
+                        Case sglDBVersion > 1.8F
+                            objUpdateProjects.OutputUpdate = UpdateType.Version_Newer_Than_UI_Expects
                     End Select
 
                 Catch ex As Exception

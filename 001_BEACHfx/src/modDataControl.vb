@@ -234,7 +234,7 @@ Partial Module modDataControl
                 disconnectFromData(connInput)
 
                 ' Any IDB below 3.6 is treated as needing an upgrade.
-                needPossibleUpgrade = CBool(IIf(iDBver < 3.6F, True, False))
+                needPossibleUpgrade = iDBver < INPUT_OUTPUT_VERSION_SUPPORT_CURRENT
 
                 If needPossibleUpgrade Then
                     ' AndAlso means the question is asked only when the governor was not flagged.
@@ -275,7 +275,7 @@ Partial Module modDataControl
                 disconnectFromData(connInput)
 
                 ' Any ODB below 1.8 is treated as needing an upgrade.
-                If CBool(IIf(oDBver < 1.8F, True, False)) Then
+                If oDBver < 1.8F Then
                     ' The ODB question is skipped when either the governor or the IDB was flagged,
                     ' because both earlier prompts already mention the ODB.
                     If (Not needGovOfflineUpgrade And Not needPossibleUpgrade) AndAlso MsgBox("The ODB you are attempting to open is an older version and may not be compatible with the current Governor.  Would you like to upgrade your ODB?  Your SRD will also be upgraded if required.", MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Attention") = MsgBoxResult.No Then
