@@ -292,7 +292,7 @@ Partial Public Class mdiAppWindow
               Exit Sub
             End If
 
-            Dim frm As New frmImportSBeach(strDatabaseFilePath, 0)
+            Dim frm As New frmImportSBeach(strDatabaseFilePath, SBeachImport.clsSBeachImport.DatFileImportMode.SBeach)
             frm.ShowDialog()
           End If
 
@@ -307,7 +307,7 @@ Partial Public Class mdiAppWindow
 
             ' The same import form serves SBeach and CShore; only the second argument differs
             ' between the two cases.
-            Dim frm As New frmImportSBeach(strDatabaseFilePath, 1)
+            Dim frm As New frmImportSBeach(strDatabaseFilePath, SBeachImport.clsSBeachImport.DatFileImportMode.CShore)
             frm.ShowDialog()
           End If
 
@@ -418,13 +418,13 @@ Partial Public Class mdiAppWindow
           If strDatabaseFilePath <> "" And strProjectName <> "" Then
             ' Each export case passes its own code to frmExportObject; keep each code paired with
             ' its menu key.
-            Dim frm As New frmExportObject(0, Nothing)
+            Dim frm As New frmExportObject(frmExportObject.Types.AllDamageFunctions, Nothing)
             frm.ShowDialog()
           End If
 
         Case "mnuFileExportDamageFunctionMatrix"
           If strDatabaseFilePath <> "" And strProjectName <> "" Then
-            Dim frm As New frmExportObject(8, Nothing)
+            Dim frm As New frmExportObject(frmExportObject.Types.DamageFunctionMatrix, Nothing)
             frm.ShowDialog()
           End If
 
@@ -448,25 +448,25 @@ Partial Public Class mdiAppWindow
 
         Case "mnuFileExportSubmergedProfiles"
           If strDatabaseFilePath <> "" And strProjectName <> "" Then
-            Dim frm As New frmExportObject(3, Nothing)
+            Dim frm As New frmExportObject(frmExportObject.Types.AllSubmergedProfiles, Nothing)
             frm.ShowDialog()
           End If
 
         Case "mnuFileExportScenarios"
           If strDatabaseFilePath <> "" And strProjectName <> "" Then
-            Dim frm As New frmExportObject(5, Nothing)
+            Dim frm As New frmExportObject(frmExportObject.Types.AllScenarios, Nothing)
             frm.ShowDialog()
           End If
 
         Case "mnuFileExportStorms"
           If strDatabaseFilePath <> "" And strProjectName <> "" Then
-            Dim frm As New frmExportObject(7, Nothing)
+            Dim frm As New frmExportObject(frmExportObject.Types.Storms, Nothing)
             frm.ShowDialog()
           End If
 
         Case "mnuFileExportSpecificStorms"
           If strDatabaseFilePath <> "" And strProjectName <> "" Then
-            Dim frm As New frmExportObject(9, Nothing)
+            Dim frm As New frmExportObject(frmExportObject.Types.SpecificStorms, Nothing)
             frm.ShowDialog()
           End If
 
@@ -478,7 +478,7 @@ Partial Public Class mdiAppWindow
 
         Case "mnuFileExportProject"
           If strDatabaseFilePath <> "" And strProjectName <> "" Then
-            Dim frm As New frmExportObject(10, Nothing)
+            Dim frm As New frmExportObject(frmExportObject.Types.Project, Nothing)
             frm.ShowDialog()
           End If
 
