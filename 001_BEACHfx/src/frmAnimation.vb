@@ -81,12 +81,12 @@ Public Class frmAnimation
             ' Open the connection to the datase.
             objConn.Open()
 
-            Dim intLastSlashLocationLastSlash As Integer = m_strMorphologyConstantsPath.LastIndexOf("\")
+            Dim intLastSlash As Integer = m_strMorphologyConstantsPath.LastIndexOf("\")
             ' The Jet text driver treats the Data Source folder as the database and each file name
             ' as a table, so only the name after the last backslash goes in the brackets. If the
             ' path ends with a backslash, the name stays empty.
-            If Not (intLastSlashLocationLastSlash = m_strMorphologyConstantsPath.Length - 1) Then
-                strBaseFileName = m_strMorphologyConstantsPath.Substring(intLastSlashLocationLastSlash + 1)
+            If Not (intLastSlash = m_strMorphologyConstantsPath.Length - 1) Then
+                strBaseFileName = m_strMorphologyConstantsPath.Substring(intLastSlash + 1)
             End If
 
             ' Define the query needed for accessing the information we need
@@ -206,9 +206,9 @@ Public Class frmAnimation
             ' Open the connection to the datase.
             objConn.Open()
 
-            Dim intLastSlashLocationLastSlash As Integer = strFilePath.LastIndexOf("\")
-            If Not (intLastSlashLocationLastSlash = strFilePath.Length - 1) Then
-                strBaseReaches = strFilePath.Substring(intLastSlashLocationLastSlash + 1)
+            Dim intLastSlash As Integer = strFilePath.LastIndexOf("\")
+            If Not (intLastSlash = strFilePath.Length - 1) Then
+                strBaseReaches = strFilePath.Substring(intLastSlash + 1)
             End If
 
             ' Define the query needed to list all the distinct classifications to populate the classifications combobox
@@ -308,9 +308,9 @@ Public Class frmAnimation
             ' Open the connection to the datase.
             objConn.Open()
 
-            Dim intLastSlashLocationLastSlash As Integer = strFilePath.LastIndexOf("\")
-            If Not (intLastSlashLocationLastSlash = strFilePath.Length - 1) Then
-                strBaseIterations = strFilePath.Substring(intLastSlashLocationLastSlash + 1)
+            Dim intLastSlash As Integer = strFilePath.LastIndexOf("\")
+            If Not (intLastSlash = strFilePath.Length - 1) Then
+                strBaseIterations = strFilePath.Substring(intLastSlash + 1)
             End If
 
             ' Define the query needed to list all the distinct classifications to populate the classifications combobox
@@ -509,9 +509,9 @@ Public Class frmAnimation
             ' Open the connection to the datase.
             objConn.Open()
 
-            Dim intLastSlashLocationLastSlash As Integer = m_strMorphologyTimelinePath.LastIndexOf("\")
-            If Not (intLastSlashLocationLastSlash = m_strMorphologyTimelinePath.Length - 1) Then
-                strBaseSourceName = m_strMorphologyTimelinePath.Substring(intLastSlashLocationLastSlash + 1)
+            Dim intLastSlash As Integer = m_strMorphologyTimelinePath.LastIndexOf("\")
+            If Not (intLastSlash = m_strMorphologyTimelinePath.Length - 1) Then
+                strBaseSourceName = m_strMorphologyTimelinePath.Substring(intLastSlash + 1)
             End If
 
             ' Define the query needed for accessing the information we need
@@ -925,11 +925,11 @@ Public Class frmAnimation
                 ' Top of the scarped face: berm elevation plus dune slope times scarped run.
                 ' Example: berm 6, slope 0.5, scarping 12 gives 12. With no scarping this equals
                 ' the berm elevation, and point 5 coincides with it.
-                pgProfile.PeData.Y(intSubsetsIndex, 4) = CType(m_dblBermElevation + m_arDuneSlope(intTimeArrayIndex) * m_arScarping(intTimeArrayIndex), Double)
+                pgProfile.PeData.Y(intSubsetsIndex, 4) = m_dblBermElevation + m_arDuneSlope(intTimeArrayIndex) * m_arScarping(intTimeArrayIndex)
 
                 ' Same X as point 4, so the scarp is drawn as a vertical drop to the berm.
                 pgProfile.PeData.X(intSubsetsIndex, 5) = pgProfile.PeData.X(intSubsetsIndex, 4)
-                pgProfile.PeData.Y(intSubsetsIndex, 5) = CType(m_dblBermElevation, Double)
+                pgProfile.PeData.Y(intSubsetsIndex, 5) = m_dblBermElevation
 
                 pgProfile.PeData.X(intSubsetsIndex, 6) = pgProfile.PeData.X(intSubsetsIndex, 5) + CType(m_arBermWidth(intTimeArrayIndex), Double)
                 pgProfile.PeData.Y(intSubsetsIndex, 6) = m_dblBermElevation

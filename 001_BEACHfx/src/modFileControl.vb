@@ -28,7 +28,7 @@ Module modFileControl
             strDatabaseFilePath = My.Settings.DatabasePath
             intGraphicsPanePinned = CInt(My.Settings.GraphicsPanePinned)
             intNavigationPanePinned = CInt(My.Settings.NavigationPanePinned)
-            strLastSelectedNode = CStr(My.Settings.LastSelectedNode)
+            strLastSelectedNode = My.Settings.LastSelectedNode
         Catch ex As Exception
             'Handle errors
             WriteUnhandledError("ReadSettings", "modFileControl", ex, "")

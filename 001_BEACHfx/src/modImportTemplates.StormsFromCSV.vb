@@ -298,8 +298,8 @@ Partial Module modImportTemplates
                         drData.Item("PeakWaveHeight") = 0
                         drData.Item("AverageWaveHeight") = 0
                         drData.Item("WavePeriod") = 0
-                        drData.Item("TideCycleID") = CInt(0)
-                        drData.Item("TideCycleOffsetAtPeakSurge") = CInt(0)
+                        drData.Item("TideCycleID") = 0
+                        drData.Item("TideCycleOffsetAtPeakSurge") = 0
                         drData.Item("DateOfStorm") = drInputData.Item("DateOfStorm")
 
                         dtData.Rows.Add(drData)

@@ -100,7 +100,6 @@ Partial Module modImportTemplates
 
                 Dim dbCommand As OleDbCommand
                 Dim dbReader As OleDbDataReader
-                Dim dbReaderDone As OleDbDataReader
 
                 arlExistingIDs = New ArrayList
 
@@ -112,16 +111,14 @@ Partial Module modImportTemplates
                     dbCommand = New OleDbCommand(strSQL, oleImportConnection)
                     dbReader = dbCommand.ExecuteReader
 
-                    dbReaderDone = dbReader
-                    ' dbReaderDone and dbReader refer to the same reader.
-                    Do While dbReaderDone.Read()
+                    Do While dbReader.Read()
 
                         arlExistingIDs.Add(dbReader.GetString(0))
 
                     Loop
 
-                    dbReaderDone.Close()
-                    dbReaderDone = Nothing
+                    dbReader.Close()
+                    dbReader = Nothing
 
                 End If
 

@@ -644,7 +644,7 @@ Module modProjectManager
                 Explorer.ugDataGrid.Text = ""
                 ' The slider holds the inverse of the stored transparency. A setting of 30 shows
                 ' as 70, and SetTransparency converts it back to 30.
-                Explorer.tbTransparency.Value = 100 - CInt(My.Settings.MapTransparency)
+                Explorer.tbTransparency.Value = 100 - My.Settings.MapTransparency
 
                 RefreshMapDisplay()
 

@@ -355,7 +355,7 @@ Module modResultsControl
     End Function
 
     Private Function RetrieveDataFromITRFile(ByRef arLine() As String, ByVal DataType As modConstants.ITRData) As Double
-        Dim blnReturn As Double
+        Dim dblReturn As Double
 
         Try
             Dim i As Integer
@@ -375,7 +375,7 @@ Module modResultsControl
             For i = 0 To arLine.GetUpperBound(0)
                 If arLine(i) <> "" Then
                     If intCurrentColumn = intColumnToRetrieve Then
-                        blnReturn = CDbl(arLine(i))
+                        dblReturn = CDbl(arLine(i))
                         Exit For
                     End If
                     intCurrentColumn += 1
@@ -385,7 +385,7 @@ Module modResultsControl
         Catch ex As Exception
             WriteUnhandledError("RetrieveDataFromITRFile", "modGraphControl", ex)
         Finally
-            RetrieveDataFromITRFile = blnReturn
+            RetrieveDataFromITRFile = dblReturn
         End Try
     End Function
 
