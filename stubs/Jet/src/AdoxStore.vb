@@ -1,6 +1,6 @@
 ' Stand-in for the Access (Jet) database engine: the shared file helpers of the ADOX, ADODB, JRO
 ' and DAO stand-ins. A Jet database is one SQLite file (Mono.Data.Sqlite); links are rows of
-' MSysLinks and saved queries rows of MSysQueries (see the Jet stand-in conventions).
+' MSysLinks and saved queries rows of MSysQueries.
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports Mono.Data.Sqlite

@@ -204,7 +204,7 @@ Namespace Global.System.Data.OleDb
         Public Overrides Function ExecuteScalar() As Object
             Try
                 Using cmd = Build()
-                    Return If(cmd Is Nothing, Nothing, OleDbDataReader.Jet(cmd.ExecuteScalar()))
+                    Return If(cmd Is Nothing, Nothing, OleDbDataReader.AsJetValue(cmd.ExecuteScalar()))
                 End Using
             Catch ex As SqliteException
                 Throw OleDbException.From(ex)
@@ -421,13 +421,13 @@ Namespace Global.System.Data.OleDb
             _cmd = cmd : _rd = rd : _conn = conn : _behavior = behavior
         End Sub
 
-        Friend Shared Function Jet(v As Object) As Object
+        Friend Shared Function AsJetValue(v As Object) As Object
             If TypeOf v Is Long AndAlso CLng(v) >= Integer.MinValue AndAlso CLng(v) <= Integer.MaxValue Then Return CInt(v)
             Return v
         End Function
 
         Public Overrides Function GetValue(ordinal As Integer) As Object
-            Return Jet(_rd.GetValue(ordinal))
+            Return AsJetValue(_rd.GetValue(ordinal))
         End Function
 
         Public Overrides Function GetValues(values() As Object) As Integer

@@ -9,20 +9,20 @@ Namespace Global.System.Data.OleDb
 
     ''' <summary>Jet SQL to SQLite SQL. Parameters (? and @Name) become @p1, @p2, ... in order.</summary>
     Friend NotInheritable Class JetSql
-        Private Enum K
-            Ws
+        Private Enum TokenKind
+            Whitespace
             Word
-            Br
-            Str
-            Num
-            Sym
-            Par
+            Bracketed
+            StringLiteral
+            Number
+            Symbol
+            Parameter
         End Enum
 
-        Private Class Tok
-            Public Kind As K
+        Private Class Token
+            Public Kind As TokenKind
             Public Text As String
-            Public Sub New(kind As K, text As String)
+            Public Sub New(kind As TokenKind, text As String)
                 Me.Kind = kind : Me.Text = text
             End Sub
         End Class
@@ -35,14 +35,14 @@ Namespace Global.System.Data.OleDb
         Private Sub New()
         End Sub
 
-        Private Shared Function Tokenize(sql As String) As List(Of Tok)
-            Dim toks As New List(Of Tok)
+        Private Shared Function Tokenize(sql As String) As List(Of Token)
+            Dim toks As New List(Of Token)
             Dim i = 0
             While i < sql.Length
                 Dim c = sql(i), j = i + 1
                 If Char.IsWhiteSpace(c) Then
                     While j < sql.Length AndAlso Char.IsWhiteSpace(sql(j)) : j += 1 : End While
-                    toks.Add(New Tok(K.Ws, sql.Substring(i, j - i)))
+                    toks.Add(New Token(TokenKind.Whitespace, sql.Substring(i, j - i)))
                 ElseIf c = "'"c OrElse c = """"c Then
                     Dim sb As New StringBuilder
                     While j < sql.Length
@@ -54,31 +54,31 @@ Namespace Global.System.Data.OleDb
                         End If
                         sb.Append(sql(j)) : j += 1
                     End While
-                    toks.Add(New Tok(K.Str, Quote(sb.ToString())))
+                    toks.Add(New Token(TokenKind.StringLiteral, Quote(sb.ToString())))
                 ElseIf c = "["c Then
                     j = sql.IndexOf("]"c, i) + 1
                     If j = 0 Then j = sql.Length
-                    toks.Add(New Tok(K.Br, sql.Substring(i, j - i)))
+                    toks.Add(New Token(TokenKind.Bracketed, sql.Substring(i, j - i)))
                 ElseIf c = "#"c AndAlso sql.IndexOf("#"c, j) > 0 Then
                     j = sql.IndexOf("#"c, j) + 1
                     Dim d = Date.Parse(sql.Substring(i + 1, j - i - 2), CultureInfo.InvariantCulture)
-                    toks.Add(New Tok(K.Str, Quote(d.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture))))
+                    toks.Add(New Token(TokenKind.StringLiteral, Quote(d.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture))))
                 ElseIf Char.IsDigit(c) OrElse (c = "."c AndAlso j < sql.Length AndAlso Char.IsDigit(sql(j))) Then
                     While j < sql.Length AndAlso (Char.IsDigit(sql(j)) OrElse sql(j) = "."c OrElse
                         ((sql(j) = "E"c OrElse sql(j) = "e"c) AndAlso j + 1 < sql.Length AndAlso (Char.IsDigit(sql(j + 1)) OrElse sql(j + 1) = "-"c OrElse sql(j + 1) = "+"c)))
                         If sql(j) = "E"c OrElse sql(j) = "e"c Then j += 1
                         j += 1
                     End While
-                    toks.Add(New Tok(K.Num, sql.Substring(i, j - i)))
+                    toks.Add(New Token(TokenKind.Number, sql.Substring(i, j - i)))
                 ElseIf Char.IsLetter(c) OrElse c = "_"c OrElse (c = "@"c AndAlso j < sql.Length AndAlso (Char.IsLetter(sql(j)) OrElse sql(j) = "@"c OrElse sql(j) = "_"c)) Then
                     While j < sql.Length AndAlso (Char.IsLetterOrDigit(sql(j)) OrElse sql(j) = "_"c OrElse sql(j) = "$"c OrElse sql(j) = "@"c) : j += 1 : End While
                     Dim w = sql.Substring(i, j - i)
-                    toks.Add(New Tok(If(c = "@"c AndAlso Not w.StartsWith("@@"), K.Par, K.Word), w))
+                    toks.Add(New Token(If(c = "@"c AndAlso Not w.StartsWith("@@"), TokenKind.Parameter, TokenKind.Word), w))
                 ElseIf c = "?"c Then
-                    toks.Add(New Tok(K.Par, "?"))
+                    toks.Add(New Token(TokenKind.Parameter, "?"))
                 Else
                     If j < sql.Length AndAlso (sql.Substring(i, 2) = "<>" OrElse sql.Substring(i, 2) = "<=" OrElse sql.Substring(i, 2) = ">=" OrElse sql.Substring(i, 2) = "!=" OrElse sql.Substring(i, 2) = "||") Then j += 1
-                    toks.Add(New Tok(K.Sym, sql.Substring(i, j - i)))
+                    toks.Add(New Token(TokenKind.Symbol, sql.Substring(i, j - i)))
                 End If
                 i = j
             End While
@@ -89,14 +89,14 @@ Namespace Global.System.Data.OleDb
             Return "'" & s.Replace("'", "''") & "'"
         End Function
 
-        Private Shared Function IsW(t As Tok, ParamArray words() As String) As Boolean
-            Return t IsNot Nothing AndAlso t.Kind = K.Word AndAlso words.Any(Function(w) String.Equals(w, t.Text, StringComparison.OrdinalIgnoreCase))
+        Private Shared Function IsWord(t As Token, ParamArray words() As String) As Boolean
+            Return t IsNot Nothing AndAlso t.Kind = TokenKind.Word AndAlso words.Any(Function(w) String.Equals(w, t.Text, StringComparison.OrdinalIgnoreCase))
         End Function
 
         ''' <summary>Translates one Jet statement; count receives the number of parameter placeholders.</summary>
         Friend Shared Function Translate(jetSql As String, Optional ByRef count As Integer = 0) As String
             Dim all = Tokenize(jetSql)
-            Dim t = all.Where(Function(x) x.Kind <> K.Ws).ToList()
+            Dim t = all.Where(Function(x) x.Kind <> TokenKind.Whitespace).ToList()
             count = 0
             ' the statement's shape: its first word, the SET ... WHERE span of an UPDATE, and the depth of each token
             Dim first = If(t.Count > 0, t(0).Text.ToUpperInvariant(), "")
@@ -106,17 +106,17 @@ Namespace Global.System.Data.OleDb
                 If t(i).Text = ")" Then d -= 1
                 depth(i) = d
                 If d = 0 AndAlso first = "UPDATE" Then
-                    If setAt < 0 AndAlso IsW(t(i), "SET") Then setAt = i
-                    If setAt >= 0 AndAlso whereAt = t.Count AndAlso IsW(t(i), "WHERE") Then whereAt = i
+                    If setAt < 0 AndAlso IsWord(t(i), "SET") Then setAt = i
+                    If setAt >= 0 AndAlso whereAt = t.Count AndAlso IsWord(t(i), "WHERE") Then whereAt = i
                 End If
             Next
             Dim limit As String = Nothing
             For i = 0 To t.Count - 1
                 Dim x = t(i), prev = If(i > 0, t(i - 1), Nothing), nxt = If(i + 1 < t.Count, t(i + 1), Nothing)
                 Select Case x.Kind
-                    Case K.Par
+                    Case TokenKind.Parameter
                         count += 1 : x.Text = "@p" & count
-                    Case K.Word
+                    Case TokenKind.Word
                         Dim u = x.Text.ToUpperInvariant()
                         If prev IsNot Nothing AndAlso prev.Text = "." Then
                             If u = "GROUP" Then x.Text = "[Group]"
@@ -124,7 +124,7 @@ Namespace Global.System.Data.OleDb
                             x.Text = "last_insert_rowid()"
                         ElseIf nxt IsNot Nothing AndAlso nxt.Text = "(" AndAlso Renamed.ContainsKey(u) Then
                             x.Text = Renamed(u)
-                        ElseIf u = "TRUE" OrElse u = "FALSE" OrElse ((u = "YES" OrElse u = "NO") AndAlso prev IsNot Nothing AndAlso (prev.Text = "=" OrElse prev.Text = "<>" OrElse IsW(prev, "DEFAULT"))) Then
+                        ElseIf u = "TRUE" OrElse u = "FALSE" OrElse ((u = "YES" OrElse u = "NO") AndAlso prev IsNot Nothing AndAlso (prev.Text = "=" OrElse prev.Text = "<>" OrElse IsWord(prev, "DEFAULT"))) Then
                             Dim truth = (u = "TRUE" OrElse u = "YES")
                             Dim inSet = i > setAt AndAlso setAt >= 0 AndAlso i < whereAt
                             If Not inSet AndAlso prev IsNot Nothing AndAlso (prev.Text = "=" OrElse prev.Text = "<>") Then
@@ -134,17 +134,17 @@ Namespace Global.System.Data.OleDb
                             Else
                                 x.Text = If(truth, "-1", "0")
                             End If
-                        ElseIf u = "TOP" AndAlso nxt IsNot Nothing AndAlso nxt.Kind = K.Num AndAlso depth(i) = 0 AndAlso first = "SELECT" Then
+                        ElseIf u = "TOP" AndAlso nxt IsNot Nothing AndAlso nxt.Kind = TokenKind.Number AndAlso depth(i) = 0 AndAlso first = "SELECT" Then
                             limit = nxt.Text : x.Text = "" : nxt.Text = ""
-                        ElseIf u = "LIKE" AndAlso nxt IsNot Nothing AndAlso nxt.Kind = K.Str Then
+                        ElseIf u = "LIKE" AndAlso nxt IsNot Nothing AndAlso nxt.Kind = TokenKind.StringLiteral Then
                             nxt.Text = nxt.Text.Replace("*"c, "%"c).Replace("?"c, "_"c)
                         ElseIf u = "DISTINCTROW" Then
                             x.Text = "DISTINCT"
                         End If
-                    Case K.Sym
+                    Case TokenKind.Symbol
                         If x.Text = "&" Then
                             x.Text = "||"
-                        ElseIf x.Text = "+" AndAlso ((prev IsNot Nothing AndAlso prev.Kind = K.Str) OrElse (nxt IsNot Nothing AndAlso (nxt.Kind = K.Str OrElse (nxt.Kind = K.Word AndAlso TextFunctions.Contains(nxt.Text))))) Then
+                        ElseIf x.Text = "+" AndAlso ((prev IsNot Nothing AndAlso prev.Kind = TokenKind.StringLiteral) OrElse (nxt IsNot Nothing AndAlso (nxt.Kind = TokenKind.StringLiteral OrElse (nxt.Kind = TokenKind.Word AndAlso TextFunctions.Contains(nxt.Text))))) Then
                             x.Text = "||"
                         ElseIf x.Text = "*" AndAlso i = 1 AndAlso first = "DELETE" Then
                             x.Text = ""
@@ -152,16 +152,16 @@ Namespace Global.System.Data.OleDb
                 End Select
             Next
             ' DELETE t.* FROM ... : drop the target list
-            If first = "DELETE" AndAlso t.Count > 1 AndAlso Not IsW(t(1), "FROM") Then
-                Dim f = t.FindIndex(Function(x) IsW(x, "FROM"))
+            If first = "DELETE" AndAlso t.Count > 1 AndAlso Not IsWord(t(1), "FROM") Then
+                Dim f = t.FindIndex(Function(x) IsWord(x, "FROM"))
                 For i = 1 To f - 1 : t(i).Text = "" : Next
             End If
             ' a table alias without AS after DELETE FROM t / UPDATE t
-            Dim nameAt = If(first = "UPDATE", 1, If(first = "DELETE", t.FindIndex(Function(x) IsW(x, "FROM")) + 1, -1))
+            Dim nameAt = If(first = "UPDATE", 1, If(first = "DELETE", t.FindIndex(Function(x) IsWord(x, "FROM")) + 1, -1))
             If nameAt > 0 AndAlso nameAt < t.Count Then
                 Dim e = nameAt
                 While e + 2 < t.Count AndAlso t(e + 1).Text = "." : e += 2 : End While
-                If e + 1 < t.Count AndAlso (t(e + 1).Kind = K.Word OrElse t(e + 1).Kind = K.Br) AndAlso Not IsW(t(e + 1), "SET", "WHERE", "AS", "INNER", "LEFT", "RIGHT") Then
+                If e + 1 < t.Count AndAlso (t(e + 1).Kind = TokenKind.Word OrElse t(e + 1).Kind = TokenKind.Bracketed) AndAlso Not IsWord(t(e + 1), "SET", "WHERE", "AS", "INNER", "LEFT", "RIGHT") Then
                     t(e).Text &= " AS"
                 End If
             End If
@@ -169,7 +169,7 @@ Namespace Global.System.Data.OleDb
             If setAt > 0 Then
                 Dim i = setAt + 1
                 While i < whereAt
-                    If i + 2 < whereAt AndAlso t(i + 1).Text = "." AndAlso (t(i).Kind = K.Word OrElse t(i).Kind = K.Br) Then
+                    If i + 2 < whereAt AndAlso t(i + 1).Text = "." AndAlso (t(i).Kind = TokenKind.Word OrElse t(i).Kind = TokenKind.Bracketed) Then
                         t(i).Text = "" : t(i + 1).Text = ""
                     End If
                     While i < whereAt AndAlso Not (t(i).Text = "," AndAlso depth(i) = 0) : i += 1 : End While
@@ -179,10 +179,10 @@ Namespace Global.System.Data.OleDb
             If first = "CREATE" OrElse first = "ALTER" Then MapDdl(t)
             ' join again, keeping the spacing, with a space where Jet let a number run into a word (5AND)
             Dim sb As New StringBuilder
-            Dim last As Tok = Nothing
+            Dim last As Token = Nothing
             For Each x In all
                 If x.Text = "" Then Continue For
-                If last IsNot Nothing AndAlso last.Kind = K.Num AndAlso x.Kind = K.Word Then sb.Append(" "c)
+                If last IsNot Nothing AndAlso last.Kind = TokenKind.Number AndAlso x.Kind = TokenKind.Word Then sb.Append(" "c)
                 sb.Append(x.Text) : last = x
             Next
             Dim sql = sb.ToString().Trim()
@@ -190,9 +190,9 @@ Namespace Global.System.Data.OleDb
             Return sql
         End Function
 
-        ''' <summary>Jet column types in CREATE TABLE and ALTER TABLE, per the storage conventions.</summary>
-        Private Shared Sub MapDdl(t As List(Of Tok))
-            Dim isCreate = IsW(t(0), "CREATE") AndAlso t.Count > 1 AndAlso IsW(t(1), "TABLE")
+        ''' <summary>Jet column types in CREATE TABLE and ALTER TABLE, mapped to SQLite types through MapType.</summary>
+        Private Shared Sub MapDdl(t As List(Of Token))
+            Dim isCreate = IsWord(t(0), "CREATE") AndAlso t.Count > 1 AndAlso IsWord(t(1), "TABLE")
             Dim counter As String = Nothing
             Dim d = 0, atDef = False
             For i = 1 To t.Count - 1
@@ -203,7 +203,7 @@ Namespace Global.System.Data.OleDb
                     If x.Text = "," AndAlso d = 1 Then atDef = True : Continue For
                     If Not atDef Then Continue For
                     atDef = False
-                    If IsW(x, "CONSTRAINT", "PRIMARY") Then
+                    If IsWord(x, "CONSTRAINT", "PRIMARY") Then
                         ' a primary key on the AutoNumber column is already in the column's type
                         Dim j = i, dd = 1, s = ""
                         While j < t.Count
@@ -221,8 +221,8 @@ Namespace Global.System.Data.OleDb
                         Dim mapped = MapType(t, i + 1)
                         If mapped.StartsWith("INTEGER PRIMARY") Then counter = x.Text.Trim("["c, "]"c)
                     End If
-                ElseIf IsW(x, "ADD", "ALTER") AndAlso i > 2 Then
-                    Dim n = If(i + 1 < t.Count AndAlso IsW(t(i + 1), "COLUMN"), i + 2, i + 1)
+                ElseIf IsWord(x, "ADD", "ALTER") AndAlso i > 2 Then
+                    Dim n = If(i + 1 < t.Count AndAlso IsWord(t(i + 1), "COLUMN"), i + 2, i + 1)
                     If n + 1 < t.Count Then MapType(t, n + 1)
                     Exit For
                 End If
@@ -231,15 +231,15 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>The declared SQLite type for a Jet type name (schema.ini column types).</summary>
         Friend Shared Function ColumnType(jetType As String) As String
-            Dim t = Tokenize(jetType).Where(Function(x) x.Kind <> K.Ws).ToList()
+            Dim t = Tokenize(jetType).Where(Function(x) x.Kind <> TokenKind.Whitespace).ToList()
             If t.Count = 0 Then Return "MEMO COLLATE NOCASE"
             MapType(t, 0)
             Return String.Join(" ", t.Select(Function(x) x.Text).Where(Function(x) x <> ""))
         End Function
 
-        Private Shared Function MapType(t As List(Of Tok), at As Integer) As String
+        Private Shared Function MapType(t As List(Of Token), at As Integer) As String
             Dim x = t(at)
-            If x.Kind <> K.Word Then Return ""
+            If x.Kind <> TokenKind.Word Then Return ""
             Dim size As String = Nothing
             If at + 3 < t.Count AndAlso t(at + 1).Text = "(" AndAlso t(at + 3).Text = ")" Then
                 size = t(at + 2).Text
