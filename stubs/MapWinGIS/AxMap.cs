@@ -324,8 +324,8 @@ namespace AxMapWinGIS
                 for (int i = 0; i < sf.NumShapes; i++)
                 {
                     var shp = sf.Shape(i);
-                    int fam = Shapefile.Family(shp.ShapeType == ShpfileType.SHP_NULLSHAPE ? sf.ShapefileType : shp.ShapeType);
-                    if (fam == 1 || fam == 8)
+                    ShpfileType fam = Shapefile.Family(shp.ShapeType == ShpfileType.SHP_NULLSHAPE ? sf.ShapefileType : shp.ShapeType);
+                    if (fam == ShpfileType.SHP_POINT || fam == ShpfileType.SHP_MULTIPOINT)
                     {
                         if (!l.DrawPoint) continue;
                         using (var b = new SolidBrush(Ole(l.ShapePoint.TryGetValue(i, out uint pc) ? pc : l.PointColor)))
@@ -344,12 +344,12 @@ namespace AxMapWinGIS
                             if (pts.Length < 2) continue;
                             path.StartFigure();
                             path.AddLines(pts);
-                            if (fam != 3) path.CloseFigure();
+                            if (fam != ShpfileType.SHP_POLYLINE) path.CloseFigure();
                         }
-                        if (fam != 3 && l.DrawFill)
+                        if (fam != ShpfileType.SHP_POLYLINE && l.DrawFill)
                             using (var b = new SolidBrush(Ole(l.ShapeFill.TryGetValue(i, out uint fc) ? fc : l.FillColor, l.FillOpacity)))
                                 g.FillPath(b, path);
-                        if (l.DrawLine || fam == 3)
+                        if (l.DrawLine || fam == ShpfileType.SHP_POLYLINE)
                             using (var pen = new Pen(Ole(l.ShapeLine.TryGetValue(i, out uint lc) ? lc : l.LineColor), l.LineWidth))
                                 g.DrawPath(pen, path);
                     }

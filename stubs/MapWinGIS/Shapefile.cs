@@ -180,10 +180,10 @@ namespace MapWinGIS
             return path;
         }
 
-        /// <summary>1 = points, 3 = lines, 5 = polygons, 8 = multipoints, 31 = multipatch.</summary>
-        internal static int Family(ShpfileType t) => t == ShpfileType.SHP_MULTIPATCH ? 31 : (int)t % 10;
-        static bool HasZ(int t) => t == 11 || t == 13 || t == 15 || t == 18 || t == 31;
-        static bool HasM(int t) => HasZ(t) || (t >= 21 && t <= 28);
+        /// <summary>The plain type of a Z or M type: points, lines, polygons, multipoints, or multipatch.</summary>
+        internal static ShpfileType Family(ShpfileType t) => t == ShpfileType.SHP_MULTIPATCH ? t : (ShpfileType)((int)t % 10);
+        static bool HasZ(ShpfileType t) => t == ShpfileType.SHP_POINTZ || t == ShpfileType.SHP_POLYLINEZ || t == ShpfileType.SHP_POLYGONZ || t == ShpfileType.SHP_MULTIPOINTZ || t == ShpfileType.SHP_MULTIPATCH;
+        static bool HasM(ShpfileType t) => HasZ(t) || (t >= ShpfileType.SHP_POINTM && t <= ShpfileType.SHP_MULTIPOINTM);
 
         // ---------------------------------------------------------------- reading
 
@@ -207,21 +207,21 @@ namespace MapWinGIS
         static Shape ReadShape(byte[] b, int p)
         {
             var s = new Shape { ShapeType = (ShpfileType)BitConverter.ToInt32(b, p) };
-            int t = (int)s.ShapeType, fam = Family(s.ShapeType);
-            if (t == 0) return s;
-            if (fam == 1)
+            ShpfileType fam = Family(s.ShapeType);
+            if (s.ShapeType == ShpfileType.SHP_NULLSHAPE) return s;
+            if (fam == ShpfileType.SHP_POINT)
             {
                 s.Points.Add(new Point { x = BitConverter.ToDouble(b, p + 4), y = BitConverter.ToDouble(b, p + 12) });
                 return s;
             }
             int numParts = 0, numPoints, first;
-            if (fam == 8) { numPoints = BitConverter.ToInt32(b, p + 36); first = p + 40; }
+            if (fam == ShpfileType.SHP_MULTIPOINT) { numPoints = BitConverter.ToInt32(b, p + 36); first = p + 40; }
             else
             {
                 numParts = BitConverter.ToInt32(b, p + 36);
                 numPoints = BitConverter.ToInt32(b, p + 40);
                 for (int i = 0; i < numParts; i++) s.Parts.Add(BitConverter.ToInt32(b, p + 44 + 4 * i));
-                first = p + 44 + 4 * numParts * (t == 31 ? 2 : 1);
+                first = p + 44 + 4 * numParts * (fam == ShpfileType.SHP_MULTIPATCH ? 2 : 1);
             }
             for (int i = 0; i < numPoints; i++)
                 s.Points.Add(new Point { x = BitConverter.ToDouble(b, first + 16 * i), y = BitConverter.ToDouble(b, first + 16 * i + 8) });
@@ -290,7 +290,7 @@ namespace MapWinGIS
         {
             int type = (int)ShapefileType;
             var records = new List<byte[]>();
-            foreach (var s in shapes) records.Add(ShapeRecord(s, type));
+            foreach (var s in shapes) records.Add(ShapeRecord(s, ShapefileType));
 
             var ext = Extents;
             using (var shp = new BinaryWriter(File.Create(baseName + ".shp")))
@@ -327,16 +327,16 @@ namespace MapWinGIS
         }
 
         /// <summary>One record's content, in the file's shape type; polygon rings are closed.</summary>
-        static byte[] ShapeRecord(Shape s, int type)
+        static byte[] ShapeRecord(Shape s, ShpfileType type)
         {
             var ms = new MemoryStream();
             var w = new BinaryWriter(ms);
-            int fam = Family((ShpfileType)type);
+            ShpfileType fam = Family(type);
             if (s.Points.Count == 0) { w.Write(0); return ms.ToArray(); }
-            w.Write(type);
+            w.Write((int)type);
             var pts = new List<Point>();
             var parts = new List<int>();
-            if (fam == 1) pts.Add(s.Points[0]);
+            if (fam == ShpfileType.SHP_POINT) pts.Add(s.Points[0]);
             else
             {
                 foreach (var part in s.PartList())
@@ -344,24 +344,24 @@ namespace MapWinGIS
                     parts.Add(pts.Count);
                     pts.AddRange(part);
                     var a = part[0]; var z = part[part.Count - 1];
-                    if ((fam == 5 || fam == 31) && (a.x != z.x || a.y != z.y)) pts.Add(a);
+                    if ((fam == ShpfileType.SHP_POLYGON || fam == ShpfileType.SHP_MULTIPATCH) && (a.x != z.x || a.y != z.y)) pts.Add(a);
                 }
                 var e = Extents.Of(pts);
                 w.Write(e.xMin); w.Write(e.yMin); w.Write(e.xMax); w.Write(e.yMax);
-                if (fam != 8) w.Write(parts.Count);
+                if (fam != ShpfileType.SHP_MULTIPOINT) w.Write(parts.Count);
                 w.Write(pts.Count);
                 foreach (int p in parts) w.Write(p);
-                if (type == 31) foreach (int p in parts) w.Write(5); // each part a ring
+                if (type == ShpfileType.SHP_MULTIPATCH) foreach (int p in parts) w.Write(5); // each part a ring
             }
             foreach (var p in pts) { w.Write(p.x); w.Write(p.y); }
             if (HasZ(type))
             {
-                if (fam != 1) { w.Write(0.0); w.Write(0.0); }
+                if (fam != ShpfileType.SHP_POINT) { w.Write(0.0); w.Write(0.0); }
                 foreach (var p in pts) w.Write(0.0);
             }
             if (HasM(type))
             {
-                if (fam != 1) { w.Write(0.0); w.Write(0.0); }
+                if (fam != ShpfileType.SHP_POINT) { w.Write(0.0); w.Write(0.0); }
                 foreach (var p in pts) w.Write(0.0);
             }
             return ms.ToArray();
