@@ -19,7 +19,7 @@ namespace Gigasoft.ProEssentials
         }
 
         private SGraphPlottingMethods MethodOf(int subset) =>
-            PePlot.Methods.IsSet(subset) ? PePlot.Methods[subset] : (SGraphPlottingMethods)(int)PePlot.Method;
+            PePlot.Methods.IsSet(subset) ? PePlot.Methods[subset] : (SGraphPlottingMethods)PePlot.Method;
 
         private LineType LineTypeOf(int subset) =>
             PePlot.SubsetLineTypes.IsSet(subset) ? PePlot.SubsetLineTypes[subset] : PeLegend.SubsetLineTypes[subset];

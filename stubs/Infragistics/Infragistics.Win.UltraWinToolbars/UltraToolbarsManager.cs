@@ -244,8 +244,7 @@ namespace Infragistics.Win.UltraWinToolbars
 				else
 				{
 					item = menu ? (ToolStripItem)new ToolStripMenuItem() : new ToolStripButton();
-					ToolBase clicked = tool;
-					item.Click += (s, e) => this.OnToolClick(clicked);
+					item.Click += (s, e) => this.OnToolClick(tool);
 				}
 				this.Track(item, tool, target);
 			}
@@ -296,9 +295,8 @@ namespace Infragistics.Win.UltraWinToolbars
 				foreach (Form child in host.MdiChildren)
 				{
 					if (!child.Visible) continue;
-					Form f = child;
-					ToolStripMenuItem mi = new ToolStripMenuItem(f.Text) { Tag = f, Checked = f == host.ActiveMdiChild };
-					mi.Click += (s, e) => f.Activate();
+					ToolStripMenuItem mi = new ToolStripMenuItem(child.Text) { Tag = child, Checked = child == host.ActiveMdiChild };
+					mi.Click += (s, e) => child.Activate();
 					list.Insert(at++, mi);
 				}
 			}

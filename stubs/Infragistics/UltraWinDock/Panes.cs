@@ -1,5 +1,5 @@
 // Stand-in for the panes of Infragistics.Win.UltraWinDock (DockAreaPane, DockableControlPane, their
-// collections and settings), written from frmExplorer's designer and callers and from the first-commit
+// collections and settings), written from frmExplorer's designer and callers and from the project's
 // enumerator in 006. An area pane docks on one side of the host; a control pane shows one control.
 using System;
 using System.Collections;

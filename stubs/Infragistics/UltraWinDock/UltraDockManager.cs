@@ -40,7 +40,6 @@ namespace Infragistics.Win.UltraWinDock
 		{
 			base.OnLayout(levent);
 			Rectangle r = this.ClientRectangle;
-			Rectangle e = this.EdgeRect;
 			if (this.Dock == DockStyle.Left) r.Width -= Edge;
 			else if (this.Dock == DockStyle.Right) { r.X += Edge; r.Width -= Edge; }
 			else if (this.Dock == DockStyle.Top) r.Height -= Edge;

@@ -1,4 +1,4 @@
-// Stand-in (rest of Infragistics.Win.UltraWinEditors): the editor control bases the first-commit
+// Stand-in (rest of Infragistics.Win.UltraWinEditors): the editor control bases the project's
 // UltraColorPicker, UltraCurrencyEditor and owner classes derive from or call, with the check editor.
 using System;
 using System.ComponentModel;
@@ -190,6 +190,6 @@ namespace Infragistics.Win.UltraWinEditors.Design
 
 namespace Infragistics.Win.UltraWinMaskedEdit
 {
-	// The first-commit piece imports this namespace; nothing of it is used here.
+	// The project's piece imports this namespace; nothing of it is used here.
 	internal static class NamespaceAnchor { }
 }

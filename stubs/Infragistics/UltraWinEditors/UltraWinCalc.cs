@@ -1,5 +1,5 @@
 // Stand-in (rest of Infragistics.Win.UltraWinEditors, UltraWinCalc): the calculator button, its
-// collection, the calculator control and the event data the first-commit CalculatorEngine raises.
+// collection, the calculator control and the event data the project's CalculatorEngine raises.
 using System;
 using System.Collections;
 using System.ComponentModel;

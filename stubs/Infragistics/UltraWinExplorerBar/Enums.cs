@@ -1,4 +1,4 @@
-// Stand-in (rest of Infragistics.Win.UltraWinExplorerBar): the enums the first-commit piece and BEACHfx name.
+// Stand-in (rest of Infragistics.Win.UltraWinExplorerBar): the enums the project's piece and BEACHfx name.
 namespace Infragistics.Win.UltraWinExplorerBar
 {
 	public enum UltraExplorerBarAction
@@ -28,6 +28,6 @@ namespace Infragistics.Win.UltraWinExplorerBar
 
 namespace Infragistics.Win.UltraWinEditors
 {
-	// The first-commit piece imports this namespace; nothing of it is used here.
+	// The project's piece imports this namespace; nothing of it is used here.
 	internal static class NamespaceAnchor { }
 }

@@ -1,5 +1,5 @@
 // Stand-in (rest of Infragistics.Win.UltraWinExplorerBar): the part of the partial class UltraExplorerBar
-// that the first-commit piece lacks: properties, groups, layout, painting, mouse and the ItemClick event.
+// that the project's piece lacks: properties, groups, layout, painting, mouse and the ItemClick event.
 using System;
 using System.Collections;
 using System.ComponentModel;
@@ -10,7 +10,7 @@ using Infragistics.Win;
 
 namespace Infragistics.Win.UltraWinExplorerBar
 {
-	/// <summary>Stand-in: the control base the first-commit piece names in this namespace.</summary>
+	/// <summary>Stand-in: the control base the project's piece names in this namespace.</summary>
 	public class UltraControlBase : Infragistics.Win.UltraControlBase { }
 
 	public delegate void ItemEventHandler(object sender, ItemEventArgs e);
@@ -25,7 +25,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
 			LARGEIMAGES_MENUITEM_ID = 9, LARGEIMAGESWITHTEXT_MENUITEM_ID = 10, LARGEIMAGESWITHTEXTBELOW_MENUITEM_ID = 11;
 		private const int DRAG_HOVER_TIMER_INTERVAL = 500, DRAG_SCROLL_TIMER_INTERVAL = 100;
 
-		// Fields the first-commit piece reads and writes.
+		// Fields the project's piece reads and writes.
 		private AnimationTypes animationType = AnimationTypes.None;
 		private Image animationImage, animationImageBefore, animationImageAfter;
 		private Rectangle animationRect;

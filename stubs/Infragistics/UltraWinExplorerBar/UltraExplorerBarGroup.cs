@@ -97,7 +97,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
 				ItemArrayList visible = this.VisibleItems;
 				if (visible.Count == 0)
 					return true;
-				UltraExplorerBarItem last = (UltraExplorerBarItem)visible[visible.Count - 1];
+				UltraExplorerBarItem last = visible[visible.Count - 1];
 				return last.UIElement != null && this.UIElement != null && last.UIElement.Rect.Bottom <= this.UIElement.Rect.Bottom;
 			}
 		}

@@ -1,5 +1,5 @@
 // Stand-in (rest of Infragistics.Win.UltraWinExplorerBar): the layout of groups and items (visible-groups
-// manager, metrics, element classes the first-commit piece names) and the helpers it calls.
+// manager, metrics, element classes the project's piece names) and the helpers it calls.
 using System;
 using System.Collections;
 using System.Drawing;
@@ -317,10 +317,10 @@ namespace Infragistics.Win.UltraWinExplorerBar
 			if (group == null)
 				return;
 			int top = this.Rect.Top + 2;
-			ArrayList items = group.VisibleItems;
+			ItemArrayList items = group.VisibleItems;
 			for (int i = group.ItemScrollPosition; i < items.Count && top < this.Rect.Bottom; i++)
 			{
-				UltraExplorerBarItem item = (UltraExplorerBarItem)items[i];
+				UltraExplorerBarItem item = items[i];
 				ItemUIElementBase element = null;
 				for (int j = 0; j < old.Count; j++)
 					if (old[j].PrimaryContext == item && old[j] is ItemUIElementBase) { element = (ItemUIElementBase)old[j]; old.RemoveAt(j); break; }
