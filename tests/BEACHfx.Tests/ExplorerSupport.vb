@@ -97,7 +97,7 @@ Public Class ExplorerProject
         Return Explorer.ugDataGrid.Rows.Cast(Of UltraGridRow)().First(Function(r) r.Cells(strColumn).Value.ToString = objValue.ToString)
     End Function
 
-    Public Function Count(ByVal strSQL As String, ByVal ParamArray objValues() As Object) As Integer
+    Public Function IntegerScalar(ByVal strSQL As String, ByVal ParamArray objValues() As Object) As Integer
         Return CInt(Gov.Scalar(strSQL, objValues))
     End Function
 

@@ -60,7 +60,7 @@ Public Class ExplorerTests
             prj.SelectNode("Reach 1|" & CInt(enuTreeNodeHeaderType.Lots))
             Assert.Equal("Lot|R1", ugGrid.Tag)
             Dim vlTypes As Infragistics.Win.ValueList = CType(ugGrid.DisplayLayout.Bands(0).Columns("LotTypeID").ValueList, Infragistics.Win.ValueList)
-            Assert.Equal(prj.Count("SELECT COUNT(*) FROM tblLotType"), vlTypes.ValueListItems.Count)
+            Assert.Equal(prj.IntegerScalar("SELECT COUNT(*) FROM tblLotType"), vlTypes.ValueListItems.Count)
 
             ' A damage element: its lot's elements in the grid, the lot outline and the element in the plan view.
             prj.SelectNode("DE 1")
@@ -103,7 +103,7 @@ Public Class ExplorerTests
             prj.SelectNode("Pr 2")
             prj.GridRow("ProfileID", 2).Cells("ProfileNumber").Value = 1
             Assert.Contains(prj.Answers.Shown, Function(s) s.Contains("Value must be unique!"))
-            Assert.Equal(2, prj.Count("SELECT ProfileNumber FROM tblProfile WHERE ProfileID = 2"))
+            Assert.Equal(2, prj.IntegerScalar("SELECT ProfileNumber FROM tblProfile WHERE ProfileID = 2"))
 
             ' Typed in the cell: the refusal shows once and the cell goes back to its number.
             Dim ugGrid As UltraGrid = prj.Explorer.ugDataGrid
@@ -120,7 +120,7 @@ Public Class ExplorerTests
             prj.SelectNode("Scenario")
             prj.GridRow("ScenarioName", "Base").Cells("StartYear").Value = 2030
             Assert.Contains(prj.Answers.Shown, Function(s) s.Contains("Start year cannot be greater than the base year!"))
-            Assert.Equal(2015, prj.Count("SELECT StartYear FROM tblScenario"))
+            Assert.Equal(2015, prj.IntegerScalar("SELECT StartYear FROM tblScenario"))
         End Using
     End Sub
 
@@ -134,12 +134,12 @@ Public Class ExplorerTests
 
             ugNew.Cells("DEDescription").Value = "Shed"
 
-            Dim intID As Integer = prj.Count("SELECT DamageElementID FROM tblDamageElementInventory WHERE DEDescription = 'Shed'")
-            Assert.Equal(1, prj.Count("SELECT LotID FROM tblDamageElementInventory WHERE DamageElementID = ?", intID))
+            Dim intID As Integer = prj.IntegerScalar("SELECT DamageElementID FROM tblDamageElementInventory WHERE DEDescription = 'Shed'")
+            Assert.Equal(1, prj.IntegerScalar("SELECT LotID FROM tblDamageElementInventory WHERE DamageElementID = ?", intID))
             Assert.Same(prj.Node("Lot 1|" & CInt(enuTreeNodeHeaderType.DamageElements)), prj.Node("DE " & intID).Parent)
             ' A later edit of the new row updates it rather than adding it again; a new empty row waits below.
             prj.GridRow("DamageElementID", intID).Cells("DEWidth").Value = 12.0
-            Assert.Equal(1, prj.Count("SELECT COUNT(*) FROM tblDamageElementInventory WHERE DEDescription = 'Shed' AND DEWidth = 12"))
+            Assert.Equal(1, prj.IntegerScalar("SELECT COUNT(*) FROM tblDamageElementInventory WHERE DEDescription = 'Shed' AND DEWidth = 12"))
             Assert.True(IsDBNull(ugGrid.Rows(ugGrid.Rows.Count - 1).Cells("DamageElementID").Value))
             Assert.Empty(prj.Answers.Shown)
         End Using
@@ -155,15 +155,15 @@ Public Class ExplorerTests
 
             ' Through the menu: lot 1 and its two damage elements.
             prj.ClickMenu("Lot 1", prj.Explorer.mnuDeleteLot)
-            Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblLotInventory WHERE LotID = 1"))
-            Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblDamageElementInventory"))
+            Assert.Equal(0, prj.IntegerScalar("SELECT COUNT(*) FROM tblLotInventory WHERE LotID = 1"))
+            Assert.Equal(0, prj.IntegerScalar("SELECT COUNT(*) FROM tblDamageElementInventory"))
             Assert.Null(prj.Node("Lot 1"))
 
             ' Through the grid: reach A and its remaining lot.
             prj.SelectNode("Pr 1|" & CInt(enuTreeNodeHeaderType.Reaches))
             prj.GridRow("ReachID", 1).Delete()
-            Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblReach WHERE ReachID = 1"))
-            Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblLotInventory"))
+            Assert.Equal(0, prj.IntegerScalar("SELECT COUNT(*) FROM tblReach WHERE ReachID = 1"))
+            Assert.Equal(0, prj.IntegerScalar("SELECT COUNT(*) FROM tblLotInventory"))
             Assert.Null(prj.Node("Reach 1"))
 
             ' Through the menu, the reach itself active while the grid shows another list: reach B and its lot.
@@ -173,8 +173,8 @@ Public Class ExplorerTests
             prj.SelectNode("Profiles")
             prj.Explorer.tvNavigationTree.ActiveNode = prj.Node("Reach 2")
             prj.ClickMenu("Reach 2", prj.Explorer.mnuDeleteReach)
-            Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblLotInventory"))
-            Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblDamageElementInventory"))
+            Assert.Equal(0, prj.IntegerScalar("SELECT COUNT(*) FROM tblLotInventory"))
+            Assert.Equal(0, prj.IntegerScalar("SELECT COUNT(*) FROM tblDamageElementInventory"))
             Assert.Same(prj.Node("Pr 1|" & CInt(enuTreeNodeHeaderType.Reaches)), prj.Explorer.tvNavigationTree.ActiveNode)
             Assert.Equal(3, prj.Answers.Shown.Count)
         End Using
@@ -186,11 +186,11 @@ Public Class ExplorerTests
             ' The grids list the rows above their blank row for a new one.
             prj.SelectNode("Profiles")
             prj.ClickMenu("Pr 2", prj.Explorer.mnuDeleteProfile)
-            Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblProfile WHERE ProfileID = 2"))
+            Assert.Equal(0, prj.IntegerScalar("SELECT COUNT(*) FROM tblProfile WHERE ProfileID = 2"))
             Assert.Single(prj.Answers.Shown)
             prj.SelectNode("Pr 1|" & CInt(enuTreeNodeHeaderType.Reaches))
             prj.ClickMenu("Reach 1", prj.Explorer.mnuDeleteReach)
-            Assert.Equal(0, prj.Count("SELECT COUNT(*) FROM tblReach WHERE ReachID = 1"))
+            Assert.Equal(0, prj.IntegerScalar("SELECT COUNT(*) FROM tblReach WHERE ReachID = 1"))
             Assert.Equal(2, prj.Answers.Shown.Count)
 
             ' A Delete in the grid asks its question again.
@@ -203,14 +203,14 @@ Public Class ExplorerTests
     Public Sub AddedLotsAndDamageElementsAppearUnderTheirParents()
         Using prj As New ExplorerProject()
             prj.ClickMenu("Reach 2", prj.Explorer.mnuAddLot)
-            Dim intLot As Integer = prj.Count("SELECT MAX(LotID) FROM tblLotInventory")
-            Assert.Equal(2, prj.Count("SELECT ReachID FROM tblLotInventory WHERE LotID = ?", intLot))
+            Dim intLot As Integer = prj.IntegerScalar("SELECT MAX(LotID) FROM tblLotInventory")
+            Assert.Equal(2, prj.IntegerScalar("SELECT ReachID FROM tblLotInventory WHERE LotID = ?", intLot))
             Assert.Equal("New Lot", prj.Node("Lot " & intLot).Text)
             Assert.Same(prj.Node("Reach 2"), prj.Node("Lot " & intLot).Parent.Parent)
 
             prj.ClickMenu("Lot " & intLot, prj.Explorer.mnuAddDamageElement)
-            Dim intDE As Integer = prj.Count("SELECT MAX(DamageElementID) FROM tblDamageElementInventory")
-            Assert.Equal(intLot, prj.Count("SELECT LotID FROM tblDamageElementInventory WHERE DamageElementID = ?", intDE))
+            Dim intDE As Integer = prj.IntegerScalar("SELECT MAX(DamageElementID) FROM tblDamageElementInventory")
+            Assert.Equal(intLot, prj.IntegerScalar("SELECT LotID FROM tblDamageElementInventory WHERE DamageElementID = ?", intDE))
             Assert.Same(prj.Node("Lot " & intLot), prj.Node("DE " & intDE).Parent.Parent)
             ' The external IDs follow the highest ones.
             Assert.Equal("3", prj.Gov.Scalar("SELECT DamageElementExternalID FROM tblDamageElementInventory WHERE DamageElementID = ?", intDE))
@@ -236,8 +236,8 @@ Public Class ExplorerTests
         Using prj As New ExplorerProject()
             prj.ClickMenu("DF 1", prj.Explorer.mnuCloneFunction)
 
-            Dim intCopy As Integer = prj.Count("SELECT FunctionDescriptionGroupID FROM tblFunctionDescriptionGroup WHERE FunctionDescriptionGroupName = 'Copy of Light frame'")
-            Assert.Equal(3, prj.Count("SELECT COUNT(*) FROM tblFunctionGrouped WHERE FunctionDescriptionGroupID = ? AND YMax = X * 15", intCopy))
+            Dim intCopy As Integer = prj.IntegerScalar("SELECT FunctionDescriptionGroupID FROM tblFunctionDescriptionGroup WHERE FunctionDescriptionGroupName = 'Copy of Light frame'")
+            Assert.Equal(3, prj.IntegerScalar("SELECT COUNT(*) FROM tblFunctionGrouped WHERE FunctionDescriptionGroupID = ? AND YMax = X * 15", intCopy))
             Assert.Same(prj.Node("FT 1"), prj.Node("DF " & intCopy).Parent)
             Assert.Empty(prj.Answers.Shown)
         End Using

@@ -214,7 +214,7 @@ Public Class ScenarioTests
                 ' The add dialog gives the form back once it has closed.
                 Assert.True(frm.Enabled)
                 Assert.Equal("With Fill", frm.cboScenarios.Text)
-                Dim intNewID As Integer = CInt(CType(frm.cboScenarios.SelectedItem, clsItemData).IDValue)
+                Dim intNewID As Integer = SelectedID(frm.cboScenarios)
 
                 frm.txtStartYear.Text = "2010"
                 frm.txtStartMonth.Text = "3"

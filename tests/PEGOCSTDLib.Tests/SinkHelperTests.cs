@@ -11,7 +11,7 @@ public class SinkHelperTests
     {
         var sink = (_DPegocStdEvents_SinkHelper)Activator.CreateInstance(typeof(_DPegocStdEvents_SinkHelper), true);
         int gotSubset = -1, gotPoint = -1;
-        sink.m_DataHotSpotDelegate = (ref short dbl, ref int subset, ref int point) => { gotSubset = subset; gotPoint = point; point = 99; };
+        sink.m_DataHotSpotDelegate = (ref short doubleClick, ref int subset, ref int point) => { gotSubset = subset; gotPoint = point; point = 99; };
         _DPegocStdEvents events = sink;
         short dblClk = 1; int s = 2, p = 7;
         events.DataHotSpot(ref dblClk, ref s, ref p);
