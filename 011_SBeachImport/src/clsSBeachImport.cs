@@ -644,7 +644,7 @@ namespace SBeachImport
             double dblDuneWidthAtTime = 0;
             double dblDuneWidthChange = 0;
             double dblDuneHeightChange = 0;
-            double dblPostStormDunelHeight = 0;
+            double dblPostStormDuneHeight = 0;
             double dblPreStormDuneHeight = 0;
             string strLCenter = "";
             string strHCenter = "";
@@ -706,7 +706,7 @@ namespace SBeachImport
                     intIndexOfIPS = IndexOfMaxAfterFPS(p_lstFinal, p_lstX, dblPositiveSlope);
                     // The post-storm crest is the highest final point at or landward of the index
                     // found by IndexOfMaxAfterFPS.
-                    dblPostStormDunelHeight = System.Linq.Enumerable.Max(System.Linq.Enumerable.Skip(p_lstFinal, intIndexOfIPS).ToList());
+                    dblPostStormDuneHeight = System.Linq.Enumerable.Max(System.Linq.Enumerable.Skip(p_lstFinal, intIndexOfIPS).ToList());
 
                     //test for nearshore bar buildup
                     if (dblPositiveSlope < double.Epsilon)
@@ -752,7 +752,7 @@ namespace SBeachImport
                         // Narrow berm
                         //now we will have to determine the berm width recession and the duen width recession
 
-                        if (dblPostStormDunelHeight < p_dblUplandElevation + dblDuneTolerance)
+                        if (dblPostStormDuneHeight < p_dblUplandElevation + dblDuneTolerance)
                         {
                             //The berm and dune are eroded and there will be no dune
                             dblDuneWidthChange = 0;
@@ -813,12 +813,12 @@ namespace SBeachImport
                             {
                                 // LB and refHeight start one dune allowance below the post- and
                                 // pre-storm crests.
-                                double LB = dblPostStormDunelHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth;
+                                double LB = dblPostStormDuneHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth;
                                 double refHeight = dblPreStormDuneHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth;
                                 // Consider narrow berm/dune
-                                if (!(dblPostStormDunelHeight >= clsGlobal.CalculatedDuneWidthElevation) && p_dblUplandElevation >= LB)
+                                if (!(dblPostStormDuneHeight >= clsGlobal.CalculatedDuneWidthElevation) && p_dblUplandElevation >= LB)
                                 {
-                                    LB = dblPostStormDunelHeight - dblDuneTolerance;
+                                    LB = dblPostStormDuneHeight - dblDuneTolerance;
                                     refHeight = dblPreStormDuneHeight - dblDuneTolerance;
                                 }
                                 // Both profiles are then measured at the same, lower of the two
@@ -831,7 +831,7 @@ namespace SBeachImport
                                 var li = FindLandWardDistance(refHeight, p_lstInitial, p_lstX);
                                 dblDuneWidthChange = ep - lp - (ei - li);
 
-                                dblDuneHeightChange = dblPostStormDunelHeight - dblPreStormDuneHeight;
+                                dblDuneHeightChange = dblPostStormDuneHeight - dblPreStormDuneHeight;
 
                                 // The dune toe is found by running from the landward crossing down
                                 // the dune slope to the upland elevation. Origins are both X[0],
@@ -899,20 +899,20 @@ namespace SBeachImport
                             }
                             else if (this.datFileMode == DatFileImportMode.CShore)
                             {
-                                dblDuneHeightChange = (dblPostStormDunelHeight - dblPreStormDuneHeight);
+                                dblDuneHeightChange = (dblPostStormDuneHeight - dblPreStormDuneHeight);
 
-                                double ep = FindShoreWardDistance(dblPostStormDunelHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth, p_lstFinal, p_lstX) - clsGlobal.AmountBelowDuneElevationToCalculateWidth / clsGlobal.InitialDuneSlope;
+                                double ep = FindShoreWardDistance(dblPostStormDuneHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth, p_lstFinal, p_lstX) - clsGlobal.AmountBelowDuneElevationToCalculateWidth / clsGlobal.InitialDuneSlope;
                                 double initialBermDistance;
 
                                 // shoreward of bare dune crest
-                                if (ep < clsGlobal.UplandWidth + (dblPostStormDunelHeight - p_dblUplandElevation) / clsGlobal.InitialDuneSlope)
+                                if (ep < clsGlobal.UplandWidth + (dblPostStormDuneHeight - p_dblUplandElevation) / clsGlobal.InitialDuneSlope)
                                 {
-                                    dblDuneWidthAtTime = ep - (dblPostStormDunelHeight - p_dblUplandElevation) / clsGlobal.InitialDuneSlope - clsGlobal.UplandWidth;
+                                    dblDuneWidthAtTime = ep - (dblPostStormDuneHeight - p_dblUplandElevation) / clsGlobal.InitialDuneSlope - clsGlobal.UplandWidth;
                                     dblDuneWidthChange = -dblLESwashZero;
                                 }
                                 else // not so shoreward
                                 {
-                                    var initialLBCLand = clsGlobal.UplandWidth + (dblPostStormDunelHeight - p_dblUplandElevation) / clsGlobal.InitialDuneSlope;
+                                    var initialLBCLand = clsGlobal.UplandWidth + (dblPostStormDuneHeight - p_dblUplandElevation) / clsGlobal.InitialDuneSlope;
                                     dblDuneWidthChange = ep - initialLBCLand - dblLESwashZero;
 
                                     dblDuneWidthAtTime = 0;
@@ -925,8 +925,8 @@ namespace SBeachImport
                             intStormResponseType = 0;
                         }
                     }
-                    else if (dblPostStormDunelHeight < clsGlobal.InitialBermElevation + clsGlobal.AmountBelowDuneElevationToCalculateWidth &&
-                               dblPostStormDunelHeight >= clsGlobal.InitialBermElevation - clsGlobal.AmountBelowBermElevationToCalculateWidth)
+                    else if (dblPostStormDuneHeight < clsGlobal.InitialBermElevation + clsGlobal.AmountBelowDuneElevationToCalculateWidth &&
+                               dblPostStormDuneHeight >= clsGlobal.InitialBermElevation - clsGlobal.AmountBelowBermElevationToCalculateWidth)
                     {
                         //this should be a predune profile so we will treat this profile as a predune profile
 
@@ -1000,7 +1000,7 @@ namespace SBeachImport
 
                         intStormResponseType = 2;
                     }
-                    else if (dblPostStormDunelHeight < clsGlobal.InitialBermElevation - clsGlobal.AmountBelowBermElevationToCalculateWidth)
+                    else if (dblPostStormDuneHeight < clsGlobal.InitialBermElevation - clsGlobal.AmountBelowBermElevationToCalculateWidth)
                     {
                         //this means the foreshore is on the kill list and there is no berm and no dune
 
@@ -1097,7 +1097,7 @@ namespace SBeachImport
                             // Wide berm: the dune is measured at the dune-width elevation when the
                             // post-storm crest still reaches it, otherwise one allowance below
                             // each crest.
-                            if (dblPostStormDunelHeight >= clsGlobal.CalculatedDuneWidthElevation)
+                            if (dblPostStormDuneHeight >= clsGlobal.CalculatedDuneWidthElevation)
                             {
                                 double dblPreStormReferenceDistance = FindShoreWardDistance(clsGlobal.CalculatedDuneWidthElevation, p_lstInitial, p_lstX);
                                 double dblLandWardBermLBCpre = FindLandWardDistance(clsGlobal.CalculatedDuneWidthElevation, p_lstInitial, p_lstX);
@@ -1110,20 +1110,20 @@ namespace SBeachImport
                                 {
                                     dblDuneWidthChange = 0 - temp;
                                 }
-                                double dblShoreWardBermLBCpre = FindShoreWardDistance(clsGlobal.CalculatedBermWidthElevation, p_lstFinal, p_lstX);
-                                double dblShoreWardBermLBCpost2 = FindShoreWardDistance(clsGlobal.CalculatedBermWidthElevation, p_lstInitial, p_lstX);
-                                dblBermWidthChange = dblShoreWardBermLBCpre - dblShoreWardBermLBCpost2;
-                                dblDuneHeightChange = dblPostStormDunelHeight - dblPreStormDuneHeight;
+                                double dblShoreWardBermFinal = FindShoreWardDistance(clsGlobal.CalculatedBermWidthElevation, p_lstFinal, p_lstX);
+                                double dblShoreWardBermInitial = FindShoreWardDistance(clsGlobal.CalculatedBermWidthElevation, p_lstInitial, p_lstX);
+                                dblBermWidthChange = dblShoreWardBermFinal - dblShoreWardBermInitial;
+                                dblDuneHeightChange = dblPostStormDuneHeight - dblPreStormDuneHeight;
                                 dblDuneWidthAtTime = 0;
                             }
                             else
                             {
-                                double dblPostStormReferenceDistance = FindShoreWardDistance(dblPostStormDunelHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth, p_lstFinal, p_lstX);
+                                double dblPostStormReferenceDistance = FindShoreWardDistance(dblPostStormDuneHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth, p_lstFinal, p_lstX);
                                 double dblPSRD = FindShoreWardDistance(dblPreStormDuneHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth, p_lstInitial, p_lstX);
                                 // The landward search starts five cells seaward of the post-storm
                                 // crest index; it needs intIndexOfIPS of at least 5 to stay in
                                 // range.
-                                double dblLandWardBermLBCpost = FindLandWardDistance(dblPostStormDunelHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth, p_lstFinal, p_lstX, intIndexOfIPS - 5);
+                                double dblLandWardBermLBCpost = FindLandWardDistance(dblPostStormDuneHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth, p_lstFinal, p_lstX, intIndexOfIPS - 5);
                                 double dblPLBCLPre = FindLandWardDistance(dblPreStormDuneHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth, p_lstInitial, p_lstX);
                                 dblDuneWidthChange = dblPostStormReferenceDistance - dblLandWardBermLBCpost - (dblPSRD - dblPLBCLPre);
                                 //check for berm elevation that is below MHW
@@ -1132,16 +1132,16 @@ namespace SBeachImport
                                 {
                                     dblDuneWidthChange = 0 - temp;
                                 }
-                                dblDuneHeightChange = dblPostStormDunelHeight - dblPreStormDuneHeight;
+                                dblDuneHeightChange = dblPostStormDuneHeight - dblPreStormDuneHeight;
                                 double dblShoreWardBermLBC1 = FindShoreWardDistance(clsGlobal.CalculatedBermWidthElevation, p_lstFinal, p_lstX);
                                 double dblShoreWardBermLBC2 = FindShoreWardDistance(clsGlobal.CalculatedBermWidthElevation, p_lstInitial, p_lstX);
                                 dblBermWidthChange = dblShoreWardBermLBC1 - dblShoreWardBermLBC2;
 
-                                double dblW = dblLandWardBermLBCpost - (dblPostStormDunelHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth - p_dblUplandElevation) / clsGlobal.InitialDuneSlope;
-                                var dblYYY = p_lstX[0];
-                                var dblZ = dblPLBCLPre - (dblPreStormDuneHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth - p_dblUplandElevation) / clsGlobal.InitialDuneSlope;
-                                var dblXXX = p_lstX[0];
-                                dblDuneWidthAtTime = dblW - dblYYY - (dblZ - dblXXX);
+                                double dblPostStormDuneToe = dblLandWardBermLBCpost - (dblPostStormDuneHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth - p_dblUplandElevation) / clsGlobal.InitialDuneSlope;
+                                var dblPostStormOrigin = p_lstX[0];
+                                var dblPreStormDuneToe = dblPLBCLPre - (dblPreStormDuneHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth - p_dblUplandElevation) / clsGlobal.InitialDuneSlope;
+                                var dblPreStormOrigin = p_lstX[0];
+                                dblDuneWidthAtTime = dblPostStormDuneToe - dblPostStormOrigin - (dblPreStormDuneToe - dblPreStormOrigin);
                                 // Recessions smaller than one unit are stored as zero.
                                 if (dblDuneWidthAtTime > -1)
                                 {
@@ -1154,10 +1154,10 @@ namespace SBeachImport
                         {
                             double temp = Convert.ToDouble(strLCenter);
                             dblDuneWidthAtTime = 0;
-                            double ep = FindShoreWardDistance(dblPostStormDunelHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth, p_lstFinal, p_lstX) - clsGlobal.AmountBelowDuneElevationToCalculateWidth / clsGlobal.InitialDuneSlope;
-                            var lp = clsGlobal.UplandWidth + (dblPostStormDunelHeight - p_dblUplandElevation) / clsGlobal.InitialDuneSlope;
+                            double ep = FindShoreWardDistance(dblPostStormDuneHeight - clsGlobal.AmountBelowDuneElevationToCalculateWidth, p_lstFinal, p_lstX) - clsGlobal.AmountBelowDuneElevationToCalculateWidth / clsGlobal.InitialDuneSlope;
+                            var lp = clsGlobal.UplandWidth + (dblPostStormDuneHeight - p_dblUplandElevation) / clsGlobal.InitialDuneSlope;
                             dblDuneWidthChange = ep - lp - temp;
-                            dblDuneHeightChange = dblPostStormDunelHeight - dblPreStormDuneHeight;
+                            dblDuneHeightChange = dblPostStormDuneHeight - dblPreStormDuneHeight;
                             var ei = FindShoreWardDistance(clsGlobal.InitialBermElevation - clsGlobal.AmountBelowBermElevationToCalculateWidth, p_lstFinal, p_lstX) - clsGlobal.AmountBelowBermElevationToCalculateWidth / clsGlobal.InitialForeshoreSlope;
                             var li = FindShoreWardDistance(clsGlobal.InitialBermElevation - clsGlobal.AmountBelowBermElevationToCalculateWidth, p_lstInitial, p_lstX) - clsGlobal.AmountBelowBermElevationToCalculateWidth / clsGlobal.InitialForeshoreSlope;
                             dblBermWidthChange = ei - li;
@@ -1183,11 +1183,11 @@ namespace SBeachImport
                     if (p_lstXX[0] < double.Epsilon)
                     {
                         int safeLocationToModifyArrays;
-                        if (dblPostStormDunelHeight > p_dblUplandElevation + clsGlobal.AmountBelowBermElevationToCalculateWidth / 5)
+                        if (dblPostStormDuneHeight > p_dblUplandElevation + clsGlobal.AmountBelowBermElevationToCalculateWidth / 5)
                         {
                             // This is the index of the first point equal to the post-storm crest
                             // height; -1 if the exact value is not found.
-                            safeLocationToModifyArrays = p_lstFinal.IndexOf(dblPostStormDunelHeight);
+                            safeLocationToModifyArrays = p_lstFinal.IndexOf(dblPostStormDuneHeight);
                         }
                         else
                         {
@@ -1444,8 +1444,8 @@ namespace SBeachImport
             }
             // Profile type numbers 1, 2 and 3 are erosion, water level plus setup, and wave
             // height, as used by the three save methods.
-            int intStromResponseProfileTypeId = this.RetrieveStormResponseProfileType(1);
-            int intStormResponseProfileDescriptionId = this.CreateStormResponseDescriptionEntry(p_intStormResponseId, p_strProfileName, intStromResponseProfileTypeId);
+            int intStormResponseProfileTypeId = this.RetrieveStormResponseProfileType(1);
+            int intStormResponseProfileDescriptionId = this.CreateStormResponseDescriptionEntry(p_intStormResponseId, p_strProfileName, intStormResponseProfileTypeId);
             this.SaveProfile(lstThinX, lstThinY, intStormResponseProfileDescriptionId);
         }
 
@@ -1472,8 +1472,8 @@ namespace SBeachImport
             Thin(0.15, p_lstWaveHeight, p_lstWaveHeightX, lstThinWaveX, lstThinWave);
 
             //INSERT MAX WAVE HEIGHT PROFILE INTO TABLE STORMRESPONSEPROFILE
-            int intStromResponseProfileTypeId = this.RetrieveStormResponseProfileType(3);
-            int intStormResponseProfileDescriptionId = this.CreateStormResponseDescriptionEntry(p_intStormResponseId, p_strProfileName, intStromResponseProfileTypeId);
+            int intStormResponseProfileTypeId = this.RetrieveStormResponseProfileType(3);
+            int intStormResponseProfileDescriptionId = this.CreateStormResponseDescriptionEntry(p_intStormResponseId, p_strProfileName, intStormResponseProfileTypeId);
             this.SaveProfile(lstThinWaveX, lstThinWave, intStormResponseProfileDescriptionId);
         }
 
@@ -1501,8 +1501,8 @@ namespace SBeachImport
             Thin(0.15, lstWaveSetup, lstWaveSetupX, lstThinWaveSetupX, lstThinWaveSetup);
 
             //INSERT MAX WATER ELEVATION PLUS SETUP PROFILE INTO TABLE STORMRESPONSEPROFILE
-            int intStromResponseProfileTypeId = this.RetrieveStormResponseProfileType(2);
-            int intStormResponseProfileDescriptionId = this.CreateStormResponseDescriptionEntry(p_intStormResponseId, p_strProfileName, intStromResponseProfileTypeId);
+            int intStormResponseProfileTypeId = this.RetrieveStormResponseProfileType(2);
+            int intStormResponseProfileDescriptionId = this.CreateStormResponseDescriptionEntry(p_intStormResponseId, p_strProfileName, intStormResponseProfileTypeId);
             this.SaveProfile(lstThinWaveSetupX, lstThinWaveSetup, intStormResponseProfileDescriptionId);
         }
 
