@@ -726,8 +726,7 @@ namespace Infragistics.Win.UltraWinEditors
 		{
 			// True is the initial AllowEmpty value, so this serializes only when AllowEmpty is
 			// false.
-			bool ignored = true;
-			return !(this.allowEmpty == ignored);
+			return !this.allowEmpty;
 		}
 		#endregion ShouldSerializeAllowEmpty
 

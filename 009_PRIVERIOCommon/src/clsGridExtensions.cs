@@ -284,7 +284,7 @@ namespace PRIVERIO.Common
         private void CopyFromGrid(UltraGrid ugGrid)
         {
             //***Setup Local Variables***
-            long intRowCount = 0;
+            long intCellCount = 0;
             // The starting value is long.MaxValue so that the first selected cell always becomes
             // the minimum. An empty selection never reaches the comparison.
             long intMinCol = long.MaxValue;     //Needed for proper tab positioning 
@@ -306,8 +306,8 @@ namespace PRIVERIO.Common
                     foreach (UltraGridCell activeCell in ugGrid.Selected.Cells)
                     {
                         //***Save selected cell row and column index in object array
-                        oCellData[intRowCount] = new clsCellData();
-                        oCellData[intRowCount].rowIndex = activeCell.Row.Index;
+                        oCellData[intCellCount] = new clsCellData();
+                        oCellData[intCellCount].rowIndex = activeCell.Row.Index;
                         //***Determine if preceeding columns exist ********************
                         intPreceedingGroupCols = 0;
                         // With column groups, the group's columns are added ahead of the column's
@@ -322,23 +322,23 @@ namespace PRIVERIO.Common
                             }
                         }
                         //***determine index for preceeding columns and current column
-                        oCellData[intRowCount].ColIndex = activeCell.Column.Header.VisiblePosition + intPreceedingGroupCols;
+                        oCellData[intCellCount].ColIndex = activeCell.Column.Header.VisiblePosition + intPreceedingGroupCols;
                         // Type names are compared as strings. "Decimal" never equals
                         // Type.ToString() output, which is "System.Decimal", so decimal cells fall
                         // through and keep a null Text.
                         switch (activeCell.Column.DataType.ToString())
                         {
                             case "System.String":
-                                oCellData[intRowCount].Text = activeCell.Value.ToString();
+                                oCellData[intCellCount].Text = activeCell.Value.ToString();
                                 break;
                             case "Decimal":
                                 Decimal decCellValue = (Decimal)activeCell.Value;
-                                oCellData[intRowCount].Text = decCellValue.ToString();
+                                oCellData[intCellCount].Text = decCellValue.ToString();
                                 break;
                             case "System.Int32":
                                 if (activeCell.Column.ValueList != null)
                                 {
-                                    oCellData[intRowCount].Text = activeCell.Text;
+                                    oCellData[intCellCount].Text = activeCell.Text;
                                     break;
                                 }
                                 // A DBNull integer cell leaves Text null. When the clipboard line
@@ -348,32 +348,32 @@ namespace PRIVERIO.Common
                                 {
                                     break;
                                 }
-                                oCellData[intRowCount].Text = ((System.Int32)(activeCell.Value)).ToString();
+                                oCellData[intCellCount].Text = ((System.Int32)(activeCell.Value)).ToString();
                                 break;
                             case "System.Int16":
                                 Int16 int16 = (System.Int16)activeCell.Value;
-                                oCellData[intRowCount].Text = int16.ToString();
+                                oCellData[intCellCount].Text = int16.ToString();
                                 break;
                             case "System.Double":
                                 System.Double dblCellValue = (System.Double)activeCell.Value;
-                                oCellData[intRowCount].Text = dblCellValue.ToString();
+                                oCellData[intCellCount].Text = dblCellValue.ToString();
                                 break;
                             case "System.Boolean":
-                                oCellData[intRowCount].Text = ((System.Boolean)activeCell.Value).ToString();
+                                oCellData[intCellCount].Text = ((System.Boolean)activeCell.Value).ToString();
                                 break;
                             case "System.DateTime":
-                                oCellData[intRowCount].Text = ((System.DateTime)activeCell.Value).ToString();
+                                oCellData[intCellCount].Text = ((System.DateTime)activeCell.Value).ToString();
                                 break;
                             case "System.Single":
-                                oCellData[intRowCount].Text = ((System.Single)activeCell.Value).ToString();
+                                oCellData[intCellCount].Text = ((System.Single)activeCell.Value).ToString();
                                 break;
                         }
                         //***Save Min and Max Column Indexes
-                        if (oCellData[intRowCount].ColIndex < intMinCol)
-                            intMinCol = oCellData[intRowCount].ColIndex;
-                        if (oCellData[intRowCount].ColIndex > intMaxCol)
-                            intMaxCol = oCellData[intRowCount].ColIndex;
-                        intRowCount += 1;
+                        if (oCellData[intCellCount].ColIndex < intMinCol)
+                            intMinCol = oCellData[intCellCount].ColIndex;
+                        if (oCellData[intCellCount].ColIndex > intMaxCol)
+                            intMaxCol = oCellData[intCellCount].ColIndex;
+                        intCellCount += 1;
                     }
                     // Cells are sorted so that each source row's cells come out together and in
                     // column order. The per-row rebuild below depends on that order: a change of
@@ -468,10 +468,10 @@ namespace PRIVERIO.Common
                                     }
                                 }
                                 //***Save selected cell row and column index in object array
-                                oCellData[intRowCount] = new clsCellData();
-                                oCellData[intRowCount].rowIndex = cell.Row.Index;
+                                oCellData[intCellCount] = new clsCellData();
+                                oCellData[intCellCount].rowIndex = cell.Row.Index;
                                 //***determine index for preceeding columns and current column
-                                oCellData[intRowCount].ColIndex = cell.Column.Header.VisiblePosition + intPreceedingGroupCols;
+                                oCellData[intCellCount].ColIndex = cell.Column.Header.VisiblePosition + intPreceedingGroupCols;
                                 // DBNull cells still get an entry with null Text. They keep their
                                 // place in the tab layout as an empty field.
                                 if (cell.Value != DBNull.Value)
@@ -479,16 +479,16 @@ namespace PRIVERIO.Common
                                     switch (cell.Column.DataType.ToString())
                                     {
                                         case "System.String":
-                                            oCellData[intRowCount].Text = ((System.String)cell.Value).ToString();
+                                            oCellData[intCellCount].Text = ((System.String)cell.Value).ToString();
                                             break;
                                         case "Decimal":
                                             Decimal decCellValue = (Decimal)cell.Value;
-                                            oCellData[intRowCount].Text = decCellValue.ToString();
+                                            oCellData[intCellCount].Text = decCellValue.ToString();
                                             break;
                                         case "System.Int32":
                                             if (cell.Column.ValueList != null)
                                             {
-                                                oCellData[intRowCount].Text = cell.Text;
+                                                oCellData[intCellCount].Text = cell.Text;
                                                 break;
                                             }
                                             if (cell.Value == DBNull.Value)
@@ -496,12 +496,12 @@ namespace PRIVERIO.Common
                                                 break;
                                             }
                                             Int32 int32 = ((System.Int32)(cell.Value));
-                                            oCellData[intRowCount].Text = int32.ToString();
+                                            oCellData[intCellCount].Text = int32.ToString();
                                             break;
                                         case "System.Int16":
                                             if (cell.Column.ValueList != null)
                                             {
-                                                oCellData[intRowCount].Text = cell.Text;
+                                                oCellData[intCellCount].Text = cell.Text;
                                                 break;
                                             }
                                             if (cell.Value == DBNull.Value)
@@ -509,29 +509,29 @@ namespace PRIVERIO.Common
                                                 break;
                                             }
                                             Int16 int16 = ((System.Int16)(cell.Value));
-                                            oCellData[intRowCount].Text = int16.ToString();
+                                            oCellData[intCellCount].Text = int16.ToString();
                                             break;
                                         case "System.Double":
                                             Double dblCellValue = (Double)cell.Value;
-                                            oCellData[intRowCount].Text = dblCellValue.ToString();
+                                            oCellData[intCellCount].Text = dblCellValue.ToString();
                                             break;
                                         case "System.Boolean":
-                                            oCellData[intRowCount].Text = ((System.Boolean)cell.Value).ToString();
+                                            oCellData[intCellCount].Text = ((System.Boolean)cell.Value).ToString();
                                             break;
                                         case "System.DateTime":
-                                            oCellData[intRowCount].Text = ((System.DateTime)cell.Value).ToString();
+                                            oCellData[intCellCount].Text = ((System.DateTime)cell.Value).ToString();
                                             break;
                                         case "System.Single":
-                                            oCellData[intRowCount].Text = ((System.Single)cell.Value).ToString();
+                                            oCellData[intCellCount].Text = ((System.Single)cell.Value).ToString();
                                             break;
                                     }
                                 }
                                 //***Save Min and Max Column Indexes
-                                if (oCellData[intRowCount].ColIndex < intMinCol)
-                                    intMinCol = oCellData[intRowCount].ColIndex;
-                                if (oCellData[intRowCount].ColIndex > intMaxCol)
-                                    intMaxCol = oCellData[intRowCount].ColIndex;
-                                intRowCount += 1;
+                                if (oCellData[intCellCount].ColIndex < intMinCol)
+                                    intMinCol = oCellData[intCellCount].ColIndex;
+                                if (oCellData[intCellCount].ColIndex > intMaxCol)
+                                    intMaxCol = oCellData[intCellCount].ColIndex;
+                                intCellCount += 1;
                             }
                         }
                     }
@@ -820,13 +820,13 @@ namespace PRIVERIO.Common
                 {
                     chrDelim = '\t';
                     string clipString = (string)dObj.GetData("System.String");
-                    byte[] bytes = System.Text.Encoding.UTF8.GetBytes((string)clipString);
+                    byte[] bytes = System.Text.Encoding.UTF8.GetBytes(clipString);
                     ms = new MemoryStream(bytes.GetUpperBound(0) + 1);
                     ms.Write(bytes, 0, bytes.GetUpperBound(0) + 1);
                     ms.Position = 0;
                 }
                 //***Identify Starting row and point
-                sr = new StreamReader((Stream)ms);
+                sr = new StreamReader(ms);
                 cell = ugGrid.ActiveCell;
                 if (cell == null)
                 {

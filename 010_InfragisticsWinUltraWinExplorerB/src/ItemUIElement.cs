@@ -18,7 +18,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
 		/// Set by OnMouseEnter and OnMouseLeave. It drives highlighting and the pressed look.
 		/// </summary>
 		bool isMouseOver		= false;
-		System.Windows.Forms.MouseButtons lastButtonDown = (MouseButtons)0;
+		System.Windows.Forms.MouseButtons lastButtonDown = MouseButtons.None;
 
 		#endregion Member Variables
 

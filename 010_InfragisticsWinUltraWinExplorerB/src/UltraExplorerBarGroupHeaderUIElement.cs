@@ -560,7 +560,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
 
             // The width left after the image and expansion button, worked out from the group's
             // settings.
-            int parentWithImageOffset	=  UltraExplorerBarUtility.GetWidthAvailableForHeaderText( 
+            int textWidth	=  UltraExplorerBarUtility.GetWidthAvailableForHeaderText( 
                 Group,
                 groupRect.Width,
                 ref appData); 
@@ -568,7 +568,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
             int left = GetTextElementLeft(ref appData);
 
             textElement.Rect = new Rectangle(left,
-                top, parentWithImageOffset, height);
+                top, textWidth, height);
 
             this.AdjustHeightForMaxLines( ref textElement );
 
@@ -741,7 +741,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
             // Get values
             Rectangle groupRect = this.RectInsideBorders;
 
-            int buttonRight	 = groupRect.Right
+            int buttonLeft	 = groupRect.Right
                 -ExplorerBar.Metrics.Header.ExpandButtonPadding.Right
                 -ExplorerBar.Metrics.Header.ExpandButtonSize.Width;
 
@@ -749,7 +749,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
             // division drops the half pixel.
             int buttonTop    = groupRect.Top + (groupRect.Height - ExplorerBar.Metrics.Header.ExpandButtonSize.Height)/2;
 
-            expansionButtonElement.Rect = new Rectangle( buttonRight, buttonTop,
+            expansionButtonElement.Rect = new Rectangle( buttonLeft, buttonTop,
                 ExplorerBar.Metrics.Header.ExpandButtonSize.Width, ExplorerBar.Metrics.Header.ExpandButtonSize.Height);
         }		
         

@@ -959,7 +959,7 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 			{
 				if ( HasCurrentValue )
 				{
-					return (CalculatorButton)((ArrayList)this.ButtonArrayList)[0];
+					return (CalculatorButton)this.ButtonArrayList[0];
 				}
 				else
 				{
@@ -971,11 +971,11 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 			{
 				if ( HasCurrentValue )
 				{
-					((ArrayList)this.ButtonArrayList)[0] = value;
+					this.ButtonArrayList[0] = value;
 				}
 				else
 				{
-					((ArrayList)this.ButtonArrayList).Insert( 0, value );
+					this.ButtonArrayList.Insert( 0, value );
 				}
 			}
 		}
@@ -992,7 +992,7 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 			{
 				if ( ListHasOperator )
 				{
-					return (CalculatorButton)((ArrayList)this.ButtonArrayList)[1];
+					return (CalculatorButton)this.ButtonArrayList[1];
 				}
 				else
 				{
@@ -1006,9 +1006,9 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 				{
 					for ( int i = 0; i < this.ButtonArrayList.Count; i++ )
 					{
-						if ( ((CalculatorButton)((ArrayList)this.ButtonArrayList)[i]).Type == CalculatorButtonType.Operator )
+						if ( ((CalculatorButton)this.ButtonArrayList[i]).Type == CalculatorButtonType.Operator )
 						{
-							((ArrayList)this.ButtonArrayList)[i] = value;
+							this.ButtonArrayList[i] = value;
 							return;
 						}
 					}
@@ -1027,7 +1027,7 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 			{
 				if ( HasPreviousValue )
 				{
-					return (CalculatorButton)((ArrayList)this.ButtonArrayList)[2];
+					return (CalculatorButton)this.ButtonArrayList[2];
 				}
 				else
 				{
@@ -1039,11 +1039,11 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 			{
 				if ( HasCurrentValue )
 				{
-					((ArrayList)this.ButtonArrayList)[2] = value;
+					this.ButtonArrayList[2] = value;
 				}
 				else
 				{
-					((ArrayList)this.ButtonArrayList).Insert( 2, value );
+					this.ButtonArrayList.Insert( 2, value );
 				}
 			}
 		}
@@ -1054,9 +1054,9 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 		{
 			get
 			{
-				if ( ((ArrayList)this.ButtonArrayList).Count > 0 )
+				if ( this.ButtonArrayList.Count > 0 )
 				{
-					if ( ((CalculatorButton)((ArrayList)this.ButtonArrayList)[0]).Type == CalculatorButtonType.Numeric )
+					if ( ((CalculatorButton)this.ButtonArrayList[0]).Type == CalculatorButtonType.Numeric )
 					{
 						return true;
 					}
@@ -1077,7 +1077,7 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 				int hasValueCounted = 0;
 				for ( int i = 0; i < this.ButtonArrayList.Count; i++ )
 				{
-					if ( ((CalculatorButton)((ArrayList)this.ButtonArrayList)[i]).Type == CalculatorButtonType.Numeric )
+					if ( ((CalculatorButton)this.ButtonArrayList[i]).Type == CalculatorButtonType.Numeric )
 					{
 						hasValueCounted++;
 						if ( hasValueCounted == 2 )
@@ -1098,7 +1098,7 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 			{
 				for ( int i = 0; i < this.ButtonArrayList.Count; i++ )
 				{
-					if ( ((CalculatorButton)((ArrayList)this.ButtonArrayList)[i]).Type == CalculatorButtonType.Operator )
+					if ( ((CalculatorButton)this.ButtonArrayList[i]).Type == CalculatorButtonType.Operator )
 					{
 						return true;
 					}
@@ -1138,7 +1138,7 @@ namespace Infragistics.Win.UltraWinEditors.UltraWinCalc
 
 			if ( ! onDefaultCalculationfail.Cancel )
 			{
-				this.errorText = ((OnDefaultCalculationFailEventArgs)onDefaultCalculationfail).ErrMsg;
+				this.errorText = onDefaultCalculationfail.ErrMsg;
 
 			}
 			else
