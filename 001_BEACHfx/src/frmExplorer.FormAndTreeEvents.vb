@@ -155,7 +155,7 @@ Partial Public Class frmExplorer
             Me.Cursor = Cursors.WaitCursor
 
             'Initialize the string items for the scenario form
-            InitializeScenariComboBoxes()
+            InitializeScenarioComboBoxes()
 
             'Initialize the parts of the projects explorer that comes from db
             Call modProjectManager.InitializeExplorerDisplay()
@@ -176,7 +176,7 @@ Partial Public Class frmExplorer
     End Sub
 
     'Initialize the objects holding list options in the scenario form
-    Private Sub InitializeScenariComboBoxes()
+    Private Sub InitializeScenarioComboBoxes()
         Try
 
             'Event Output List

@@ -54,7 +54,7 @@ Partial Public Class frmExplorer
                 ElseIf TypeOf e.NewValue Is Integer OrElse TypeOf e.NewValue Is Short Then
                     ' For numeric entries the cell's display text is looked up, not the number
                     ' itself.
-                    e.Cell.ValueListResolved.GetValue(CStr(e.Cell.Text), intIndex)
+                    e.Cell.ValueListResolved.GetValue(e.Cell.Text, intIndex)
 
                     If intIndex = -1 Then
                         MsgBox("The value you attempted to enter is not present in the drop down list and cannot be inserted.", CType(MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, MsgBoxStyle), "Invalid Entry")

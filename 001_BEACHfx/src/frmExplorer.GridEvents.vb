@@ -28,10 +28,9 @@ Partial Public Class frmExplorer
 
         Try
             If connectToData(adoConn, "") Then
-                Dim adoGrid As Infragistics.Win.UltraWinGrid.UltraGrid = Me.ugDataGrid
                 ' The Tag is split on "|", and only the first part picks the cleanup. Types
                 ' without a case here need no cleanup and fall through to the refresh.
-                Dim astrTags() As String = CStr(adoGrid.Tag).Split("|")
+                Dim astrTags() As String = CStr(Me.ugDataGrid.Tag).Split("|")
 
                 boolBlankRowSelected = False
 
@@ -275,7 +274,7 @@ Partial Public Class frmExplorer
     Private Sub ugDataGrid_BeforeRowUpdate(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.CancelableRowEventArgs) Handles ugDataGrid.BeforeRowUpdate
         Dim astrTags() As String = Nothing
         Dim strTags As String = ""
-        Dim agrdSender As Infragistics.Win.UltraWinGrid.UltraGridRow = Nothing
+        Dim rowActive As Infragistics.Win.UltraWinGrid.UltraGridRow = Nothing
         Dim tblDataTable As DataTable = Nothing
         Dim strSQLStatement As String = ""
         Dim dbConn As OleDbConnection = Nothing
@@ -287,10 +286,10 @@ Partial Public Class frmExplorer
         Dim dblColumnNameMostLikely As Double = 0.0
         Dim dblColumnNameMax As Double = 0.0
         Dim dblXValue As Double = 0.0
-        Dim stpSender As Infragistics.Win.UltraWinGrid.UltraGridCell = Nothing
-        Dim stcSender2 As Infragistics.Win.UltraWinGrid.UltraGridCell = Nothing
-        Dim stcSender3 As Infragistics.Win.UltraWinGrid.UltraGridCell = Nothing
-        Dim stpSenderX As Infragistics.Win.UltraWinGrid.UltraGridCell = Nothing
+        Dim cellMin As Infragistics.Win.UltraWinGrid.UltraGridCell = Nothing
+        Dim cellMostLikely As Infragistics.Win.UltraWinGrid.UltraGridCell = Nothing
+        Dim cellMax As Infragistics.Win.UltraWinGrid.UltraGridCell = Nothing
+        Dim cellX As Infragistics.Win.UltraWinGrid.UltraGridCell = Nothing
         'A boolean flag indicating whether a data element was new and entered into the database
         Dim bolDENewlyInserted As Boolean = False
         Dim strColumnNameRoot As String = ""
@@ -309,7 +308,7 @@ Partial Public Class frmExplorer
             If connectToData(dbConn, "") = True Then
 
                 If CType(sender, Infragistics.Win.UltraWinGrid.UltraGrid).ActiveRow Is Nothing = False Then
-                    agrdSender = CType(sender, Infragistics.Win.UltraWinGrid.UltraGrid).ActiveRow
+                    rowActive = CType(sender, Infragistics.Win.UltraWinGrid.UltraGrid).ActiveRow
 
                     ' The table name and the key column name are stored as extended properties on
                     ' the first column of the bound table.
@@ -328,34 +327,34 @@ Partial Public Class frmExplorer
                         ' This compares the whole Tag, so it matches only when the Tag carries no
                         ' "|" part.
                         If strTags = "DamageFunctions" Then
-                            stpSenderX = agrdSender.Cells("X")
+                            cellX = rowActive.Cells("X")
                             ' Blank cells count as 0, both for the order check and in the values
                             ' saved.
-                            dblXValue = IIf(IsDBNull(stpSenderX.Value), 0, stpSenderX.Value)
+                            dblXValue = IIf(IsDBNull(cellX.Value), 0, cellX.Value)
 
-                            stpSender = agrdSender.Cells(strColumnNameRoot & "Min")
-                            dblColumnNameMin = IIf(IsDBNull(stpSender.Value), 0, stpSender.Value)
+                            cellMin = rowActive.Cells(strColumnNameRoot & "Min")
+                            dblColumnNameMin = IIf(IsDBNull(cellMin.Value), 0, cellMin.Value)
 
-                            stcSender2 = agrdSender.Cells(strColumnNameRoot & "MostLikely")
-                            dblColumnNameMostLikely = IIf(IsDBNull(stcSender2.Value), 0, stcSender2.Value)
+                            cellMostLikely = rowActive.Cells(strColumnNameRoot & "MostLikely")
+                            dblColumnNameMostLikely = IIf(IsDBNull(cellMostLikely.Value), 0, cellMostLikely.Value)
 
-                            stcSender3 = agrdSender.Cells(strColumnNameRoot & "Max")
-                            dblColumnNameMax = IIf(IsDBNull(stcSender3.Value), 0, stcSender3.Value)
+                            cellMax = rowActive.Cells(strColumnNameRoot & "Max")
+                            dblColumnNameMax = IIf(IsDBNull(cellMax.Value), 0, cellMax.Value)
                         Else
-                            stpSender = agrdSender.Cells(strColumnNameRoot & "P1")
-                            dblColumnNameMin = IIf(IsDBNull(stpSender.Value), 0, stpSender.Value)
+                            cellMin = rowActive.Cells(strColumnNameRoot & "P1")
+                            dblColumnNameMin = IIf(IsDBNull(cellMin.Value), 0, cellMin.Value)
 
-                            stcSender2 = agrdSender.Cells(strColumnNameRoot & "P2")
-                            dblColumnNameMostLikely = IIf(IsDBNull(stcSender2.Value), 0, stcSender2.Value)
+                            cellMostLikely = rowActive.Cells(strColumnNameRoot & "P2")
+                            dblColumnNameMostLikely = IIf(IsDBNull(cellMostLikely.Value), 0, cellMostLikely.Value)
 
-                            stcSender3 = agrdSender.Cells(strColumnNameRoot & "P3")
-                            dblColumnNameMax = IIf(IsDBNull(stcSender3.Value), 0, stcSender3.Value)
+                            cellMax = rowActive.Cells(strColumnNameRoot & "P3")
+                            dblColumnNameMax = IIf(IsDBNull(cellMax.Value), 0, cellMax.Value)
                         End If
 
                         ' Example: 2, 5, 9 passes and 2, 1, 9 fails. Blank, 5, 9 passes and is
                         ' saved as 0, 5, 9. Equal values such as 4, 4, 4 pass.
                         If dblColumnNameMin <= dblColumnNameMostLikely And dblColumnNameMostLikely <= dblColumnNameMax Then
-                            If IsDBNull(agrdSender.Cells(strPrimaryKey).Value) = False Then
+                            If IsDBNull(rowActive.Cells(strPrimaryKey).Value) = False Then
                                 If strTags = "DamageFunctions" Then
                                     ' For damage functions the UPDATE always writes X, YMin,
                                     ' YMostLikely and YMax. The cell values were read using the
@@ -382,7 +381,7 @@ Partial Public Class frmExplorer
                                 dbComm.Parameters.AddWithValue("@Min", dblColumnNameMin)
                                 dbComm.Parameters.AddWithValue("@MostLikely", dblColumnNameMostLikely)
                                 dbComm.Parameters.AddWithValue("@Max", dblColumnNameMax)
-                                dbComm.Parameters.AddWithValue("@Key", agrdSender.Cells(strPrimaryKey).Value)
+                                dbComm.Parameters.AddWithValue("@Key", rowActive.Cells(strPrimaryKey).Value)
                                 dbComm.ExecuteNonQuery()
                                 ' A root is removed only after its values reach the database, so a
                                 ' cancelled row keeps its pending roots for the next attempt.
@@ -394,7 +393,7 @@ Partial Public Class frmExplorer
                                 If InsertNewObjectRecordIntoGrid(tblDataTable, _
                                    strTableName, _
                                    strPrimaryKey, _
-                                   agrdSender, _
+                                   rowActive, _
                                    dbConn, _
                                    astrTags) = False Then
                                     ' A failed insert cancels the row update and leaves the
@@ -422,7 +421,7 @@ Partial Public Class frmExplorer
                                 dbComm.Parameters.AddWithValue("@Min", dblColumnNameMin)
                                 dbComm.Parameters.AddWithValue("@MostLikely", dblColumnNameMostLikely)
                                 dbComm.Parameters.AddWithValue("@Max", dblColumnNameMax)
-                                dbComm.Parameters.AddWithValue("@Key", agrdSender.Cells(strPrimaryKey).Value)
+                                dbComm.Parameters.AddWithValue("@Key", rowActive.Cells(strPrimaryKey).Value)
                                 dbComm.ExecuteNonQuery()
                                 alDistributionColsToCheck.RemoveAt(intCounter)
                                 'A change has been made in the database so the graph may also be in need of refresh
@@ -433,14 +432,14 @@ Partial Public Class frmExplorer
                             If strTags = "DamageFunctions" Then
                                 ' The message names the Y columns whatever the root.
                                 MsgBox("YMin must be <= YMostLikely and YMostLikely must be <= YMax.  Values not entered.", MsgBoxStyle.Exclamation, "Invalid Data Entry")
-                                agrdSender.Cells("YMin").Selected = True
-                                agrdSender.Cells("YMostLikely").Selected = True
-                                agrdSender.Cells("YMax").Selected = True
+                                rowActive.Cells("YMin").Selected = True
+                                rowActive.Cells("YMostLikely").Selected = True
+                                rowActive.Cells("YMax").Selected = True
                             Else
                                 MsgBox(strColumnNameRoot + "P1 must be <= " + strColumnNameRoot + "P2 and " + strColumnNameRoot + "P2 must be <= " + strColumnNameRoot + "P3.  Data not saved.", MsgBoxStyle.Exclamation, "Invalid Data Entry")
-                                agrdSender.Cells(strColumnNameRoot + "P1").Selected = True
-                                agrdSender.Cells(strColumnNameRoot + "P2").Selected = True
-                                agrdSender.Cells(strColumnNameRoot + "P3").Selected = True
+                                rowActive.Cells(strColumnNameRoot + "P1").Selected = True
+                                rowActive.Cells(strColumnNameRoot + "P2").Selected = True
+                                rowActive.Cells(strColumnNameRoot + "P3").Selected = True
                             End If
 
                             ' Cancelling keeps the row's edits pending so the user can correct
@@ -480,7 +479,7 @@ Partial Public Class frmExplorer
         Dim trnNode As Infragistics.Win.UltraWinTree.UltraTreeNode = Nothing
         Dim strKeyBuilder As String = ""
         Dim tblDataTable As DataTable = Nothing
-        Dim lgCellColumn As Infragistics.Win.UltraWinGrid.UltraGridCell = Nothing
+        Dim cellActive As Infragistics.Win.UltraWinGrid.UltraGridCell = Nothing
         Dim strPrimaryKey As String = ""
         Dim strValue As String = ""
 
@@ -490,17 +489,17 @@ Partial Public Class frmExplorer
 
             'Grab the grid cell of interest
             If CType(sender, Infragistics.Win.UltraWinGrid.UltraGrid).ActiveCell Is Nothing = False Then
-                lgCellColumn = CType(sender, Infragistics.Win.UltraWinGrid.UltraGrid).ActiveCell
+                cellActive = CType(sender, Infragistics.Win.UltraWinGrid.UltraGrid).ActiveCell
                 ' The key column name comes from the extended properties of the active cell's
                 ' column. A column without that property stops the sync.
-                strPrimaryKey = tblDataTable.Columns(lgCellColumn.Column.Key).ExtendedProperties("PrimaryKey")
+                strPrimaryKey = tblDataTable.Columns(cellActive.Column.Key).ExtendedProperties("PrimaryKey")
                 If strPrimaryKey Is Nothing Then Exit Try
                 If strPrimaryKey = "" Then
                     strValue = ""
                 Else
                     ' A blank key value becomes an empty string, so a new row compares equal to
                     ' the previous new row.
-                    strValue = IIf(IsDBNull(lgCellColumn.Row.Cells(strPrimaryKey).Value), "", lgCellColumn.Row.Cells(strPrimaryKey).Value)
+                    strValue = IIf(IsDBNull(cellActive.Row.Cells(strPrimaryKey).Value), "", cellActive.Row.Cells(strPrimaryKey).Value)
                 End If
             End If 'If CType(sender, Infragistics.Win.UltraWinGrid.UltraGrid).ActiveCell Is Nothing = False Then
 

@@ -40,9 +40,8 @@ Partial Public Class frmExplorer
             arrGridTypeID = strTag.Split("|"c)
             e.Layout.UseFixedHeaders = False
 
-            Dim str As String = arrGridTypeID(0)
             ' A type not listed here reads no saved settings and keeps the grid's default layout.
-            Select Case str
+            Select Case arrGridTypeID(0)
                 Case "Scenario"
                     ReadGridSettings(sender, "xmlScenarioGridSettings")
                 Case "PNA"

@@ -136,8 +136,8 @@ Partial Public Class frmExplorer
 
                     profileTemp = New clsProfile(tvNavigationTree, CStr(dtTable.Rows(aRow.Index)("ProfileDescription")), CInt(dtTable.Rows(aRow.Index)("ProfileID")), True)
 
-                    Dim tAdd1 As New clsTreeNodeHeader(tvNavigationTree, "Detail Submerged Profile", 11, 0, 0, profileTemp.ProfileID)
-                    Dim tAdd As New clsTreeNodeHeader(tvNavigationTree, "Reaches", 3, 0, 0, CInt(dtTable.Rows(aRow.Index)("ProfileID")))
+                    Dim tAdd1 As New clsTreeNodeHeader(tvNavigationTree, "Detail Submerged Profile", enuTreeNodeHeaderType.SubmergedProfiles, 0, 0, profileTemp.ProfileID)
+                    Dim tAdd As New clsTreeNodeHeader(tvNavigationTree, "Reaches", enuTreeNodeHeaderType.Reaches, 0, 0, CInt(dtTable.Rows(aRow.Index)("ProfileID")))
                     ' A non-null, non-zero number entered by the user is kept. A null or 0 gets
                     ' the value from FindMaxNumberForNewRow. Exit Select skips only this
                     ' numbering, because it is the last step of the case.
@@ -155,10 +155,10 @@ Partial Public Class frmExplorer
 
                     reachTemp = New clsReach(tvNavigationTree, CStr(dtTable.Rows(aRow.Index)("ReachDescription")), CInt(dtTable.Rows(aRow.Index)("ReachID")), CInt(dtTable.Rows(aRow.Index)("ProfileID")), True)
 
-                    Dim tAdd1 As New clsTreeNodeHeader(tvNavigationTree, "Emergency Nourishment Alternative", 7, 0, reachTemp.ReachID, reachTemp.ProfileID)
-                    Dim tAdd2 As New clsTreeNodeHeader(tvNavigationTree, "Planned Nourishment Alternative", 4, 0, reachTemp.ReachID, reachTemp.ProfileID)
-                    Dim tAdd3 As New clsTreeNodeHeader(tvNavigationTree, "Reach Planform Rate", 28, 0, reachTemp.ReachID, reachTemp.ProfileID)
-                    Dim tAdd4 As New clsTreeNodeHeader(tvNavigationTree, "Lots", 5, 0, reachTemp.ReachID, reachTemp.ProfileID)
+                    Dim tAdd1 As New clsTreeNodeHeader(tvNavigationTree, "Emergency Nourishment Alternative", enuTreeNodeHeaderType.ReachEmergencyNourishment, 0, reachTemp.ReachID, reachTemp.ProfileID)
+                    Dim tAdd2 As New clsTreeNodeHeader(tvNavigationTree, "Planned Nourishment Alternative", enuTreeNodeHeaderType.ReachPlannedNourishment, 0, reachTemp.ReachID, reachTemp.ProfileID)
+                    Dim tAdd3 As New clsTreeNodeHeader(tvNavigationTree, "Reach Planform Rate", enuTreeNodeHeaderType.ReachPlanformRate, 0, reachTemp.ReachID, reachTemp.ProfileID)
+                    Dim tAdd4 As New clsTreeNodeHeader(tvNavigationTree, "Lots", enuTreeNodeHeaderType.Lots, 0, reachTemp.ReachID, reachTemp.ProfileID)
 
                     If (Not IsDBNull(dtTable.Rows(aRow.Index).Item("ReachNumber"))) Then
                         If (dtTable.Rows(aRow.Index)("ReachNumber") <> 0) Then Exit Select
@@ -177,7 +177,7 @@ Partial Public Class frmExplorer
                     lotTemp = New clsLot(tvNavigationTree, CStr(dtTable.Rows(aRow.Index)("LotDescription")), CInt(dtTable.Rows(aRow.Index)("LotID")), _
                                     CInt(dtTable.Rows(aRow.Index)("ReachID")), reachTemp.ProfileID, True)
 
-                    Dim tAdd1 As New clsTreeNodeHeader(tvNavigationTree, "Damage Elements", 6, lotTemp.LotID, lotTemp.ReachID, lotTemp.ProfileID)
+                    Dim tAdd1 As New clsTreeNodeHeader(tvNavigationTree, "Damage Elements", enuTreeNodeHeaderType.DamageElements, lotTemp.LotID, lotTemp.ReachID, lotTemp.ProfileID)
 
                     ' An external ID is kept only when NewValueIsUnique confirms it. A null or
                     ' duplicate value is replaced.

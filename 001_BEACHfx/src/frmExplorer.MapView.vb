@@ -473,7 +473,7 @@ Partial Public Class frmExplorer
                                 ' add reaches node
                                 Dim dummyNode As New clsTreeNodeHeader(tvNavigationTree, _
                                                                        "Reaches", _
-                                                                       3, 0, 0, _
+                                                                       enuTreeNodeHeaderType.Reaches, 0, 0, _
                                                                        CInt(e.Row("ProfileID")))
 
                                 ' A missing or zero ProfileNumber is replaced by the next free
@@ -506,18 +506,18 @@ Partial Public Class frmExplorer
                                                                True)
                                 ' add Emergency Nourishment Alternative Node
                                 Dim dummyNode1 As New clsTreeNodeHeader(tvNavigationTree, _
-                                                                        "Emergency Nourishment Alternative", 7, 0, _
+                                                                        "Emergency Nourishment Alternative", enuTreeNodeHeaderType.ReachEmergencyNourishment, 0, _
                                                                         CInt(e.Row("ReachID")), _
                                                                         CInt(e.Row("ProfileID")))
 
                                 ' add Planned Nourishment Alternative node
                                 Dim dummyNode2 As New clsTreeNodeHeader(tvNavigationTree, _
-                                                                        "Planned Nourishment Alternative", 4, 0, _
+                                                                        "Planned Nourishment Alternative", enuTreeNodeHeaderType.ReachPlannedNourishment, 0, _
                                                                         CInt(e.Row("ReachID")), _
                                                                         CInt(e.Row("ProfileID")))
                                 ' add Lots node
                                 Dim dummyNode3 As New clsTreeNodeHeader(tvNavigationTree, _
-                                                                        "Lots", 5, 0, _
+                                                                        "Lots", enuTreeNodeHeaderType.Lots, 0, _
                                                                         CInt(e.Row("ReachID")), _
                                                                         CInt(e.Row("ProfileID")))
                                 'Add new row to ultragrid

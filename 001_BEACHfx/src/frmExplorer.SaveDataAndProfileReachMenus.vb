@@ -244,9 +244,9 @@ Partial Public Class frmExplorer
                 Dim tmpDetailedSubmergedNode As clsTreeNodeHeader = Nothing
                 ' Both header nodes carry the new profile's ID so later actions on them resolve to
                 ' this profile.
-                tmpDetailedSubmergedNode = New clsTreeNodeHeader(tvNavigationTree, "Detailed Submerged Profile", 11, 0, 0, tmpProfileNode.ProfileID)
+                tmpDetailedSubmergedNode = New clsTreeNodeHeader(tvNavigationTree, "Detailed Submerged Profile", enuTreeNodeHeaderType.SubmergedProfiles, 0, 0, tmpProfileNode.ProfileID)
                 Dim tmpProfileReachNode As clsTreeNodeHeader = Nothing
-                tmpProfileReachNode = New clsTreeNodeHeader(tvNavigationTree, "Reaches", 3, 0, 0, tmpProfileNode.ProfileID)
+                tmpProfileReachNode = New clsTreeNodeHeader(tvNavigationTree, "Reaches", enuTreeNodeHeaderType.Reaches, 0, 0, tmpProfileNode.ProfileID)
             End If
         Catch excep As System.Exception
             WriteUnhandledError("mnuAddProfile_Click", "frmExplorer", excep, "")
@@ -421,16 +421,16 @@ Partial Public Class frmExplorer
                 Dim tmpENATreeNodeHeader As clsTreeNodeHeader
                 ' Each header carries the new reach and its profile ID so later actions on it
                 ' resolve to this reach.
-                tmpENATreeNodeHeader = New clsTreeNodeHeader(tvNavigationTree, "Emergency Nourishment Alternative", 7, 0, tmpReachNode.ReachID, tmpReachNode.ProfileID)
+                tmpENATreeNodeHeader = New clsTreeNodeHeader(tvNavigationTree, "Emergency Nourishment Alternative", enuTreeNodeHeaderType.ReachEmergencyNourishment, 0, tmpReachNode.ReachID, tmpReachNode.ProfileID)
 
                 Dim tmpPNATreeNodeHeader As clsTreeNodeHeader
-                tmpPNATreeNodeHeader = New clsTreeNodeHeader(tvNavigationTree, "Planned Nourishment Alternative", 4, 0, tmpReachNode.ReachID, tmpReachNode.ProfileID)
+                tmpPNATreeNodeHeader = New clsTreeNodeHeader(tvNavigationTree, "Planned Nourishment Alternative", enuTreeNodeHeaderType.ReachPlannedNourishment, 0, tmpReachNode.ReachID, tmpReachNode.ProfileID)
 
                 Dim tmpRPRTreeNodeHeader As clsTreeNodeHeader
-                tmpRPRTreeNodeHeader = New clsTreeNodeHeader(tvNavigationTree, "Reach Planform Rate", 28, 0, tmpReachNode.ReachID, tmpReachNode.ProfileID)
+                tmpRPRTreeNodeHeader = New clsTreeNodeHeader(tvNavigationTree, "Reach Planform Rate", enuTreeNodeHeaderType.ReachPlanformRate, 0, tmpReachNode.ReachID, tmpReachNode.ProfileID)
 
                 Dim tmpLotTreeNodeHeader As clsTreeNodeHeader
-                tmpLotTreeNodeHeader = New clsTreeNodeHeader(tvNavigationTree, "Lots", 5, 0, tmpReachNode.ReachID, tmpReachNode.ProfileID)
+                tmpLotTreeNodeHeader = New clsTreeNodeHeader(tvNavigationTree, "Lots", enuTreeNodeHeaderType.Lots, 0, tmpReachNode.ReachID, tmpReachNode.ProfileID)
 
                 ' The grid tag encodes which profile's reaches it lists, e.g. profile 12 gives
                 ' "Reach|PR12", so the new reach is shown only when the grid already lists reaches

@@ -246,7 +246,7 @@ Partial Public Class frmExplorer
 
 #Region " Check Boxes "
 
-    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkBatchRun.CheckedChanged
+    Private Sub chkBatchRun_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkBatchRun.CheckedChanged
 
     End Sub
 

@@ -370,7 +370,7 @@ Partial Public Class frmValidateRepairImportINIFile
 
         Try
 
-            If Me.CurrentFormType = 0 Then   'ImportProjects
+            If Me.CurrentFormType = FormType.CreateNew Then   'ImportProjects
                 'Directory path and Project ini file name:
                 lngIndexOfToken = txtINIFilePath.Text.LastIndexOf("\")
                 ' LastIndexOf returns -1 when the box holds no backslash, which includes an empty

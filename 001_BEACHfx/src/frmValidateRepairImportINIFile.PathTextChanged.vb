@@ -25,7 +25,7 @@ Partial Public Class frmValidateRepairImportINIFile
             Else
                 ' Only repair mode (1) reads the existing file here. In create mode (0) the path
                 ' names a file yet to be written, so no formatter is built and nothing is checked.
-                If CurrentFormType = 1 Then
+                If CurrentFormType = FormType.RepairExisting Then
                     'Create a new INI File Formatter for the given path.
                     ffINIFileFormatter = New clsProjectImportInitializationDataFormatter(txtINIFilePath.Text)
 
@@ -879,7 +879,7 @@ Partial Public Class frmValidateRepairImportINIFile
     ''' </summary>
     Private Sub cmdLocateINIFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLocateINIFile.Click
         Try
-            If CurrentFormType = 0 Then
+            If CurrentFormType = FormType.CreateNew Then
                 'Let the user select the path in which the INI file will be created on the system.
                 'Select the directory in which the INI file will be created.
                 Dim dialog As OpenDirectoryDialog = New OpenDirectoryDialog("Please select the directory in which the file will be created:")
@@ -898,7 +898,7 @@ Partial Public Class frmValidateRepairImportINIFile
                 ' Drops this form's reference to the folder dialog; a new one is built on every
                 ' click.
                 dialog = Nothing
-            ElseIf CurrentFormType = 1 Then
+            ElseIf CurrentFormType = FormType.RepairExisting Then
 
                 ' OpenFileDialog1 is shared by every browse button on this form. Title, filter and
                 ' filter index are therefore set on each use rather than once, since the previous

@@ -102,9 +102,9 @@ Partial Public Class frmValidateRepairImportINIFile
             ShowValidateForm = True
 
             ' CurrentFormType is used to determine which version of the cmdCancel_Click() sub to run.
-            ' If CurrentFormType = 0 then we are calling this form from a "New" operation.
+            ' If CurrentFormType = FormType.CreateNew then we are calling this form from a "New" operation.
             ' Store this value in the CurrentFormType Property
-            CurrentFormType = 0
+            CurrentFormType = FormType.CreateNew
 
             'Create a Folder Browser to select where the Project Import File will be written
             Dim objOFD As New OpenDirectoryDialog("Please select the directory in which the file will be created:")
@@ -157,9 +157,9 @@ Partial Public Class frmValidateRepairImportINIFile
         ShowValidateForm = True
 
         ' CurrentFormType is used to determine which version of the cmdCancel_Click() sub to run.
-        ' If CurrentFormType = 1 then we are calling this form from an "Open" operation.
+        ' If CurrentFormType = FormType.RepairExisting then we are calling this form from an "Open" operation.
         ' Store this value in the CurrentFormType Property
-        CurrentFormType = 1
+        CurrentFormType = FormType.RepairExisting
 
         'Set the text property of the INI file text box to be strINIFilePath
         txtINIFilePath.Text = strINIFilePath
