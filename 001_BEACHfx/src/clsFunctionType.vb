@@ -212,8 +212,8 @@ Public Class clsFunctionType
     End Sub
 
     ''' <summary>
-    ''' Removes every tblFunctionDescription row for this type. Any failure, including a failed
-    ''' connection, is swallowed, and the caller gets no sign that nothing was deleted.
+    ''' Removes every tblFunctionDescription row for this type. An exception is logged and not
+    ''' rethrown; as with a failed connection, the caller gets no sign that nothing was deleted.
     ''' </summary>
     Public Sub CascadeDeletion()
         Dim strSQL As String = ""
@@ -232,7 +232,7 @@ Public Class clsFunctionType
                 cmdCommand.ExecuteNonQuery()
             End If
         Catch ex As Exception
-
+            WriteUnhandledError("CascadeDeletion", "clsFunctionType", ex, "")
         Finally
             disconnectFromData(cnData)
         End Try
