@@ -528,15 +528,14 @@ Public Class clsProjectImportInitializationDataFormatter
         ' or setter left, so a second Parse on the same instance merges into the first.
         Me.ParseErrorsOccurred = False
         Try
-            ' Only the last backslash is searched for. A path written with forward slashes, such
-            ' as "C:/Study/import.ini", takes the -1 path described below.
-            iIndex = strFile.LastIndexOf("\")
+            ' The last backslash or forward slash is searched for, so "C:/Study/import.ini" splits
+            ' the same way as "C:\Study\import.ini".
+            iIndex = strFile.LastIndexOfAny(New Char() {"\"c, "/"c})
 
             Me.FileName = strFile.Substring(iIndex + 1)
-            ' With no backslash in strFile, iIndex is -1. FileName then gets the whole string, but
-            ' Substring(0, -1) throws here, so the Catch logs it, sets the error flag and no line
-            ' is read.
-            Me.DirectoryPath = strFile.Substring(0, iIndex)
+            ' With no separator in strFile, iIndex is -1. FileName then gets the whole string and
+            ' DirectoryPath is left "".
+            Me.DirectoryPath = If(iIndex >= 0, strFile.Substring(0, iIndex), "")
 
 
             iStreamReader = New System.IO.StreamReader(strFile)
