@@ -8,6 +8,7 @@ Imports System.Data.OleDb
 Public Class clsValidityCheckThread
 
     Private m_rtValidityResults As RichTextBox
+    Private m_bolMatrixCheckFailed As Boolean = False
 
     ''' <summary>
     ''' Every check appends directly to this box.
@@ -318,8 +319,8 @@ Public Class clsValidityCheckThread
 
                                         If readerOLEDB.GetName(i) = "SubmergedProfileParameter" Then
 
-                                            If (IsDBNull(readerOLEDB.Item("DetailedSubmergedProfileFlag")) OrElse _
-                                                readerOLEDB.Item("DetailedSubmergedProfileFlag")) = False Then
+                                            If IsDBNull(readerOLEDB.Item("DetailedSubmergedProfileFlag")) OrElse _
+                                                readerOLEDB.Item("DetailedSubmergedProfileFlag") = False Then
 
                                                 strMessage = "ERROR: Profile " & IIf(Not IsDBNull(readerOLEDB.Item("ProfileDescription")), readerOLEDB.Item("ProfileDescription"), "") & _
                                                         " does not have the submerged profile flag checked but has no value set for " & _
@@ -398,7 +399,7 @@ Public Class clsValidityCheckThread
 
             ' Closes a reader that an exception left open mid-loop, so the next check can open its
             ' own reader on the shared connection.
-            If Not readerOLEDB.IsClosed Then
+            If readerOLEDB IsNot Nothing AndAlso Not readerOLEDB.IsClosed Then
                 readerOLEDB.Close()
             End If
 
@@ -664,7 +665,7 @@ Public Class clsValidityCheckThread
 
             cmdOLEDB = Nothing
 
-            If Not readerOLEDB.IsClosed Then
+            If readerOLEDB IsNot Nothing AndAlso Not readerOLEDB.IsClosed Then
                 readerOLEDB.Close()
             End If
 
@@ -906,7 +907,7 @@ Public Class clsValidityCheckThread
 
             cmdOLEDB = Nothing
 
-            If Not readerOLEDB.IsClosed Then
+            If readerOLEDB IsNot Nothing AndAlso Not readerOLEDB.IsClosed Then
                 readerOLEDB.Close()
             End If
 
@@ -1161,7 +1162,7 @@ Public Class clsValidityCheckThread
 
             cmdOLEDB = Nothing
 
-            If Not readerOLEDB.IsClosed Then
+            If readerOLEDB IsNot Nothing AndAlso Not readerOLEDB.IsClosed Then
                 readerOLEDB.Close()
             End If
 
@@ -1274,7 +1275,7 @@ Public Class clsValidityCheckThread
 
             cmdOLEDB = Nothing
 
-            If Not readerOLEDB.IsClosed Then
+            If readerOLEDB IsNot Nothing AndAlso Not readerOLEDB.IsClosed Then
                 readerOLEDB.Close()
             End If
 
@@ -1362,7 +1363,7 @@ Public Class clsValidityCheckThread
 
         Finally
 
-            If Not readerOLEDB.IsClosed Then
+            If readerOLEDB IsNot Nothing AndAlso Not readerOLEDB.IsClosed Then
                 readerOLEDB.Close()
             End If
 
@@ -1389,11 +1390,20 @@ Public Class clsValidityCheckThread
 
                 rtbValidityCheckResults.AppendText("Checking damage function matrix for unassigned records...." & vbCrLf & vbCrLf)
 
-                ' If the lookup fails, it logs the error and returns 0, which is then reported
-                ' below as a fully assigned matrix.
+                ' If the lookup fails, it logs the error and returns 0; that failure is then
+                ' reported below as an error.
                 Dim intCount As Integer = Me.GetNumberOfUnassignedMatrixRecords(connOLEDB)
 
-                If intCount > 0 Then
+                If m_bolMatrixCheckFailed Then
+
+                    strMessage = "ERROR: The damage function matrix could not be checked."
+                    rtbValidityCheckResults.AppendText(vbTab & vbTab & strMessage & vbCrLf & vbCrLf)
+                    intNumberOfErrors = intNumberOfErrors + 1
+
+                    SetTextColor(rtbValidityCheckResults, strMessage, _
+                                 Color.Red)
+
+                ElseIf intCount > 0 Then
 
                     strMessage = "ERROR: " & intCount.ToString & " matrix records are not assigned."
                     rtbValidityCheckResults.AppendText(vbTab & vbTab & strMessage & vbCrLf & vbCrLf)
@@ -1441,6 +1451,7 @@ Public Class clsValidityCheckThread
 
         Try
 
+            m_bolMatrixCheckFailed = False
             cmdOLEDB = New OleDbCommand
             daMatrixValues = New OleDbDataAdapter
             daMatrixColumn = New OleDbDataAdapter
@@ -1574,6 +1585,7 @@ Public Class clsValidityCheckThread
         Catch ex As Exception
 
             WriteUnhandledError("GetNumberOfUnassignedMatrixRecords", "clsValidityCheckThread", ex, "")
+            m_bolMatrixCheckFailed = True
 
         Finally
 
