@@ -102,6 +102,10 @@ Public Class frmAbout
         Catch ex As Exception
             'unhandled error
             Call WriteUnhandledError("frmAbout_Load", "frmAbout", ex, "")
+        Finally
+            If rst IsNot Nothing AndAlso Not rst.IsClosed Then rst.Close()
+            If cmd IsNot Nothing Then cmd.Dispose()
+            If cnn IsNot Nothing Then cnn.Dispose()
         End Try
 
     End Sub
