@@ -228,7 +228,7 @@ Public Class frmAnimation
             While reader.Read()
 
                 ' Null and empty reach values are skipped.
-                strReach = IIf(reader.IsDBNull(0), "", reader.GetString(0))
+                strReach = If(reader.IsDBNull(0), "", reader.GetString(0))
                 If Not strReach = "" Then
                     ' Create a new instance of the clsListItemData class and pass it state info and key info
                     cboReach.Items.Add(New clsListItemData(strReach, strReach))
@@ -328,7 +328,7 @@ Public Class frmAnimation
 
                 ' Null iterations are read as -1 and skipped, as is a stored -1. GetInt32 needs
                 ' Jet to have typed the column as an integer.
-                intIteration = IIf(reader.IsDBNull(0), -1, reader.GetInt32(0))
+                intIteration = If(reader.IsDBNull(0), -1, reader.GetInt32(0))
                 If Not intIteration = -1 Then
                     ' Create a new instance of the clsListItemData class and pass it state info and key info
                     cboIteration.Items.Add(New clsListItemData(intIteration.ToString, intIteration.ToString))
@@ -419,7 +419,7 @@ Public Class frmAnimation
         Try
             ' ResetControls sets m_intIteration to 0, so it must run before the key is read below.
             ResetControls()
-            m_intIteration = CInt(CType(cboIteration.SelectedItem, clsListItemData).Key)
+            If cboIteration.SelectedIndex > -1 Then m_intIteration = CInt(CType(cboIteration.SelectedItem, clsListItemData).Key)
 
             If cboIteration.Items.Count > 0 Then
                 ToggleControls(True)
@@ -859,12 +859,12 @@ Public Class frmAnimation
             Next
             ' Clamps the start so that index, index + 1 and index + 2 all exist for the current,
             ' next and second-next profiles. Example: with 10 events and an index of 8, the window
-            ' starts at 7. This needs at least three events. With fewer, the start is negative and
-            ' the list access below throws into the Catch.
+            ' starts at 7. With fewer than three events, the start is 0 and the missing later
+            ' profiles are skipped below.
             If (m_intTimeIndex + 2 < m_arTime.Count) Then
                 intTimeIndex = m_intTimeIndex
             Else
-                intTimeIndex = m_arTime.Count - 3
+                intTimeIndex = Math.Max(m_arTime.Count - 3, 0)
             End If
 
             'Generating the graph
@@ -1272,6 +1272,13 @@ Public Class frmAnimation
 
         Catch ex As Exception
             WriteUnhandledError("AddImage", Me.Name, ex, "")
+        Finally
+            If imgLifeCycle IsNot Nothing Then imgLifeCycle.Dispose()
+            If img3Year IsNot Nothing Then img3Year.Dispose()
+            If imgProfile IsNot Nothing Then imgProfile.Dispose()
+            If imgFiller IsNot Nothing Then imgFiller.Dispose()
+            If objGraphics IsNot Nothing Then objGraphics.Dispose()
+            If bmpFrame IsNot Nothing Then bmpFrame.Dispose()
         End Try
 
         AddImage = blnSucceeded
