@@ -41,7 +41,7 @@ Partial Public Class frmExplorer
             ' rest are still written, instead of the first failure raising an exception.
             daData.Update(dtTable)
 
-            Call CType(ugDataGrid.Tag, String).Split("|")
+            If tvNavigationTree.SelectedNodes.Count > 0 Then tnTempTreeNode = tvNavigationTree.SelectedNodes(0)
 
             'Removed the changed rows from the collection
             For iDeleteRow = 1 To colTypeChanged.Count
