@@ -84,7 +84,7 @@ Partial Public Class frmExplorer
         cmd.CommandText = strSQL
         ' If the sea-level case name has no ID, the scenario row is left unchanged and no
         ' simulation starts for that case.
-        If Not IsDBNull(cmd.ExecuteScalar) Then
+        If Not IsNothing(cmd.ExecuteScalar) AndAlso Not IsDBNull(cmd.ExecuteScalar) Then
             intNewSLCId = CInt(cmd.ExecuteScalar)
 
         Else
@@ -207,6 +207,7 @@ Partial Public Class frmExplorer
         Finally
             disconnectFromData(oconConnection)
             ocmdAdd = Nothing
+            If frmAddScenario IsNot Nothing Then frmAddScenario.Dispose()
             Cursor = Cursors.Default
         End Try
     End Sub
@@ -329,6 +330,7 @@ SkipDeletion:
         Catch ex As Exception
             WriteUnhandledError("mnuDeleteScenario_Click", "frmExplorer", ex, strSQL)
         Finally
+            disconnectFromData(conData)
             conData = Nothing
         End Try
     End Sub
@@ -481,9 +483,9 @@ SkipDeletion:
                 oledbDr = oledbCmd.ExecuteReader()
 
                 If oledbDr.Read() Then
-                    intStartYear = IIf(IsNothing(oledbDr("StartYear")), 0, oledbDr("StartYear"))
-                    intStartMonth = IIf(IsNothing(oledbDr("StartMonth")), 0, oledbDr("StartMonth"))
-                    intDuration = IIf(IsNothing(oledbDr("Duration")), 0, oledbDr("Duration"))
+                    intStartYear = IIf(IsDBNull(oledbDr("StartYear")), 0, oledbDr("StartYear"))
+                    intStartMonth = IIf(IsDBNull(oledbDr("StartMonth")), 0, oledbDr("StartMonth"))
+                    intDuration = IIf(IsDBNull(oledbDr("Duration")), 0, oledbDr("Duration"))
                 End If
                 oledbDr.Close()
 
@@ -558,9 +560,9 @@ SkipDeletion:
                 oledbDr = oledbCmd.ExecuteReader()
 
                 If oledbDr.Read() Then
-                    intStartYear = IIf(IsNothing(oledbDr("StartYear")), 0, oledbDr("StartYear"))
-                    intStartMonth = IIf(IsNothing(oledbDr("StartMonth")), 0, oledbDr("StartMonth"))
-                    intDuration = IIf(IsNothing(oledbDr("Duration")), 0, oledbDr("Duration"))
+                    intStartYear = IIf(IsDBNull(oledbDr("StartYear")), 0, oledbDr("StartYear"))
+                    intStartMonth = IIf(IsDBNull(oledbDr("StartMonth")), 0, oledbDr("StartMonth"))
+                    intDuration = IIf(IsDBNull(oledbDr("Duration")), 0, oledbDr("Duration"))
                 End If
                 oledbDr.Close()
 
