@@ -385,15 +385,20 @@ Partial Public Class frmExplorer
         Dim dbConn As OleDbConnection = New OleDbConnection
         Dim dbCmd As OleDbCommand = New OleDbCommand
 
-        If connectToData(dbConn) Then
-            ' intDFID is an Integer, so the query text can hold only digits after [ID]=.
-            strQuery = "DELETE FROM tblDamageFunctionLookup WHERE [ID]=" & intDFID
-            dbCmd.Connection = dbConn
-            dbCmd.CommandText = strQuery
-            dbCmd.ExecuteNonQuery()
-        End If
+        Try
+            If connectToData(dbConn) Then
+                ' intDFID is an Integer, so the query text can hold only digits after [ID]=.
+                strQuery = "DELETE FROM tblDamageFunctionLookup WHERE [ID]=" & intDFID
+                dbCmd.Connection = dbConn
+                dbCmd.CommandText = strQuery
+                dbCmd.ExecuteNonQuery()
+            End If
 
-        disconnectFromData(dbConn)
+        Finally
+            disconnectFromData(dbConn)
+            dbConn.Dispose()
+            dbCmd.Dispose()
+        End Try
     End Sub
 
 #End Region
@@ -406,9 +411,14 @@ Partial Public Class frmExplorer
         ' The wait cursor covers building the statistics form; the arrow comes back once the modal
         ' dialog closes.
         Me.Cursor = Cursors.WaitCursor
-        Dim temp As New frmSRDStatistics
-        temp.ShowDialog()
-        Me.Cursor = Cursors.Arrow
+        Dim temp As frmSRDStatistics = Nothing
+        Try
+            temp = New frmSRDStatistics
+            temp.ShowDialog()
+        Finally
+            If temp IsNot Nothing Then temp.Dispose()
+            Me.Cursor = Cursors.Arrow
+        End Try
     End Sub
 
     Private Sub daData_RowUpdated(ByVal sender As Object, _
@@ -438,7 +448,7 @@ Partial Public Class frmExplorer
 
                     ' accept changes so ID is automatically generated
                     ' as AutoNumber type field
-                    CType(ugDataGrid.DataSource, DataTable).AcceptChanges()
+                    e.Row.AcceptChanges()
 
                     ' export the Profile or Reach ID primary key into 
                     ' the new row and the navigation tree
@@ -487,7 +497,7 @@ Partial Public Class frmExplorer
                                 End If
 
                                 'Accept changes
-                                CType(ugDataGrid.DataSource, DataTable).AcceptChanges()
+                                e.Row.AcceptChanges()
 
                                 'Add new row to ultragrid
                                 AddNewRowToBottomOfGrid(ugDataGrid)
