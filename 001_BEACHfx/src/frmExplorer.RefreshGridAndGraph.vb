@@ -549,6 +549,8 @@ Partial Public Class frmExplorer
             Exit Sub
         Finally
             disconnectFromData(dbConn)
+            dbConn.Dispose()
+            dbCMD.Dispose()
         End Try
     End Sub
 
