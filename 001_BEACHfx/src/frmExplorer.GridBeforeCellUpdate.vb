@@ -66,9 +66,9 @@ Partial Public Class frmExplorer
 
             'Verify DateOfStorm is not a leap day.
             If TableName = "tblSpecificStorms" OrElse TableName = "tblStorms" Then
-                If ColumnName = "DateOfStorm" Then
-                    ' Reads the cell text rather than e.NewValue. Text that is not a date
-                    ' throws here and is handled by the outer Catch.
+                If ColumnName = "DateOfStorm" AndAlso IsDate(e.Cell.Text) Then
+                    ' Reads the cell text rather than e.NewValue. Text that is not a date is
+                    ' left to the date check below.
                     Dim dtmDateOfStorm As Date = CType(e.Cell.Text, Date)
 
                     ' In February a day above 28 can only be the 29th.
@@ -86,10 +86,10 @@ Partial Public Class frmExplorer
                     Dim lngBaseYear As Integer = -1
                     Dim lngStartYear As Integer = -1
 
-                    If Not IsDBNull(e.Cell.Row.Cells("StartYear").Text) Then
+                    If e.Cell.Row.Cells("StartYear").Text <> "" Then
                         lngStartYear = CInt(e.Cell.Row.Cells("StartYear").Text)
                     End If
-                    If Not IsDBNull(e.Cell.Row.Cells("BaseYear").Text) Then
+                    If e.Cell.Row.Cells("BaseYear").Text <> "" Then
                         lngBaseYear = CInt(e.Cell.Row.Cells("BaseYear").Text)
                     End If
 
@@ -237,7 +237,7 @@ Partial Public Class frmExplorer
             ' The cell's original value decides whether date checks apply, so a cell that
             ' already held a date is validated as a date.
             If TypeOf e.Cell.OriginalValue Is Date Then
-                If CStr(e.NewValue) <> "" Then
+                If Not IsDBNull(e.NewValue) AndAlso CStr(e.NewValue) <> "" Then
                     'Verify date.
                     Try
                         ' The conversion only tests that the text parses as a date; the result
