@@ -71,11 +71,11 @@ Partial Public Class frmExplorer
 				Dim intStartingDay As Integer = intAvailableDay
 				Do While Convert.ToInt32(objDayCount) > 0 AndAlso intCount < intNumDaysInMonth
 
-					If intAvailableDay <> intNumDaysInMonth Then
+					If intCount > 0 Then
 						' Steps forward from the starting day and wraps with Mod, so the search
 						' goes past the month end toward the start of the month. intCount limits
 						' it to one query per day in the month.
-						intAvailableDay = (intStartingDay + intCount) Mod intNumDaysInMonth
+						intAvailableDay = ((intStartingDay + intCount - 1) Mod intNumDaysInMonth) + 1
 					End If
 
 					Dim strSQL As String = "SELECT COUNT(1) FROM tblStormSeason WHERE StormSeasonStartMonth = " & intSelectedStartMonth & " AND StormSeasonStartDay = " & intAvailableDay
@@ -214,6 +214,14 @@ Partial Public Class frmExplorer
 				If Not IsDBNull(e.Cell.Row.Cells("StormSeasonStartDay")) AndAlso e.Cell.Row.Cells("StormSeasonStartDay").Value IsNot DBNull.Value Then
 					intSelectedDay = CInt(e.Cell.Row.Cells("StormSeasonStartDay").Value)
 				End If
+				If intNumDays > 0 AndAlso intSelectedDay > intNumDays Then
+					Dim intAvailableDay As Integer = -1
+					If SelectedMonthHasUnassignedDay(e.Cell, intSelectedMonth, intSelectedDay, intAvailableDay) Then
+						e.Cell.Row.Cells("StormSeasonStartDay").Value = intAvailableDay
+					Else
+						e.Cell.Row.Cells("StormSeasonStartDay").Value = intNumDays
+					End If
+				End If
 			End If
 
 			'Storm seasons need to be resaved to the database and refresh the grid
@@ -281,6 +289,7 @@ Partial Public Class frmExplorer
 			' Errors are logged and the edit is left as the grid holds it.
 			WriteUnhandledError("ugDataGrid_AfterCellUpdate", "frmExplorer", ex, "")
 		Finally
+			disconnectFromData(dbConn)
 			vData = Nothing ' de-reference the data table
 		End Try
 	End Sub

@@ -98,6 +98,18 @@ Public Class ExplorerTests
     End Sub
 
     <Fact>
+    Public Sub AStormSeasonMovedToAShorterMonthStartsOnADayThatMonthHas()
+        Using prj As New ExplorerProject()
+            prj.Gov.Scalar("INSERT INTO tblStormSeason (StormSeasonNumber, StormSeasonDescription, StormSeasonStartMonth, StormSeasonStartDay) VALUES (1, 'Winter', 1, 31), (2, 'Summer', 6, 1)")
+            prj.SelectNode("Study|" & CInt(enuTreeNodeHeaderType.ProjectConfiguration) & "|" & CInt(enuTreeNodeHeaderType.StormSeasons))
+            prj.GridRow("StormSeasonNumber", 1).Cells("StormSeasonStartMonth").Value = 2
+
+            Assert.Equal(1, prj.IntegerScalar("SELECT StormSeasonStartDay FROM tblStormSeason WHERE StormSeasonNumber = 1"))
+            Assert.Equal(2, prj.IntegerScalar("SELECT StormSeasonStartMonth FROM tblStormSeason WHERE StormSeasonNumber = 1"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheGridRefusesADuplicateNumberAndAStartYearAfterTheBaseYear()
         Using prj As New ExplorerProject("OK", "OK")
             prj.SelectNode("Pr 2")
