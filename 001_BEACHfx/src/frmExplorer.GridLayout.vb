@@ -228,7 +228,7 @@ Partial Public Class frmExplorer
                         End Select
 
                         ' Get the start day for the season and build the list of possible days
-                        Dim dayStartCurrent As Integer = udr.Cells("StormSeasonStartDay").Value
+                        Dim dayStartCurrent As Integer = If(IsDBNull(udr.Cells("StormSeasonStartDay").Value), 1, udr.Cells("StormSeasonStartDay").Value)
                         ' A saved day past the end of the month falls back to day 1, which keeps
                         ' SelectedIndex within 0 to days-1. Day 30 with February (28 days) becomes
                         ' day 1, and day 15 in a 31-day month selects index 14.
@@ -318,7 +318,7 @@ Partial Public Class frmExplorer
     Private Sub ugDataGrid_Error(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.ErrorEventArgs) Handles ugDataGrid.Error
 
         Try
-            If e.DataErrorInfo.Cell.Column.ValueList IsNot Nothing Then
+            If e.DataErrorInfo IsNot Nothing AndAlso e.DataErrorInfo.Cell IsNot Nothing AndAlso e.DataErrorInfo.Cell.Column.ValueList IsNot Nothing Then
                 ' A non-null InvalidValue means the typed value itself failed, so the entry is
                 ' rejected outright.
                 If e.DataErrorInfo.InvalidValue IsNot Nothing Then
