@@ -259,8 +259,8 @@ Partial Public Class frmExplorer
                             intIDsToDelete(intIDsToDelete.GetUpperBound(0)) = CType(row.Cells("ProfileID").Value, Integer)
                             ' Profile nodes are keyed "Pr " plus the ProfileID.
                             profile = tvNavigationTree.GetNodeByKey("Pr " & row.Cells("ProfileID").Value)
-                            nodeHeader = profile.Parent
                             If Not profile Is Nothing Then
+                                nodeHeader = profile.Parent
                                 'When the last profile belonging to a reach is deleted
                                 ' it chokes (inter alia) on the infragistics for setting the gridbags
                                 ' and some other external infragistics stuff. However, when the parent
@@ -291,8 +291,8 @@ Partial Public Class frmExplorer
                             ' Reach nodes are keyed "Reach " plus the ReachID, and the same
                             ' parent-first order is kept before removal.
                             reach = tvNavigationTree.GetNodeByKey("Reach " & row.Cells("ReachID").Value)
-                            nodeHeader = reach.Parent
                             If Not reach Is Nothing Then
+                                nodeHeader = reach.Parent
                                 'When the last reach belonging to a reach group is deleted
                                 ' it chokes on the infragistics for setting the gridbags
                                 ' For now make the parent node active
@@ -320,8 +320,8 @@ Partial Public Class frmExplorer
                             ' Lot nodes are keyed "Lot " plus the LotID, with the same
                             ' parent-first order before removal.
                             lot = tvNavigationTree.GetNodeByKey("Lot " & row.Cells("LotID").Value)
-                            nodeHeader = lot.Parent
                             If Not lot Is Nothing Then
+                                nodeHeader = lot.Parent
                                 'When the last lot belonging to a lot group is deleted
                                 ' it chokes on the infragistics for setting the gridbags
                                 ' For now make the parent node active
@@ -351,8 +351,8 @@ Partial Public Class frmExplorer
                             ' Damage element nodes are keyed "DE " plus the DamageElementID, with
                             ' the same parent-first order before removal.
                             de = tvNavigationTree.GetNodeByKey("DE " & row.Cells("DamageElementID").Value)
-                            nodeHeader = de.Parent
                             If Not de Is Nothing Then
+                                nodeHeader = de.Parent
                                 'When the last de belonging to a DE group is deleted
                                 ' it chokes on the infragistics for setting the gridbags
                                 ' For now make the parent node active
@@ -732,9 +732,10 @@ Partial Public Class frmExplorer
             End Select
 
         Catch ex As Exception
-            ' The exception is logged and not rethrown. e.Cancel keeps whatever value it had when
-            ' the error occurred, and tree nodes or table rows already removed before the error
+            ' The exception is logged and not rethrown. e.Cancel is set so the grid keeps its
+            ' rows, and tree nodes or table rows already removed before the error
             ' stay removed.
+            e.Cancel = True
             WriteUnhandledError("ugDataGrid_BeforeRowsDeleted", "frmExplorer", ex, "")
         Finally
             row = Nothing
