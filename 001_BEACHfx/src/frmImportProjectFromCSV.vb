@@ -525,7 +525,7 @@ Public Class frmImportProjectFromCSV
                 blnErrorOccured = True
             End If
 
-            intTotalNewRecords = intTotalNewRecords + intNewRecords
+            If intNewRecords <> INVALID_MINUS_ONE Then intTotalNewRecords = intTotalNewRecords + intNewRecords
 
             pbImportProgress.PerformStep()
 
@@ -549,7 +549,7 @@ Public Class frmImportProjectFromCSV
                 blnErrorOccured = True
             End If
 
-            intTotalNewRecords = intTotalNewRecords + intNewRecords
+            If intNewRecords <> INVALID_MINUS_ONE Then intTotalNewRecords = intTotalNewRecords + intNewRecords
 
             pbImportProgress.PerformStep()
 
