@@ -109,6 +109,7 @@ Public Class frmImportStorms
             End If
 
         Catch ex As Exception
+            bolImportError = True
             modFileControl.WriteUnhandledError("cmdImport_Click", "frmImportStorms", ex, "")
         Finally
             'Show message that import has completed
@@ -142,7 +143,7 @@ Public Class frmImportStorms
             Me.cmdImport.Enabled = True
 
             'If successful then close form
-            If bolImportError = False Then
+            If bolImportError = False And sbMsg IsNot Nothing Then
                 ' After an error the form stays open so the user can change the file or method and
                 ' try again.
                 Me.Close()

@@ -340,4 +340,21 @@ Public Class ImportExportTests
             Assert.Equal({"S1|1|0.7|5.5", "S2|2|0.3|9"}, p.Rows("SELECT StormIdentifier, StormNumber, RelativeProbability, PeakSurgePlusTide FROM tblStorm ORDER BY StormNumber"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub DecliningTheLoadReloadOfAWorkbookKeepsTheDialogOpen()
+        Using p As New TestProjects()
+            p.Open(p.Create("P"))
+            Using answers As New MessageBoxAnswers("No"), frm As New frmImportStorms
+                frm.txtStormImportTemplate.Text = p.WriteWorkbook("storms.xls", "Storms", "StormIdentifier,StormNumber,StormType,RelativeProbability,PeakSurgePlusTide,DateOfStorm", "S1,1,1,0.7,5.5,2001-06-01")
+                frm.cmdImport.Enabled = True
+                frm.optOverwrite.Checked = True
+                frm.Show()
+                frm.cmdImport.PerformClick()
+                Assert.Contains(answers.Shown, Function(s) s.Contains("Confirm Overwrite"))
+                Assert.True(frm.Visible)
+            End Using
+            Assert.Equal("0", p.Rows("SELECT COUNT(*) FROM tblStorm").Single())
+        End Using
+    End Sub
 End Class
