@@ -131,10 +131,14 @@ Public Class frmScenarioFileViewer
     Private Sub cboFileName_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboFileName.SelectedIndexChanged
         If cboFileName.Items.Count > 0 Then
             If CType(cboFileName.SelectedItem, clsListItemData).DisplayValue = SPACER_STRING Then
-                ' A spacer cannot be opened, so selection moves to the next row. Setting
-                ' SelectedIndex raises this event again for that row. Two spacers are never
-                ' adjacent, so this does not repeat.
-                cboFileName.SelectedIndex = (cboFileName.SelectedIndex + 1)
+                ' A spacer cannot be opened, so selection moves to the next row, or to the
+                ' previous row when the spacer is the last row. Setting SelectedIndex raises this
+                ' event again for that row. Two spacers are never adjacent, so this does not repeat.
+                If cboFileName.SelectedIndex + 1 < cboFileName.Items.Count Then
+                    cboFileName.SelectedIndex = (cboFileName.SelectedIndex + 1)
+                Else
+                    cboFileName.SelectedIndex = (cboFileName.SelectedIndex - 1)
+                End If
             End If
         End If
     End Sub

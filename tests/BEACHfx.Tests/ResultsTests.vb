@@ -19,6 +19,9 @@ Public Class ResultsTests
             frm.Show()
 
             Assert.Equal({"Morphology Timeline", "Project Run Summary Results (.prn)", "-------------------------------------------", "Damages (Structure & Contents)", "-------------------------------------------"}, Texts(frm.cboFileName))
+            ' The spacer that ends the list can't be opened: the file above it is chosen.
+            frm.cboFileName.SelectedIndex = 4
+            Assert.Equal(3, frm.cboFileName.SelectedIndex)
             frm.rbDamage.Checked = True
             Assert.Equal({"Damages (Structure & Contents)"}, Texts(frm.cboFileName))
             Assert.Equal(run.Gov.Folder & "\Beach1_L_Damage.csv", CType(frm.cboFileName.SelectedItem, clsListItemData).Key)
