@@ -581,6 +581,9 @@ Public Class frmSelectScenario
         Finally
             disconnectFromData(con)
             cmd = Nothing
+            If Not IsNothing(frmAdd) Then
+                frmAdd.Dispose()
+            End If
             Me.Cursor = Cursors.Default
         End Try
     End Sub
