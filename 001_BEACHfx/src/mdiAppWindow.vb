@@ -229,7 +229,7 @@ Partial Public Class mdiAppWindow
 
           ' The batch run goes through clsFormInstances.Explorer, not frmShowExplorer, whether or
           ' not an explorer was created just above.
-          clsFormInstances.Explorer.Run(True)
+          If clsFormInstances.Explorer IsNot Nothing Then clsFormInstances.Explorer.Run(True)
 
         Case "mnuLaunchExplorer"
           If clsFormInstances.Explorer Is Nothing And strDatabaseFilePath <> "" And strProjectName <> "" Then
