@@ -257,6 +257,7 @@ Partial Module modDataControl
             cnADO.Dispose()
             ' The return value is set in Finally, so the exception path returns False.
             UpgradeGovernorDatabaseFromVersion3_0_To_3_1 = blnSuccess
+            cat.ActiveConnection = Nothing
             cat = Nothing
         End Try
 
@@ -382,6 +383,7 @@ Partial Module modDataControl
             disconnectFromData(cnADO)
             cnADO.Dispose()
             UpgradeGovernorDatabaseFromVersion3_1_To_3_2 = blnSuccess
+            cat.ActiveConnection = Nothing
             cat = Nothing
         End Try
 
@@ -597,7 +599,7 @@ Partial Module modDataControl
                 'Start a transaction to insert the version value into the ztblVersion table.
                 '-------------------------------------------------------------------------------------------
                 strSQL = "INSERT INTO ztblVersion ( Version, VersionDescription, VersionDate ) Values(" & _
-                         3.4F & ",'Updated by system' , Now()) ;"
+                         3.4F.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",'Updated by system' , Now()) ;"
                 cmd.CommandText = strSQL
                 cmd.Connection = cnADO
                 cmd.ExecuteNonQuery()
