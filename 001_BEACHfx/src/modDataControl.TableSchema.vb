@@ -228,10 +228,10 @@ Partial Module modDataControl
                 If (dfCurrentField.ExtendedProperties.Item("Required") Is Nothing) Then
                     ' If the current column is the primary key or a foreign key in the table
                     ' it is required
-                    If ((dfCurrentField.ColumnName = strPrimaryKey) Or (Array.IndexOf(arForeignKeys, dfCurrentField.ColumnName) <> -1)) Then
+                    If ((Array.IndexOf(strPrimaryKey.Split(","c), dfCurrentField.ColumnName) <> -1) Or (Array.IndexOf(arForeignKeys, dfCurrentField.ColumnName) <> -1)) Then
                         ' Key columns are required and never allow cut. This is decided only
-                        ' when the column name equals the whole primary key text or one entry
-                        ' of the foreign key array.
+                        ' when the column name equals one entry of the comma delimited primary
+                        ' key text or one entry of the foreign key array.
                         dfCurrentField.ExtendedProperties.Add("Required", True)
                         dfCurrentField.ExtendedProperties.Add("AllowCutFromColumn", False)
                     Else
@@ -271,7 +271,7 @@ Partial Module modDataControl
         Catch ex As Exception
             WriteUnhandledError("modDataControl", "SetRequiredColumns", ex, "")
         Finally
-            dfCurrentField.Dispose()
+            dfCurrentField = Nothing
         End Try
     End Function
 
@@ -454,7 +454,7 @@ Partial Module modDataControl
             WriteUnhandledError("modDataControl", "AllowZeroLengthColumns", ex, "")
 
         Finally
-            dfCurrentField.Dispose()
+            dfCurrentField = Nothing
         End Try
     End Function
 
@@ -471,7 +471,7 @@ Partial Module modDataControl
                 dvColumnSettings.RowFilter = "TableName='" & dfCurrentField.ExtendedProperties.Item("TableName") & "' AND ColumnName='" & dfCurrentField.ColumnName & "'"
 
                 ' If unique columns, add extended properties and set flags
-                If (dvColumnSettings.Count > 1) Then
+                If (dvColumnSettings.Count > 0) Then
                     If (CBool(dvColumnSettings.Item(0).Item("UniqueColumn")) = True) Then
                         dfCurrentField.ExtendedProperties.Add("UniqueColumn", True)
                     End If
@@ -480,7 +480,7 @@ Partial Module modDataControl
         Catch ex As Exception
             WriteUnhandledError("modDataControl", "SetCutPasteProperties", ex, "")
         Finally
-            dfCurrentField.Dispose()
+            dfCurrentField = Nothing
         End Try
     End Function
 
