@@ -312,7 +312,7 @@ Partial Module modDataControl
                                              ByVal enumDBType As DatabaseType) As Boolean
 
         Dim strDBName As String = ""
-        Dim connTmp As OleDb.OleDbConnection
+        Dim connTmp As OleDb.OleDbConnection = Nothing
         Dim comTmp As OleDb.OleDbCommand
 
         Dim blnReturn As Boolean = True
@@ -408,6 +408,9 @@ WrapUp:
             WriteUnhandledError("CheckDatabaseConnection", "modDataControl", ex, "")
             blnReturn = False
         Finally
+            If connTmp IsNot Nothing Then
+                Call disconnectFromData(connTmp)
+            End If
             If Not blnReturn Then
                 MsgBox("One or more of your project databases could not be accessed.  You will need to use the Project Manager to repair your project.", MsgBoxStyle.Exclamation, "Project cannot be opened!")
             End If
@@ -523,6 +526,7 @@ WrapUp:
             WriteUnhandledError("UpgradeInputDatabaseFromVersion1_4_to_1_5", "modDataControl", ex, "")
             blnReturn = False
         Finally
+            If catTmp IsNot Nothing Then catTmp.ActiveConnection = Nothing
             ' The result of this step is the result of every later step in the chain. A failure
             ' here stops the chain and returns False.
             If blnReturn Then
@@ -656,6 +660,7 @@ WrapUp:
             WriteUnhandledError("UpgradeInputDatabaseFromVersion1_5_to_1_6", "modDataControl", ex, "")
             blnReturn = False
         Finally
+            If catTmp IsNot Nothing Then catTmp.ActiveConnection = Nothing
             ' Continues to the 1.6 to 1.7 step only when every column step and SetAllItemsActive
             ' succeeded.
             If blnReturn Then
@@ -695,6 +700,7 @@ WrapUp:
             WriteUnhandledError("UpgradeInputDatabaseFromVersion1_6_to_1_7", "modDataControl", ex, "")
             blnReturn = False
         Finally
+            If catSchema IsNot Nothing Then catSchema.ActiveConnection = Nothing
             ' Same chaining rule as the earlier steps: return the result of the next step, or
             ' False if this one failed.
             If blnReturn Then
