@@ -195,6 +195,7 @@ Partial Module modDataControl
             ' This runs before the next step is called, because the chained call happens later in
             ' this same Finally block.
             DisconnectFromData(objConnection)
+            If objCatalog IsNot Nothing Then objCatalog.ActiveConnection = Nothing
 
             ' The next step starts only after this one succeeded. On failure False goes straight
             ' back to the caller, and the logged entry names the step that failed.
@@ -215,6 +216,7 @@ Partial Module modDataControl
         Dim blnOK As Boolean = False
         Dim strSQL As String = ""
         Dim blnColumnExists As Boolean = False
+        Dim objCatalog As ADOX.Catalog = Nothing
         Dim objTable As ADOX.Table = Nothing
         Dim strConnection As String = ""
         Dim sqlCommand As OleDbCommand = Nothing
@@ -222,7 +224,7 @@ Partial Module modDataControl
 
         Try
 
-            Dim objCatalog As ADOX.Catalog = New ADOX.Catalog
+            objCatalog = New ADOX.Catalog
             objTable = New ADOX.Table
             sqlCommand = New OleDbCommand
             objConnection = New OleDbConnection
@@ -257,6 +259,7 @@ Partial Module modDataControl
             blnOK = False
         Finally
             DisconnectFromData(objConnection)
+            If objCatalog IsNot Nothing Then objCatalog.ActiveConnection = Nothing
 
             If blnOK = True Then
                 UpgradeInputDatabaseFromVersion1_8_to_1_9 = UpgradeInputDatabaseFromVersion1_9_to_2_0(objProject)
@@ -403,6 +406,7 @@ Partial Module modDataControl
             blnOK = False
         Finally
             DisconnectFromData(objConnection)
+            If objCatalog IsNot Nothing Then objCatalog.ActiveConnection = Nothing
 
             If blnOK = True Then
                 UpgradeInputDatabaseFromVersion1_9_to_2_0 = UpgradeInputDatabaseFromVersion2_0_to_2_1(objProject)
@@ -545,6 +549,7 @@ Partial Module modDataControl
             blnOK = False
         Finally
             DisconnectFromData(objConnection)
+            If objCatalog IsNot Nothing Then objCatalog.ActiveConnection = Nothing
 
             If blnOK = True Then
                 UpgradeInputDatabaseFromVersion2_0_to_2_1 = UpgradeInputDatabaseFromVersion2_1_to_2_2(objProject)
@@ -603,6 +608,7 @@ Partial Module modDataControl
             blnOK = False
         Finally
             DisconnectFromData(objConnection)
+            If objCatalog IsNot Nothing Then objCatalog.ActiveConnection = Nothing
 
             If blnOK = True Then
                 UpgradeInputDatabaseFromVersion2_1_to_2_2 = UpgradeInputDatabaseFromVersion2_2_to_2_3(objProject)
