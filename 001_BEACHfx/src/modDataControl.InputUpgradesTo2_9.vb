@@ -394,12 +394,12 @@ Partial Module modDataControl
             End If
 
             'populate tblOutputControl if it exists in the database already
-            If cat.Tables.Item("tblOutputControl") IsNot Nothing Then
+            If CatalogHasTable(cat, "tblOutputControl") Then
                 PopulateOutputControlTable(objConnection)
             End If
 
             'populate tblConfigurationSettings if it exists in the database already
-            If cat.Tables.Item("tblConfigurationSettings") IsNot Nothing Then
+            If CatalogHasTable(cat, "tblConfigurationSettings") Then
                 PopulateConfigurationSettingsTable(objConnection)
             End If
 
@@ -606,6 +606,15 @@ Partial Module modDataControl
 
         End Try
 
+    End Function
+
+    Private Function CatalogHasTable(ByVal cat As ADOX.Catalog, ByVal tableName As String) As Boolean
+        For Each tmpTbl As ADOX.Table In cat.Tables
+            If tmpTbl.Name = tableName Then
+                Return True
+            End If
+        Next
+        Return False
     End Function
 
 End Module
