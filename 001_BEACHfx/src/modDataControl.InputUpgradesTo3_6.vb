@@ -1017,7 +1017,7 @@ ExitProc:
                 ' The version is concatenated into the SQL as text, and Now() is evaluated by Jet,
                 ' so the date is the moment the insert executes.
                 strSQL = "INSERT INTO tblInputVersion ( DatabaseVersion, ChangeHistory, ChangeDate ) " & _
-                         "Values(" & CStr(INPUT_OUTPUT_VERSION_SUPPORT_CURRENT) & ",'Updated By System', Now());"
+                         "Values(" & INPUT_OUTPUT_VERSION_SUPPORT_CURRENT.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",'Updated By System', Now());"
                 objCommand.CommandText = strSQL
                 objCommand.Connection = objConnection
                 objCommand.ExecuteNonQuery()
@@ -1059,7 +1059,7 @@ ExitProc:
             If connectToData(objConnection, objProject.Input_Path) Then
 
                 strSQL = "INSERT INTO tblInputVersion ( DatabaseVersion, ChangeHistory, ChangeDate ) " & _
-                         "Values(" & CStr(INPUT_OUTPUT_VERSION_SUPPORT_CURRENT) & ",'Updated By System', Now());"
+                         "Values(" & INPUT_OUTPUT_VERSION_SUPPORT_CURRENT.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",'Updated By System', Now());"
                 objCommand.CommandText = strSQL
                 objCommand.Connection = objConnection
                 objCommand.ExecuteNonQuery()

@@ -105,16 +105,25 @@ Public Class ProjectManagerTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub OpeningAnOlderInputDatabaseUpgradesItTo3_6()
+    ' Also where a comma is the decimal separator: the version is written into the SQL all the same.
+    <Theory>
+    <InlineData("en-US")>
+    <InlineData("de-DE")>
+    Public Sub OpeningAnOlderInputDatabaseUpgradesItTo3_6(ByVal strCulture As String)
         Using gov As New TestGovernor()
             Dim intID As Integer = NewProject(gov, "North Beach")
             Dim strInput As String = Path.Combine(gov.Folder, "NorthBeach.idb")
             FileScalar(gov, strInput, "ALTER TABLE tblScenario DROP COLUMN BatchRun")
             FileScalar(gov, strInput, "UPDATE tblInputVersion SET DatabaseVersion = 3.5")
 
+            Dim culPrevious As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
             Using answers As New MessageBoxAnswers("Yes")
-                checkDatabase(intID)
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(strCulture)
+                Try
+                    checkDatabase(intID)
+                Finally
+                    Threading.Thread.CurrentThread.CurrentCulture = culPrevious
+                End Try
                 Assert.Contains(answers.Shown, Function(s) s.Contains("The IDB you are attempting to open is an older version"))
                 Assert.DoesNotContain(answers.Shown, Function(s) s.Contains("BEACH-fx Error") OrElse s.Contains("Upgrade Failed"))
             End Using
