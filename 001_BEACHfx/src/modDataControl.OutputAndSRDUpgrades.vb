@@ -459,10 +459,10 @@ Exit_HERE:
             cmADO = New oleDb.OleDbCommand()
 
             If connectToData(cnADO, objProject.Output_Path) = True Then
-                ' The Single 1.8 is turned into SQL text using the current culture's number
-                ' format, and Now() is evaluated by the database.
+                ' The Single 1.8 is turned into SQL text in the invariant number format, and
+                ' Now() is evaluated by the database.
                 strSQL = "INSERT INTO tblOutputVersion ( DatabaseVersion, ChangeHistory, ChangeDate ) " & _
-                         "Values(" & 1.8F & ",'Updated by system' , Now()) ;"
+                         "Values(" & 1.8F.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",'Updated by system' , Now()) ;"
                 cmADO.CommandText = strSQL
                 cmADO.Connection = cnADO
                 cmADO.ExecuteNonQuery()
@@ -555,7 +555,7 @@ Exit_HERE:
                 ' tblOutputVersion. The 1.8 written here must match the loop bound in
                 ' UpdateOutputDatabase.
                 strSQL = "INSERT INTO tblOutputVersion ( DatabaseVersion, ChangeHistory, ChangeDate ) " & _
-                         "Values(" & 1.8F & ",'Updated By System', Now());"
+                         "Values(" & 1.8F.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",'Updated By System', Now());"
                 cmADO.CommandText = strSQL
                 cmADO.Connection = cnADO
                 cmADO.ExecuteNonQuery()
@@ -622,7 +622,7 @@ Exit_HERE:
     ''' </summary>
     Private Function UpgradeSRDatabaseFromVersion1_0_to_1_1(ByVal objProject As UpdateProjects) As Boolean
 
-        Dim objCatalog As ADOX.Catalog
+        Dim objCatalog As ADOX.Catalog = Nothing
         Dim objTable As ADOX.Table
         Dim objColumn As ADOX.Column
         Dim strConn As String
@@ -694,6 +694,10 @@ Exit_HERE:
 
         Finally
 
+            If objCatalog IsNot Nothing Then
+                objCatalog.ActiveConnection = Nothing
+            End If
+
             If bln1_1Upgrade = True Then
                 ' On success this step runs the 1.1 to 1.2 step and returns its result.
                 UpgradeSRDatabaseFromVersion1_0_to_1_1 = UpgradeSRDatabaseFromVersion1_1_to_1_2(objProject)
@@ -710,11 +714,12 @@ Exit_HERE:
     ''' </summary>
     Private Function UpgradeSRDatabaseFromVersion1_1_to_1_2(ByVal objProject As UpdateProjects) As Boolean
 
-        Dim objCatalog As ADOX.Catalog
+        Dim objCatalog As ADOX.Catalog = Nothing
         Dim objTable As ADOX.Table
         Dim objColumn As ADOX.Column
         Dim strConn As String
         Dim blnFound As Boolean
+        Dim blnSuccess As Boolean = False
 
         Try
 
@@ -748,13 +753,19 @@ Exit_HERE:
 
             End If
 
+            blnSuccess = True
+
         Catch ex As Exception
 
             WriteUnhandledError("UpgradeSRDatabaseFromVersion1_1_to_1_2", "modDataControl", ex)
+            blnSuccess = False
 
         Finally
 
-            UpgradeSRDatabaseFromVersion1_1_to_1_2 = True
+            If objCatalog IsNot Nothing Then
+                objCatalog.ActiveConnection = Nothing
+            End If
+            UpgradeSRDatabaseFromVersion1_1_to_1_2 = blnSuccess
 
         End Try
 
@@ -777,7 +788,7 @@ Exit_HERE:
 
             If connectToData(cnADO, objProject.SRD_Path) = True Then
                 strSQL = "INSERT INTO tblSRDVersion ( DatabaseVersion, ChangeHistory ) " & _
-                         "Values(" & 1.2F & ",'Updated By System');"
+                         "Values(" & 1.2F.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",'Updated By System');"
                 cmADO.CommandText = strSQL
                 cmADO.Connection = cnADO
                 cmADO.ExecuteNonQuery()
