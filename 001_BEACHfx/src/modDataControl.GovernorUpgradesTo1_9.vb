@@ -378,6 +378,7 @@ Partial Module modDataControl
             WriteUnhandledError("UpgradeGovernorDatabaseFromVersion1_8_To_1_9", "modDataControl", ex, "")
             bSuccess = False
         Finally
+            If conn IsNot Nothing Then conn.Dispose()
             If (bSuccess) Then
                 ' As in the previous step, the chain continues only on success and this function
                 ' returns the chained result.
