@@ -23,6 +23,7 @@ Partial Module modDataControl
         Dim blnSuccess As Boolean = False
         Dim strSQL As String = ""
         Dim cat As ADOX.Catalog = Nothing
+        Dim conn As OleDbConnection = Nothing
         Dim blnFound As Boolean
 
         Try
@@ -32,7 +33,7 @@ Partial Module modDataControl
 
             'Table:
             Dim tbl As New ADOX.Table
-            Dim conn As New OleDbConnection
+            conn = New OleDbConnection
             Dim cmd As New OleDbCommand
             Dim comm As New OleDbCommand
 
@@ -179,6 +180,11 @@ Partial Module modDataControl
 
         Finally
 
+            If (conn IsNot Nothing) Then
+                conn.Close()
+                conn.Dispose()
+            End If
+            If cat IsNot Nothing Then cat.ActiveConnection = Nothing
             ' The return value is set in Finally, so it is the same whether or not an error was
             ' logged. A failure here never runs later version upgrades.
             If (blnSuccess) Then
