@@ -400,6 +400,9 @@ Partial Module modDataControl
 
         Finally
 
+            If Connection IsNot Nothing Then Connection.Dispose()
+            If cat IsNot Nothing Then cat.ActiveConnection = Nothing
+
             ' Each step chains to the next from Finally, so the value returned is True only when
             ' this step and every later one succeed. A failure here stops the chain and later
             ' steps never run.
@@ -510,6 +513,9 @@ Partial Module modDataControl
             UpgradeDatabaseSuccessful = False
 
         Finally
+
+            If Connection IsNot Nothing Then Connection.Dispose()
+            If cat IsNot Nothing Then cat.ActiveConnection = Nothing
 
             If UpgradeDatabaseSuccessful Then
                 ' On success, returns the 2.2 to 2.3 step's result, so callers see the outcome of
