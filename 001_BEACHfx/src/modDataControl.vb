@@ -131,6 +131,10 @@ Partial Module modDataControl
                     End Select
 
                     rs.Close()
+                Else
+                    retVal = False
+                    MsgBox("A connection to the database you specified could not be established.  " + ControlChars.NewLine + "Please ensure that the database you are connecting to is a valid Shoreline Protection database.", MsgBoxStyle.Critical, "Connection Failed")
+                    Exit Function
                 End If
 
                 ' Set only after the governor has been opened and its version read. An
@@ -185,6 +189,7 @@ Partial Module modDataControl
                     MsgBox("There was a problem determining which project to open.  This could happen if no projects exist or if none are currently selected." & vbNewLine & _
                            "Please use the Project Manager to either create a new project or select the project you would like to open.", MsgBoxStyle.Information, "Current Project Not Found")
                     strProjectName = ""
+                    retVal = False
                     Exit Function
                 End If
 
@@ -194,18 +199,21 @@ Partial Module modDataControl
                 'check to ensure the database path is still valid
                 If Not CheckDatabaseConnection(conn, recProjectData, recProjectData.Input_Path, recProjectData.ProjectName, DatabaseType.Input) Then
                     If clsFormInstances.Explorer Is Nothing Then strProjectName = ""
+                    retVal = False
                     Exit Function
                 End If
 
                 If Not CheckDatabaseConnection(conn, recProjectData, recProjectData.Output_Path,
                     recProjectData.ProjectName, DatabaseType.Output) Then
                     If clsFormInstances.Explorer Is Nothing Then strProjectName = ""
+                    retVal = False
                     Exit Function
                 End If
 
                 If Not CheckDatabaseConnection(conn, recProjectData, recProjectData.SRD_Path,
                     recProjectData.ProjectName, DatabaseType.StormResponse) Then
                     If clsFormInstances.Explorer Is Nothing Then strProjectName = ""
+                    retVal = False
                     Exit Function
                 End If
 
@@ -214,7 +222,14 @@ Partial Module modDataControl
                 'now we need to open a connection to the Input Path to check the DB and Versioning
                 'information
                 connInput = New OleDbConnection
-                Call connectToData(connInput, recProjectData.Input_Path)
+                If Not connectToData(connInput, recProjectData.Input_Path) Then
+                    retVal = False
+                    strProjectName = ""
+                    MsgBox("There was a problem accessing the linked Project files." & ControlChars.NewLine &
+                           "This could be caused by moving and/or deleting any project files." & ControlChars.NewLine &
+                           "Please use the Project Manager to locate the missing files.", MsgBoxStyle.Critical, "Connection Error")
+                    Exit Function
+                End If
 
                 strSQL = "SELECT DatabaseVersion FROM tblInputVersion ORDER BY DatabaseVersion DESC;"
                 cmdInputPath.Connection = connInput
@@ -242,11 +257,13 @@ Partial Module modDataControl
                     If Not needGovOfflineUpgrade AndAlso MsgBox("The IDB you are attempting to open is an older version and may not be compatible with the current Governor.  Would you like to upgrade your IDB?  Your ODB and SRD will also be upgraded if required.", MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Attention") = MsgBoxResult.No Then
                         MsgBox("Project cannot be opened by this version of Beach-fx until your IDB has been upgraded.", MsgBoxStyle.Information, "Unable to Open Project")
                         If clsFormInstances.Explorer Is Nothing Then strProjectName = ""
+                        retVal = False
                         Exit Function
                     End If
                     If Not UpdateInputDatabase(iDBver, recProjectData.Input_Path) Then
                         MsgBox("An error occured while attempting to update the intput database.", MsgBoxStyle.Exclamation, "Update Error")
                         strProjectName = ""
+                        retVal = False
                         Exit Function
                     End If
                 End If 'needPossibleUpgrade
@@ -256,7 +273,14 @@ Partial Module modDataControl
 
                 'now we need to open a connection to the Output Path to check the DB and Versioning
                 'information
-                Call connectToData(connInput, recProjectData.Output_Path)
+                If Not connectToData(connInput, recProjectData.Output_Path) Then
+                    retVal = False
+                    strProjectName = ""
+                    MsgBox("There was a problem accessing the linked Project files." & ControlChars.NewLine &
+                           "This could be caused by moving and/or deleting any project files." & ControlChars.NewLine &
+                           "Please use the Project Manager to locate the missing files.", MsgBoxStyle.Critical, "Connection Error")
+                    Exit Function
+                End If
 
                 strSQL = "SELECT DatabaseVersion FROM tblOutputVersion ORDER BY DatabaseVersion DESC;"
                 cmdInputPath.Connection = connInput
@@ -281,11 +305,13 @@ Partial Module modDataControl
                     If (Not needGovOfflineUpgrade And Not needPossibleUpgrade) AndAlso MsgBox("The ODB you are attempting to open is an older version and may not be compatible with the current Governor.  Would you like to upgrade your ODB?  Your SRD will also be upgraded if required.", MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Attention") = MsgBoxResult.No Then
                         MsgBox("Project cannot be opened by this version of Beach-fx until your ODB has been upgraded.", MsgBoxStyle.Information, "Unable to Open Project")
                         If clsFormInstances.Explorer Is Nothing Then strProjectName = ""
+                        retVal = False
                         Exit Function
                     End If
                     If Not UpdateOutputDatabase(oDBver, recProjectData.Output_Path) Then
                         MsgBox("An error occured while attempting to update the output database.", MsgBoxStyle.Exclamation, "Update Error")
                         strProjectName = ""
+                        retVal = False
                         Exit Function
                     End If
                 End If
@@ -320,10 +346,14 @@ Partial Module modDataControl
                     ' Clears the flag on every project so the Project Manager opens with none
                     ' preselected.
                     strSQL = "UPDATE tblProjects SET tblProjects.CurrentProject = False;"
+                    ' CheckDatabaseConnection left conn on a project file, so the governor is opened again.
+                    Call connectToData(conn)
+                    cmdInputPath.Connection = conn
                     cmdInputPath.CommandText = strSQL
                     cmdInputPath.ExecuteNonQuery()
 
                     strProjectName = ""
+                    retVal = False
 
                     MsgBox("There was a problem accessing the linked Project files." & ControlChars.NewLine &
                            "This could be caused by moving and/or deleting any project files." & ControlChars.NewLine &
@@ -373,6 +403,7 @@ Partial Module modDataControl
             Exit Function
         Catch ex As Exception
             WriteUnhandledError("checkDatabase", "modDataControl", ex, strSQL)
+            retVal = False
             Exit Function
 
         Finally
@@ -595,6 +626,7 @@ Partial Module modDataControl
         Finally
             Call disconnectFromData(conn)
             conn = Nothing
+            If cat IsNot Nothing Then cat.ActiveConnection = Nothing
             cat = Nothing
             tbl = Nothing
             cmd = Nothing
