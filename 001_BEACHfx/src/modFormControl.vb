@@ -57,6 +57,8 @@ Module modFormControl
                 Case strProjectName = "" AndAlso strDatabaseFilePath = ""  'Others
                     mnuMenu.Tools("mnuFileProjectManager").SharedProps.Enabled = False
                     mnuMenu.Tools("mnuLaunchExplorer").SharedProps.Enabled = False
+                    mnuMenu.Tools("mnuLaunchScenarioManager").SharedProps.Enabled = False
+                    mnuMenu.Tools("mnuLaunchLookupEditor").SharedProps.Enabled = False
 
                     mnuMenu.Tools("mnuResultsReports").SharedProps.Enabled = False
                     mnuMenu.Tools("mnuResultsGraphs").SharedProps.Enabled = False
