@@ -21,6 +21,7 @@ Partial Module modImportTemplates
         Dim conExcelData As OleDb.OleDbConnection = Nothing
         Dim dtrExcelData As OleDb.OleDbDataReader = Nothing
         Dim cmdExcelData As OleDb.OleDbCommand = Nothing
+        Dim trnImport As OleDb.OleDbTransaction = Nothing
         Dim dr As DataRow = Nothing 'rowData
         Dim intNumDamElements As Integer = 0
         Dim intCurrentContent As Integer = 0
@@ -93,6 +94,8 @@ Partial Module modImportTemplates
                 End Try
 
                 comImportData.Connection = conImportData
+                trnImport = conImportData.BeginTransaction()
+                comImportData.Transaction = trnImport
 
                 Dim cmdCommand As New OleDb.OleDbCommand
                 Dim drReader As OleDb.OleDbDataReader
@@ -104,6 +107,7 @@ Partial Module modImportTemplates
                     strSQL = "SELECT DISTINCT dei.DamageElementExternalID FROM tblDamageElementInventory dei WHERE dei.DamageElementExternalID IS NOT NULL"
                     cmdCommand.CommandText = strSQL
                     cmdCommand.Connection = conImportData
+                    cmdCommand.Transaction = trnImport
                     drReader = cmdCommand.ExecuteReader()
 
                     With drReader
@@ -128,9 +132,9 @@ Partial Module modImportTemplates
                         swOutputFile.WriteLine()
                         swOutputFile.WriteLine("Overwriting existing Damage Elements")
                     End If
-                    ' Overwrite empties the table before any sheet row is checked, and outside any
-                    ' transaction. A sheet with no valid rows, or a failure later on, therefore
-                    ' leaves the table empty. DELETE * is Access SQL syntax.
+                    ' Overwrite empties the table before any sheet row is checked, inside the import
+                    ' transaction. A sheet whose rows all fail validation, or a failure later on,
+                    ' rolls the delete back. DELETE * is Access SQL syntax.
                     strSQL = "DELETE * FROM tblDamageElementInventory"
                     comImportData.CommandText = strSQL
                     comImportData.ExecuteNonQuery()
@@ -144,6 +148,7 @@ Partial Module modImportTemplates
 
                 strSQL = "SELECT * FROM tblDamageElementInventory;"
                 adpDamElem = New OleDb.OleDbDataAdapter(strSQL, conImportData)
+                adpDamElem.SelectCommand.Transaction = trnImport
                 daDamElem = New DataTable("tblDamageElementInventory")
                 adpDamElem.Fill(daDamElem)
                 cbDamElem = New OleDb.OleDbCommandBuilder(adpDamElem)
@@ -157,17 +162,20 @@ Partial Module modImportTemplates
                 adpDamElem.InsertCommand = cbDamElem.GetInsertCommand()
                 adpDamElem.DeleteCommand = cbDamElem.GetDeleteCommand()
                 adpDamElem.UpdateCommand = cbDamElem.GetUpdateCommand()
+                adpDamElem.InsertCommand.Transaction = trnImport
+                adpDamElem.DeleteCommand.Transaction = trnImport
+                adpDamElem.UpdateCommand.Transaction = trnImport
 
                 intNumDamElements = 0
-                Dim curRow As Integer = 0
+                Dim curRow As Integer = 1
 
 
                 With dtrExcelData
 
                     Do While .Read()
-                        'With Excel this will give the actual line number.  Need to add 2 to get the row in excel.
-                        'Subtract the 1 for the header and another 1 since the datareader row is zero based.
-                        curRow = intNumDamElements + colErrors.Count + 2
+                        'With Excel this will give the actual line number.  Counting starts at 1 for the header,
+                        'so the first row read is row 2 in excel.
+                        curRow = curRow + 1
 
                         ' The checks run in order and stop at the first failure. A row with
                         ' several bad cells logs only one error and is skipped, so its other
@@ -289,7 +297,7 @@ Partial Module modImportTemplates
                                     dblFirstFloorElevationMaxValue = CDbl(IIf(IsDBNull(dtrExcelData("DEFirstFloorElevationP3")), 0, dtrExcelData("DEFirstFloorElevationP3")))
 
                                     If Not (dblFirstFloorElevationMinValue <= dblFirstFloorElevationMostLikelyValue AndAlso dblFirstFloorElevationMostLikelyValue <= dblFirstFloorElevationMaxValue) Then
-                                        colErrors.Add(CreateBad3PointDistributionError("DEFirstFloorElevationP1", "First Floor Elevation Min", "DEFirstFloorElevationP2", "First Floor Elevation Most Likely", "DEFirstFloorElevationValueP3", "First Floor Elevation Max", dblFirstFloorElevationMinValue, dblFirstFloorElevationMostLikelyValue, dblFirstFloorElevationMaxValue, dblFirstFloorElevationMinValue, curRow))
+                                        colErrors.Add(CreateBad3PointDistributionError("DEFirstFloorElevationP1", "First Floor Elevation Min", "DEFirstFloorElevationP2", "First Floor Elevation Most Likely", "DEFirstFloorElevationP3", "First Floor Elevation Max", dblFirstFloorElevationMinValue, dblFirstFloorElevationMostLikelyValue, dblFirstFloorElevationMaxValue, dblFirstFloorElevationMinValue, curRow))
                                     End If
 
                                     '   TIMETOREBUILDP values
@@ -358,7 +366,14 @@ Partial Module modImportTemplates
                 End With
 
                 'DA is updated at the end for performance reasons
-                adpDamElem.Update(daDamElem)
+                If blnOverWrite AndAlso intNumDamElements = 0 AndAlso colErrors.Count > 0 Then
+                    'No row could be imported, so keep the existing Damage Elements
+                    trnImport.Rollback()
+                Else
+                    adpDamElem.Update(daDamElem)
+                    trnImport.Commit()
+                End If
+                trnImport = Nothing
 
 
                 If blnImportLog Then
@@ -400,6 +415,10 @@ Partial Module modImportTemplates
 
         Catch ex As Exception
             WriteUnhandledError("ImportDamageElements", "modImportTemplates", ex, "")
+            If trnImport IsNot Nothing Then
+                trnImport.Rollback()
+            End If
+            intNumDamElements = 0
         Finally
             ' Both connections are closed here on every path, including the early exit for a wrong
             ' template.
@@ -419,7 +438,7 @@ Partial Module modImportTemplates
 
             ' This runs on every exit, including Exit Function and the catch. The result is -1 for
             ' a wrong template and 0 if the project database did not connect. Otherwise it is the
-            ' number of rows added to the data table so far, even when the catch ran.
+            ' number of rows saved, or 0 when the catch ran.
             ImportDamageElements = intNumDamElements
         End Try
 
