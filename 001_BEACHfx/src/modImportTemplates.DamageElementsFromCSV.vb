@@ -33,6 +33,7 @@ Partial Module modImportTemplates
         Dim dbSQLConnection As OleDbConnection = Nothing
         Dim dbSQLCommand As OleDbCommand = Nothing
         Dim dbCommandBldr As OleDbCommandBuilder = Nothing
+        Dim dbTransaction As OleDbTransaction = Nothing
 
         Dim cdbSQLDataAdapter As OleDbDataAdapter = Nothing
         Dim cdbSQLTable As DataTable = Nothing
@@ -209,6 +210,8 @@ Partial Module modImportTemplates
                 ' cannot be parsed aborts before any existing damage element is removed.
                 If blnOverWrite Then
                     'If overwriting then delete all existing records
+                    dbTransaction = dbSQLConnection.BeginTransaction()
+                    dbSQLCommand.Transaction = dbTransaction
                     strDBCriteria = "DELETE * FROM tblDamageElementInventory"
                     dbSQLCommand.CommandText = strDBCriteria
                     Call dbSQLCommand.ExecuteNonQuery()
@@ -219,6 +222,7 @@ Partial Module modImportTemplates
                 ' When appending, Fill loads every existing row. Those rows stay Unchanged, so
                 ' Update after the loop sends only the rows added in the loop, as inserts.
                 cdbSQLDataAdapter = New OleDbDataAdapter(strDBCriteria, dbSQLConnection)
+                cdbSQLDataAdapter.SelectCommand.Transaction = dbTransaction
                 'Fill a data table with the database's blank schema
                 cdbSQLTable = New DataTable("tblDamageElementInventory")
                 cdbSQLDataAdapter.Fill(cdbSQLTable)
@@ -233,16 +237,19 @@ Partial Module modImportTemplates
                 cdbSQLDataAdapter.InsertCommand = dbCommandBldr.GetInsertCommand()
                 cdbSQLDataAdapter.DeleteCommand = dbCommandBldr.GetDeleteCommand()
                 cdbSQLDataAdapter.UpdateCommand = dbCommandBldr.GetUpdateCommand()
+                cdbSQLDataAdapter.InsertCommand.Transaction = dbTransaction
+                cdbSQLDataAdapter.DeleteCommand.Transaction = dbTransaction
+                cdbSQLDataAdapter.UpdateCommand.Transaction = dbTransaction
 
                 errorCount = 0
-                Dim lngCurrentRowNum As Integer = 0
+                Dim lngCurrentRowNum As Integer = 1
                 Dim blnActive As Boolean = True
 
                 With dbReader
                     Do While dbReader.Read()
                         'Keep track of the number of lines for error reporting.
                         'MAKE SURE TO ADJUST TO MATCH THE ACTUAL CSV ROW BECAUSE OF THE HEADER ROW AND ZERO BASING
-                        lngCurrentRowNum = errorCount + colValidationErrors.Count + 1 + 1
+                        lngCurrentRowNum += 1
                         'Validate the data.
                         'Check for required fields
                         If IsDBNull(dbReader.Item("LotExternalID")) Then
@@ -339,7 +346,7 @@ Partial Module modImportTemplates
                             ' exactly, so IDs that differ only in case are treated as distinct.
                             If (intDamageElementIndex < 0) Then
                                 'Check for duplicate records if we are not overwriting before using parent tables to validate parent keys because the user will probably want to know sooner if they specify the incorrect parent
-                                blnActive = (CStr(dbReader.Item("DamageElementActive")).ToUpper = "TRUE")
+                                blnActive = (CStr(dbReader.Item("DamageElementActive")).ToUpper.Trim = "TRUE")
 
                                 'Check the parent keys.
                                 intDamageElementTypeID = Int32.MinValue
@@ -405,7 +412,7 @@ Partial Module modImportTemplates
                                                     sngDEFirstFloorElevationP2 = IIf(IsDBNull(dbReader.Item("DEFirstFloorElevationP2")), 0, dbReader.Item("DEFirstFloorElevationP2"))
                                                     sngDEFirstFloorElevationP3 = IIf(IsDBNull(dbReader.Item("DEFirstFloorElevationP3")), 0, dbReader.Item("DEFirstFloorElevationP3"))
                                                     If Not (sngDEFirstFloorElevationP1 <= sngDEFirstFloorElevationP2 AndAlso sngDEFirstFloorElevationP2 <= sngDEFirstFloorElevationP3) Then
-                                                        colValidationErrors.Add(CreateBad3PointDistributionError("DEFirstFloorElevationP1", "First Floor Elevation Min", "DEFirstFloorElevationP2", "First Floor Elevation Most Likely", "DEFirstFloorElevationValueP3", "First Floor Elevation Max", sngDEFirstFloorElevationP1, sngDEFirstFloorElevationP2, sngDEFirstFloorElevationP3, sngDEFirstFloorElevationP1, lngCurrentRowNum))
+                                                        colValidationErrors.Add(CreateBad3PointDistributionError("DEFirstFloorElevationP1", "First Floor Elevation Min", "DEFirstFloorElevationP2", "First Floor Elevation Most Likely", "DEFirstFloorElevationP3", "First Floor Elevation Max", sngDEFirstFloorElevationP1, sngDEFirstFloorElevationP2, sngDEFirstFloorElevationP3, sngDEFirstFloorElevationP1, lngCurrentRowNum))
                                                     End If
 
                                                     sngTimeToRebuildP1 = IIf(IsDBNull(dbReader.Item("TimeToRebuildP1")), 0, dbReader.Item("TimeToRebuildP1"))
@@ -484,6 +491,10 @@ Partial Module modImportTemplates
                 End With
                 'Update the database with the table we've built from the CSV.
                 Call cdbSQLDataAdapter.Update(cdbSQLTable)
+                If dbTransaction IsNot Nothing Then
+                    dbTransaction.Commit()
+                    dbTransaction = Nothing
+                End If
 
                 ' Ok the records have been inserted.  Lets clean up and get out.
                 blnErrorsOccurred = (colValidationErrors.Count > 0)
@@ -510,6 +521,10 @@ Partial Module modImportTemplates
         Catch ex As Exception
             ' Any other exception, including one raised by Update after the loop, is logged here
             ' and makes the function return -1.
+            If dbTransaction IsNot Nothing Then
+                dbTransaction.Rollback()
+                dbTransaction = Nothing
+            End If
             Call WriteUnhandledError("ImportDamageElementsFromCSV", "modImportTemplates", ex, "")
             errorCount = -1
             blnErrorsOccurred = True
