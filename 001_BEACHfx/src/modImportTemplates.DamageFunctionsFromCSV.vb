@@ -25,6 +25,7 @@ Partial Module modImportTemplates
         Dim adAdapter As OleDbDataAdapter = Nothing
         Dim adAdapter2 As OleDbDataAdapter = Nothing
         Dim cbCommandBuilder As OleDbCommandBuilder = Nothing
+        Dim trnBeachFx As OleDbTransaction = Nothing
         Dim tblFunctionDescriptionGroup As DataTable = Nothing
         Dim tblFunctionGrouped As DataTable = Nothing
         Dim drCurRow As DataRow = Nothing
@@ -172,9 +173,12 @@ Partial Module modImportTemplates
 
                     ' Overwrite removes all groups and points. Links in
                     ' tblDamageFunctionLookupGrouped are not deleted; they are remapped at the
-                    ' end.
+                    ' end. The deletes, the adapter updates and the remapping run in one
+                    ' transaction, so if a later step throws, the existing data is kept.
                     strSQL = "DELETE * FROM tblFunctionDescriptionGroup"
                     cmdBeachFx.Connection = conBeachFx
+                    trnBeachFx = conBeachFx.BeginTransaction()
+                    cmdBeachFx.Transaction = trnBeachFx
                     cmdBeachFx.CommandText = strSQL
                     cmdBeachFx.ExecuteNonQuery()
 
@@ -186,6 +190,7 @@ Partial Module modImportTemplates
 
                 strSQL = "SELECT * FROM tblFunctionDescriptionGroup"
                 adAdapter = New OleDbDataAdapter(strSQL, conBeachFx)
+                adAdapter.SelectCommand.Transaction = trnBeachFx
                 tblFunctionDescriptionGroup = New DataTable("tblFunctionDescriptionGroup")
                 adAdapter.Fill(tblFunctionDescriptionGroup)
 
@@ -193,9 +198,13 @@ Partial Module modImportTemplates
                 adAdapter.InsertCommand = cbCommandBuilder.GetInsertCommand
                 adAdapter.DeleteCommand = cbCommandBuilder.GetDeleteCommand
                 adAdapter.UpdateCommand = cbCommandBuilder.GetUpdateCommand
+                adAdapter.InsertCommand.Transaction = trnBeachFx
+                adAdapter.DeleteCommand.Transaction = trnBeachFx
+                adAdapter.UpdateCommand.Transaction = trnBeachFx
 
                 strSQL = "SELECT * FROM tblFunctionGrouped"
                 adAdapter2 = New OleDbDataAdapter(strSQL, conBeachFx)
+                adAdapter2.SelectCommand.Transaction = trnBeachFx
                 tblFunctionGrouped = New DataTable("tblFunctionGrouped")
                 adAdapter2.Fill(tblFunctionGrouped)
 
@@ -203,6 +212,9 @@ Partial Module modImportTemplates
                 adAdapter2.InsertCommand = cbCommandBuilder.GetInsertCommand
                 adAdapter2.DeleteCommand = cbCommandBuilder.GetDeleteCommand
                 adAdapter2.UpdateCommand = cbCommandBuilder.GetUpdateCommand
+                adAdapter2.InsertCommand.Transaction = trnBeachFx
+                adAdapter2.DeleteCommand.Transaction = trnBeachFx
+                adAdapter2.UpdateCommand.Transaction = trnBeachFx
 
                 'Add records for each Function Type ID
                 intRecordCount = 0 ' reset record count before table load
@@ -300,6 +312,7 @@ Partial Module modImportTemplates
                     strSQL = "SELECT fdg.FunctionDescriptionGroupID FROM tblFunctionDescriptionGroup fdg WHERE fdg.FunctionDescriptionGroupName = ?"
 
                     curCommand = New OleDbCommand(strSQL, conBeachFx)
+                    curCommand.Transaction = trnBeachFx
                     curCommand.Parameters.AddWithValue("?", arlFunctionDescriptionNames.Item(j))
                     curReader = curCommand.ExecuteReader()
 
@@ -308,7 +321,7 @@ Partial Module modImportTemplates
 
                         ' errorcnt counts rows in this sorted order. The reported row is the
                         ' group's first row number plus the position in the sorted result.
-                        strSQL = "SELECT X, YMin, YMostLikely, YMax FROM [" & strFileName & "] WHERE FunctionDescriptionGroupName = ?" & " ORDER BY CDbl(X), CDbl(YMin)"
+                        strSQL = "SELECT X, YMin, YMostLikely, YMax FROM [" & strFileName & "] WHERE FunctionDescriptionGroupName = ?" & " ORDER BY X, YMin"
 
                         cmdDataFile = New OleDbCommand
                         cmdDataFile.CommandText = strSQL
@@ -393,6 +406,7 @@ Partial Module modImportTemplates
                         ' the old data.
                         strSQL = "SELECT fdg.FunctionDescriptionGroupID FROM tblFunctionDescriptionGroup fdg WHERE UCase(fdg.FunctionDescriptionGroupName) = ?;"
                         curCommand.Connection = conBeachFx
+                        curCommand.Transaction = trnBeachFx
                         curCommand.CommandText = strSQL
                         curCommand.Parameters.Clear()
                         curCommand.Parameters.AddWithValue("?", arlFunctionDescriptionGroupNames(j))
@@ -418,6 +432,10 @@ Partial Module modImportTemplates
                         j += 1
                     Next
                 End If
+                If trnBeachFx IsNot Nothing Then
+                    trnBeachFx.Commit()
+                    trnBeachFx = Nothing
+                End If
 
                 ' Errors do not undo anything. Every group and point that passed validation has
                 ' already been saved by the adapters.
@@ -437,6 +455,10 @@ Partial Module modImportTemplates
                 End If
             End If
         Catch ex As Exception
+            If trnBeachFx IsNot Nothing Then
+                trnBeachFx.Rollback()
+                trnBeachFx = Nothing
+            End If
             WriteUnhandledError("ImportDamageFunctionFromCSV", "modImportTemplates", ex, strSQL)
             intReturnCode = -1
             blnErrorsOccurred = True
