@@ -23,6 +23,7 @@ Partial Module modImportTemplates
         Dim cmdPACSTOOLS As OleDbCommand = Nothing
         Dim daDamageFunctionLookupGrouped As OleDbDataAdapter = Nothing
         Dim cmdDamageFunctionLookupGrouped As OleDbCommandBuilder = Nothing
+        Dim trnPACSTOOLS As OleDbTransaction = Nothing
 
         Dim datDamageFunctionLookupGrouped As DataTable = Nothing
         Dim drDamageFunction As DataRow = Nothing
@@ -171,15 +172,22 @@ Partial Module modImportTemplates
                     Exit Try
                 End Try
 
+                If objImportFile Is Nothing Then Exit Try
+
                 '-- Overwrite the previously existing data.
+                '-- It shares a transaction with the Update below, so the existing data is kept
+                '-- if a later step throws.
                 strSQL = "DELETE * FROM tblDamageFunctionLookupGrouped"
                 cmdPACSTOOLS.Connection = cnPACSTOOLS
+                trnPACSTOOLS = cnPACSTOOLS.BeginTransaction()
+                cmdPACSTOOLS.Transaction = trnPACSTOOLS
                 cmdPACSTOOLS.CommandText = strSQL
                 cmdPACSTOOLS.ExecuteNonQuery()
 
                 '-- set up dataset for data entry
                 strSQL = "SELECT * FROM tblDamageFunctionLookupGrouped"
                 daDamageFunctionLookupGrouped = New OleDbDataAdapter(strSQL, cnPACSTOOLS)
+                daDamageFunctionLookupGrouped.SelectCommand.Transaction = trnPACSTOOLS
                 datDamageFunctionLookupGrouped = New DataTable("tblDamageFunctionLookupGrouped")
                 ' Filled only to get the table's schema; after the DELETE it holds no rows.
                 daDamageFunctionLookupGrouped.Fill(datDamageFunctionLookupGrouped)
@@ -190,6 +198,9 @@ Partial Module modImportTemplates
                 daDamageFunctionLookupGrouped.InsertCommand = cmdDamageFunctionLookupGrouped.GetInsertCommand
                 daDamageFunctionLookupGrouped.DeleteCommand = cmdDamageFunctionLookupGrouped.GetDeleteCommand
                 daDamageFunctionLookupGrouped.UpdateCommand = cmdDamageFunctionLookupGrouped.GetUpdateCommand
+                daDamageFunctionLookupGrouped.InsertCommand.Transaction = trnPACSTOOLS
+                daDamageFunctionLookupGrouped.DeleteCommand.Transaction = trnPACSTOOLS
+                daDamageFunctionLookupGrouped.UpdateCommand.Transaction = trnPACSTOOLS
 
                 '-- Define a transcript of the export process.
                 lngRecordCount = 0
@@ -298,6 +309,10 @@ Partial Module modImportTemplates
 
                 '-- Update the database.
                 daDamageFunctionLookupGrouped.Update(datDamageFunctionLookupGrouped)
+                If trnPACSTOOLS IsNot Nothing Then
+                    trnPACSTOOLS.Commit()
+                    trnPACSTOOLS = Nothing
+                End If
 
                 '-- Determine whether or not errors occurred.
                 blnErrorsOccurred = (colDamageFunctionLookupErrors.Count > 0)
@@ -317,6 +332,10 @@ Partial Module modImportTemplates
                 End If
             End If
         Catch ex As Exception
+            If trnPACSTOOLS IsNot Nothing Then
+                trnPACSTOOLS.Rollback()
+                trnPACSTOOLS = Nothing
+            End If
             Call WriteUnhandledError("ImportDamageFunctionMatrixFromCSV", "modImportTemplates", ex, "")
             lngRecordCount = -1
             blnErrorsOccurred = True
@@ -368,6 +387,7 @@ Partial Module modImportTemplates
         Dim cmdACCESS As OleDbCommand = Nothing
         Dim daArmorTypes As OleDbDataAdapter = Nothing
         Dim cmdArmorTypes As OleDbCommandBuilder = Nothing
+        Dim trnACCESS As OleDbTransaction = Nothing
 
         Dim datArmorTypes As DataTable = Nothing
         Dim drArmorType As DataRow = Nothing
@@ -445,8 +465,8 @@ Partial Module modImportTemplates
                 If blnOverwrite = False Then
 
                     ' Existing numbers and codes are loaded only when appending. When overwriting,
-                    ' the lists stay empty, so no row counts as a duplicate. The lists are not
-                    ' extended by rows accepted below either.
+                    ' the lists start empty. Rows accepted below are added to them, so a row
+                    ' repeated within the CSV counts as a duplicate.
                     strSQL = "SELECT DISTINCT armor.ArmorTypeNumber, " &
                              "UCase(armor.ArmorTypeCode) " &
                              "FROM tblArmorType armor " &
@@ -493,12 +513,17 @@ Partial Module modImportTemplates
                     Exit Try
                 End Try
 
+                If objImportFile Is Nothing Then Exit Try
+
                 ' Only overwrite mode empties the table, and it does so before any CSV row is
-                ' checked.
+                ' checked. The delete shares a transaction with the Update below, so if a later
+                ' step throws, the existing armor types are kept.
                 If blnOverwrite Then
                     '-- Overwrite the previously existing data.
                     strSQL = "DELETE * FROM tblArmorType"
                     cmdACCESS.Connection = cnACCESS
+                    trnACCESS = cnACCESS.BeginTransaction()
+                    cmdACCESS.Transaction = trnACCESS
                     cmdACCESS.CommandText = strSQL
                     cmdACCESS.ExecuteNonQuery()
                 End If
@@ -508,6 +533,7 @@ Partial Module modImportTemplates
                 ' In append mode Fill loads the existing rows. They stay Unchanged, so Update
                 ' sends only the rows added below.
                 daArmorTypes = New OleDbDataAdapter(strSQL, cnACCESS)
+                daArmorTypes.SelectCommand.Transaction = trnACCESS
                 datArmorTypes = New DataTable("tblArmorType")
                 daArmorTypes.Fill(datArmorTypes)
 
@@ -517,6 +543,9 @@ Partial Module modImportTemplates
                 daArmorTypes.InsertCommand = cmdArmorTypes.GetInsertCommand
                 daArmorTypes.DeleteCommand = cmdArmorTypes.GetDeleteCommand
                 daArmorTypes.UpdateCommand = cmdArmorTypes.GetUpdateCommand
+                daArmorTypes.InsertCommand.Transaction = trnACCESS
+                daArmorTypes.DeleteCommand.Transaction = trnACCESS
+                daArmorTypes.UpdateCommand.Transaction = trnACCESS
 
                 '-- Define a transcript of the export process.
                 lngRecordCount = 0
@@ -585,6 +614,8 @@ Partial Module modImportTemplates
                                     drArmorType.Item("ArmorProtectionLevelP2") = dblArmorTypeLevelP2
                                     drArmorType.Item("ArmorProtectionLevelP3") = dblArmorTypeLevelP3
                                     datArmorTypes.Rows.Add(drArmorType)
+                                    arlArmorTypeNumber.Add(CInt(objImportFile.Item("ArmorTypeNumber")))
+                                    arlArmorTypeCode.Add(CStr(objImportFile.Item("ArmorTypeCode")).ToUpper)
 
                                     '-- Update transcript variables.
                                     lngRecordCount = lngRecordCount + 1
@@ -598,6 +629,10 @@ Partial Module modImportTemplates
 
                 '-- Update the database.
                 daArmorTypes.Update(datArmorTypes)
+                If trnACCESS IsNot Nothing Then
+                    trnACCESS.Commit()
+                    trnACCESS = Nothing
+                End If
 
                 '-- Determine whether or not errors occurred.
                 blnErrorsOccurred = (colArmorTypeErrors.Count > 0)
@@ -617,6 +652,10 @@ Partial Module modImportTemplates
                 End If
             End If
         Catch ex As Exception
+            If trnACCESS IsNot Nothing Then
+                trnACCESS.Rollback()
+                trnACCESS = Nothing
+            End If
             Call WriteUnhandledError("ImportArmorTypesFromCSV", "modImportTemplates", ex, "")
             lngRecordCount = -1
             blnErrorsOccurred = True
