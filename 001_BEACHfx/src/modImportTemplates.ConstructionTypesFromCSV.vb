@@ -34,6 +34,7 @@ Partial Module modImportTemplates
         Dim arrExistingConstructionTypeNumbers As ArrayList = Nothing
         Dim arrExistingConstructionTypeCodes As ArrayList = Nothing
         Dim intIndex As Integer = 0
+        Dim trnData As OleDbTransaction = Nothing
 
         Dim colImportErrors As Collection = Nothing
 
@@ -92,9 +93,8 @@ Partial Module modImportTemplates
                 arrExistingConstructionTypeNumbers = New ArrayList
                 arrExistingConstructionTypeCodes = New ArrayList
 
-                ' In overwrite mode both lists stay empty, so no row is rejected as a duplicate.
-                ' Rows added by this import are never put in the lists, so only types that existed
-                ' before the import are checked.
+                ' In overwrite mode both lists start empty. Each row added by this import is put in
+                ' the lists, so later rows with the same number or code are rejected.
                 If blnOverwrite = False Then
                     'Queries to return the existing Construction Types out so we can see if we need to append or not.
                     strQuery = "SELECT DISTINCT ct.ConstructionTypeNumber, UCase(ct.ConstructionTypeCode) " _
@@ -148,6 +148,8 @@ Partial Module modImportTemplates
                     strQuery = "DELETE * FROM tblConstructionType"
                     cmdDBCommand.Connection = cnData
                     cmdDBCommand.CommandText = strQuery
+                    trnData = cnData.BeginTransaction()
+                    cmdDBCommand.Transaction = trnData
                     cmdDBCommand.ExecuteNonQuery()
 
                 End If
@@ -158,9 +160,11 @@ Partial Module modImportTemplates
                 ' are only added, so Update uses only the insert command.
                 adData = New OleDbDataAdapter(strQuery, cnData)
                 dtConstructionTypes = New DataTable("tblConstructionType")
+                adData.SelectCommand.Transaction = trnData
                 adData.Fill(dtConstructionTypes)
                 cmdBuilder = New OleDbCommandBuilder(adData)
                 adData.InsertCommand = cmdBuilder.GetInsertCommand()
+                adData.InsertCommand.Transaction = trnData
                 adData.DeleteCommand = cmdBuilder.GetDeleteCommand()
                 adData.UpdateCommand = cmdBuilder.GetUpdateCommand()
 
@@ -213,6 +217,8 @@ Partial Module modImportTemplates
                             drConstructionType("ConstructionTypeCode") = drSourceRecords("ConstructionTypeCode")
                             drConstructionType("ConstructionTypeDescription") = drSourceRecords("ConstructionTypeDescription")
                             dtConstructionTypes.Rows.Add(drConstructionType)
+                            arrExistingConstructionTypeNumbers.Add(CInt(drSourceRecords("ConstructionTypeNumber")))
+                            arrExistingConstructionTypeCodes.Add(CStr(drSourceRecords("ConstructionTypeCode")).ToUpper)
                             ' Rows are only staged in the DataTable here. Nothing reaches the
                             ' database until the Update after the loop.
                             lngRecordsCreated += 1
@@ -226,6 +232,10 @@ Partial Module modImportTemplates
 
                 'Update the records in the database
                 adData.Update(dtConstructionTypes)
+                If Not trnData Is Nothing Then
+                    trnData.Commit()
+                    trnData = Nothing
+                End If
                 ' This is True even when other rows were imported, because any rejected row counts
                 ' as an error.
                 blnErrorsOccurred = (colImportErrors.Count > 0)
@@ -250,6 +260,13 @@ Partial Module modImportTemplates
 
         Catch ex As Exception
 
+            If Not trnData Is Nothing Then
+                Try
+                    trnData.Rollback()
+                Catch
+                End Try
+                trnData = Nothing
+            End If
             WriteUnhandledError("ImportConstructionTypesFromCSV", "modImportTemplates", ex, "")
             lngRecordsCreated = -1
             blnErrorsOccurred = True
