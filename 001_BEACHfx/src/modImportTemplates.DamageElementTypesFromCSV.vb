@@ -32,6 +32,7 @@ Partial Module modImportTemplates
         Dim r As DataRow = Nothing
         Dim oDEtNums As ArrayList = Nothing
         Dim oDEtCodes As ArrayList = Nothing
+        Dim trnData As OleDbTransaction = Nothing
         Dim intDamageElementTypeNumberIndex As Integer = 0 'key field index
 
         Try
@@ -95,7 +96,7 @@ Partial Module modImportTemplates
                 oDEtNums = New ArrayList
                 oDEtCodes = New ArrayList
 
-                ' Keys are only loaded when appending. With overwrite both lists stay empty,
+                ' Keys are only loaded when appending. With overwrite both lists start empty,
                 ' because the existing rows are deleted below.
                 If blnOverwrite = False Then
                     'get existing data so we can validate unique key values...
@@ -142,10 +143,13 @@ Partial Module modImportTemplates
                 'if we are overwriting, delete records in data before beginning appending process...
                 If blnOverwrite = True Then
                     ' Runs only after the CSV reader opened. Every later rejected record is simply
-                    ' missing from the rebuilt table.
+                    ' missing from the rebuilt table. The delete shares a transaction with da.Update
+                    ' below, so if a later step throws, the existing records are kept.
                     strDEtCodes = "DELETE * FROM tblDamageElementType"
 
                     cmdData.Connection = conData
+                    trnData = conData.BeginTransaction()
+                    cmdData.Transaction = trnData
                     cmdData.CommandText = strDEtCodes
                     cmdData.ExecuteNonQuery()
                 End If
@@ -154,6 +158,7 @@ Partial Module modImportTemplates
                 strDEtCodes = "SELECT * FROM tblDamageElementType;"
 
                 da = New OleDbDataAdapter(strDEtCodes, conData)
+                da.SelectCommand.Transaction = trnData
                 dt = New DataTable("tblDamageElementType")
                 ' The command builder needs this schema query to generate the insert command used
                 ' by da.Update.
@@ -167,6 +172,9 @@ Partial Module modImportTemplates
                 da.InsertCommand = dbCB.GetInsertCommand
                 da.DeleteCommand = dbCB.GetDeleteCommand
                 da.UpdateCommand = dbCB.GetUpdateCommand
+                da.InsertCommand.Transaction = trnData
+                da.DeleteCommand.Transaction = trnData
+                da.UpdateCommand.Transaction = trnData
 
                 'loop through the recordset.  Check fields for valid data and append records to the data
                 lngRecCount = 0
@@ -251,6 +259,8 @@ Partial Module modImportTemplates
                                     r("CondemnationRatio") = dblCondemnationRatio
                                     r("CondemnableFlag") = CStr(red("CondemnableFlag")).ToUpper = "TRUE"
                                     dt.Rows.Add(r)
+                                    oDEtNums.Add(CInt(red("DamageElementTypeNumber")))
+                                    oDEtCodes.Add(CStr(red("DamageElementTypeCode")).ToUpper)
                                     lngRecCount = lngRecCount + 1
                                 End If
                         End Select
@@ -262,6 +272,10 @@ Partial Module modImportTemplates
 
                 'append the data
                 da.Update(dt)
+                If trnData IsNot Nothing Then
+                    trnData.Commit()
+                    trnData = Nothing
+                End If
 
                 'write any validation errors to the log file and raise a flag that they occured so the process can be stopped
                 blnErrorsOccurred = c.Count > 0
@@ -284,6 +298,10 @@ Partial Module modImportTemplates
             End If
 
         Catch ex As Exception
+            If trnData IsNot Nothing Then
+                trnData.Rollback()
+                trnData = Nothing
+            End If
             Call WriteUnhandledError("ImportDamageElementTypesFromCSV", "modImportTemplates", ex, "")
             lngRecCount = -1
             blnErrorsOccurred = True
