@@ -31,6 +31,7 @@ Partial Module modImportTemplates
         Dim oleBeachCommandBuilder As OleDbCommandBuilder = Nothing
         Dim dtBeach As DataTable = Nothing
         Dim drBeach As DataRow = Nothing
+        Dim trnBeach As OleDbTransaction = Nothing
         Dim aryExistingFeatureNumbers As ArrayList = Nothing
         Dim aryExistingFoundationTypeCodes As ArrayList = Nothing
         Dim lngExistingRecordIndex As Integer = 0
@@ -93,8 +94,8 @@ Partial Module modImportTemplates
                 Dim odrExisting As OleDbDataReader
                 If (blnOverwrite = False) Then
                     ' These lists are loaded only when appending. When overwriting, the table is
-                    ' emptied first and the lists stay empty, so no row is rejected as a
-                    ' duplicate.
+                    ' emptied first and the lists start empty, so only rows repeated within the
+                    ' CSV are rejected as duplicates.
                     strSQL = "SELECT DISTINCT ft.FoundationTypeNumber, ft.FoundationTypeCode " _
                         & "FROM tblFoundationType ft " _
                         & "WHERE ft.FoundationTypeNumber IS NOT NULL AND ft.FoundationTypeCode IS NOT NULL;"
@@ -136,10 +137,14 @@ Partial Module modImportTemplates
                 ' If overwrite existing records, delete all recors
                 If (blnOverwrite) Then
                     ' This runs only after the CSV reader has opened, so an unreadable file exits
-                    ' at the Exit Function above without deleting anything.
+                    ' at the Exit Function above without deleting anything. The delete shares a
+                    ' transaction with the adapter Update below, so if a later step throws, the
+                    ' existing records are kept.
                     strSQL = "DELETE * FROM tblFoundationType"
                     ' Delete all existing records 
                     oleBeachCommand.Connection = oleBeachConnection
+                    trnBeach = oleBeachConnection.BeginTransaction()
+                    oleBeachCommand.Transaction = trnBeach
                     oleBeachCommand.CommandText = strSQL
                     oleBeachCommand.ExecuteNonQuery()
                 End If
@@ -147,6 +152,7 @@ Partial Module modImportTemplates
                 ' Get all records in the tblFoundationType table to add the new records
                 strSQL = "SELECT * FROM tblFoundationType;"
                 oleBeachAdapter = New OleDbDataAdapter(strSQL, oleBeachConnection)
+                oleBeachAdapter.SelectCommand.Transaction = trnBeach
                 dtBeach = New DataTable("tblFoundationType")
                 ' In append mode the existing rows are loaded only to give the DataTable its
                 ' schema, and none of them are changed.
@@ -159,6 +165,9 @@ Partial Module modImportTemplates
                 oleBeachAdapter.InsertCommand = oleBeachCommandBuilder.GetInsertCommand()
                 oleBeachAdapter.DeleteCommand = oleBeachCommandBuilder.GetDeleteCommand()
                 oleBeachAdapter.UpdateCommand = oleBeachCommandBuilder.GetUpdateCommand()
+                oleBeachAdapter.InsertCommand.Transaction = trnBeach
+                oleBeachAdapter.DeleteCommand.Transaction = trnBeach
+                oleBeachAdapter.UpdateCommand.Transaction = trnBeach
 
                 intRecordCount = 0
                 lngErrorRecordNumber = 0
@@ -219,6 +228,8 @@ Partial Module modImportTemplates
                                     drBeach.Item("ShallowFoundation") = CStr(odrData("ShallowFoundation")).ToUpper = "TRUE"
                                     drBeach.Item("FoundationTypeCriticalErosionAmount") = dblFoundationTypeCriticalErosionAmount
                                     dtBeach.Rows.Add(drBeach)
+                                    aryExistingFeatureNumbers.Add(CInt(odrData("FoundationTypeNumber")))
+                                    aryExistingFoundationTypeCodes.Add(CStr(odrData("FoundationTypeCode")))
 
                                     intRecordCount = intRecordCount + 1
                                 End If
@@ -229,6 +240,10 @@ Partial Module modImportTemplates
 
                 ' Update the database with changes (if any)
                 oleBeachAdapter.Update(dtBeach)
+                If trnBeach IsNot Nothing Then
+                    trnBeach.Commit()
+                    trnBeach = Nothing
+                End If
 
                 ' Set errors occurred
                 blnErrorsOccurred = (colErrors.Count > 0)
@@ -249,6 +264,10 @@ Partial Module modImportTemplates
             End If
 
         Catch ex As Exception
+            If trnBeach IsNot Nothing Then
+                trnBeach.Rollback()
+                trnBeach = Nothing
+            End If
             WriteUnhandledError("ImportFoundationTypesFromCSV", "modImportTemplates", ex, "")
             intRecordCount = -1
             blnErrorsOccurred = True
@@ -299,6 +318,7 @@ Partial Module modImportTemplates
         Dim oleBeachCommandBuilder As OleDbCommandBuilder = Nothing
         Dim dtBeach As DataTable = Nothing
         Dim drBeach As DataRow = Nothing
+        Dim trnBeach As OleDbTransaction = Nothing
         Dim aryExistingNourishmentItemNames As ArrayList = Nothing
         Dim colErrors As Collection = Nothing
 
@@ -388,10 +408,14 @@ Partial Module modImportTemplates
                 ' If overwrite existing records, delete all recors
                 If (blnOverwrite) Then
                     ' This runs only after the CSV reader has opened, so an unreadable file exits
-                    ' at the Exit Function above without deleting anything.
+                    ' at the Exit Function above without deleting anything. The delete shares a
+                    ' transaction with the adapter Update below, so if a later step throws, the
+                    ' existing records are kept.
                     strSQL = "DELETE * FROM tblEmergencyNourishmentAlternative"
                     ' Delete all existing records 
                     oleBeachCommand.Connection = oleBeachConnection
+                    trnBeach = oleBeachConnection.BeginTransaction()
+                    oleBeachCommand.Transaction = trnBeach
                     oleBeachCommand.CommandText = strSQL
                     oleBeachCommand.ExecuteNonQuery()
                 End If
@@ -399,6 +423,7 @@ Partial Module modImportTemplates
                 ' Get all records in the tblEmergencyNourishmentAlternative table to add the new records
                 strSQL = "SELECT * FROM tblEmergencyNourishmentAlternative;"
                 oleBeachAdapter = New OleDbDataAdapter(strSQL, oleBeachConnection)
+                oleBeachAdapter.SelectCommand.Transaction = trnBeach
                 dtBeach = New DataTable("tblEmergencyNourishmentAlternative")
                 oleBeachAdapter.Fill(dtBeach)
 
@@ -409,6 +434,9 @@ Partial Module modImportTemplates
                 oleBeachAdapter.InsertCommand = oleBeachCommandBuilder.GetInsertCommand()
                 oleBeachAdapter.DeleteCommand = oleBeachCommandBuilder.GetDeleteCommand()
                 oleBeachAdapter.UpdateCommand = oleBeachCommandBuilder.GetUpdateCommand()
+                oleBeachAdapter.InsertCommand.Transaction = trnBeach
+                oleBeachAdapter.DeleteCommand.Transaction = trnBeach
+                oleBeachAdapter.UpdateCommand.Transaction = trnBeach
 
                 intRecordCount = 0
                 lngErrorRecordNumber = 0
@@ -438,6 +466,7 @@ Partial Module modImportTemplates
                                 drBeach.Item("EmergencyNourishmentAlternativeDescription") = odrData("EmergencyNourishmentAlternativeDescription")
                                 drBeach.Item("EmergencyNourishmentAlternativeMobilizationCost") = odrData("EmergencyNourishmentAlternativeMobilizationCost")
                                 dtBeach.Rows.Add(drBeach)
+                                aryExistingNourishmentItemNames.Add(CStr(odrData("EmergencyNourishmentAlternativeName")).ToUpper)
                                 intRecordCount = intRecordCount + 1
                             Case Else
                                 ' The item already exists since it is in the array list
@@ -449,6 +478,10 @@ Partial Module modImportTemplates
 
                 ' Update the database with changes (if any)
                 oleBeachAdapter.Update(dtBeach)
+                If trnBeach IsNot Nothing Then
+                    trnBeach.Commit()
+                    trnBeach = Nothing
+                End If
 
                 ' Set errors occurred
                 blnErrorsOccurred = (colErrors.Count > 0)
@@ -469,6 +502,10 @@ Partial Module modImportTemplates
             End If
 
         Catch ex As Exception
+            If trnBeach IsNot Nothing Then
+                trnBeach.Rollback()
+                trnBeach = Nothing
+            End If
             WriteUnhandledError("ImportEmergencyNourishmentAlternativesFromCSV", "modImportTemplates", ex, "")
             intRecordCount = -1
             blnErrorsOccurred = True
