@@ -135,7 +135,7 @@ Partial Module modImportTemplates
                 ' same connection.
                 trdPlannedNourishmentTypes.Close()
                 trdPlannedNourishmentTypes = Nothing
-                ' Existing names are only loaded when appending. When overwriting, the list stays
+                ' Existing names are only loaded when appending. When overwriting, the list starts
                 ' empty, so no CSV row is rejected as a duplicate of old data.
                 If Not blnOverwrite Then
                     'Load existing alternative names from the tblPlannedNourishmentAlternative Table
@@ -182,15 +182,6 @@ Partial Module modImportTemplates
                     ' both connections and returns the -1 set above.
                     Exit Function
                 End Try
-                '******************************************************************************************************************
-                'If we are overwritting the existing records with new tow data, then delete Planned Nourishment Altenatives table
-                '******************************************************************************************************************
-                If blnOverwrite Then
-                    strSql = "DELETE * FROM tblPlannedNourishmentAlternative"
-                    cmdPondDBExecute.Connection = cnPondDB
-                    cmdPondDBExecute.CommandText = strSql
-                    cmdPondDBExecute.ExecuteNonQuery()
-                End If
                 '********************************************************************************************************************
                 'Load Planned Nourishment Alternative table with csv file data
                 '********************************************************************************************************************
@@ -209,13 +200,13 @@ Partial Module modImportTemplates
                 '*******************************************************************************************************************
                 'Load/Validate Data From CSV Data Reading into the Pond Data Table
                 '*******************************************************************************************************************
-                Dim intRowNumber As Integer = 0
+                Dim intRowNumber As Integer = 1
                 While trdImport.Read()
                     '*******************************************************************************************************
                     'Since trdImport reader may come from an external source other than BEACHFx we must validate the Template data for each record
                     'If row is valid, then imported else add the information about the error to the import error collection
                     '*******************************************************************************************************
-                    intRowNumber = intRecordsImported + colCSVErrors.Count + 1 + 1
+                    intRowNumber = intRowNumber + 1
                     ' Only the first matching Case runs, so a row reports at most one validation
                     ' error. The null-name check must stay ahead of the length check, because CStr
                     ' on DBNull would throw.
@@ -300,6 +291,7 @@ Partial Module modImportTemplates
                                 drNewRow("NourishmentMobilizationThreshold") = trdImport("NourishmentMobilizationThreshold")
                                 dtPondData.Rows.Add(drNewRow)
                                 intRecordsImported = intRecordsImported + 1
+                                alExistingAlternativeNames.Add(CStr(trdImport("PlannedNourishmentAlternativeName")).ToUpper)
                             Else
                                 'This is a duplicate row in data, so add this to the duplicate error list and skip to next record
                                 colCSVErrors.Add(CreateDuplicateRecordError("PlannedNourishmentAlternativeName", "Planned Nourishment Alternative Name", CStr(trdImport("PlannedNourishmentAlternativeName")), intRowNumber))
@@ -308,6 +300,15 @@ Partial Module modImportTemplates
                 End While
                 trdImport.Close()
                 trdImport = Nothing
+                '******************************************************************************************************************
+                'If we are overwritting the existing records with new tow data, then delete Planned Nourishment Altenatives table
+                '******************************************************************************************************************
+                If blnOverwrite Then
+                    strSql = "DELETE * FROM tblPlannedNourishmentAlternative"
+                    cmdPondDBExecute.Connection = cnPondDB
+                    cmdPondDBExecute.CommandText = strSql
+                    cmdPondDBExecute.ExecuteNonQuery()
+                End If
                 '**********************************************************************************************************
                 'Update the PlannedNourishmentAlternative table with the data from the DataTable array dtPondData
                 '**********************************************************************************************************
