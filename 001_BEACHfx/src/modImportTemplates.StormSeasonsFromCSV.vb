@@ -27,6 +27,7 @@ Partial Module modImportTemplates
         Dim cbADO As OleDb.OleDbCommandBuilder = Nothing
         Dim dtData As DataTable = Nothing
         Dim rwData As DataRow = Nothing
+        Dim trnADO As OleDb.OleDbTransaction = Nothing
 
         Dim arrSeasons As ArrayList = Nothing
         Dim colErrors As Collection = Nothing
@@ -142,6 +143,8 @@ Partial Module modImportTemplates
                     'first delete the existing Storm Seasons
                     strSQL = "DELETE * FROM tblStormSeason"
                     cmdADO.Connection = cnADO
+                    trnADO = cnADO.BeginTransaction()
+                    cmdADO.Transaction = trnADO
                     cmdADO.CommandText = strSQL
                     cmdADO.ExecuteNonQuery()
                 End If
@@ -149,6 +152,7 @@ Partial Module modImportTemplates
                 'Now create the DataAdapter & Reference it to the Storm Season Table
                 strSQL = "SELECT * FROM tblStormSeason;"
                 daADO = New System.Data.OleDb.OleDbDataAdapter(strSQL, cnADO)
+                daADO.SelectCommand.Transaction = trnADO
 
                 dtData = New DataTable("tblStormSeason")
                 ' Loading the current table gives the DataTable its column layout for NewRow and
@@ -162,6 +166,9 @@ Partial Module modImportTemplates
                 daADO.InsertCommand = cbADO.GetInsertCommand
                 daADO.DeleteCommand = cbADO.GetDeleteCommand
                 daADO.UpdateCommand = cbADO.GetUpdateCommand
+                daADO.InsertCommand.Transaction = trnADO
+                daADO.DeleteCommand.Transaction = trnADO
+                daADO.UpdateCommand.Transaction = trnADO
 
                 ' The counter is reset here because the row-number formula above depends on it
                 ' starting at zero for the first data row.
@@ -283,6 +290,7 @@ Partial Module modImportTemplates
                             rwData.Item("PreviousSeasonOverlapDays") = .Item("PreviousSeasonOverlapDays")
                             rwData.Item("NextSeasonOverlapDays") = .Item("NextSeasonOverlapDays")
                             dtData.Rows.Add(rwData)
+                            arrSeasons.Add(CType(.Item("StormSeasonNumber"), Integer))
                             intNumberOfRecordsImported = intNumberOfRecordsImported + 1
 
                         Else
@@ -297,6 +305,10 @@ Partial Module modImportTemplates
 
                 'Update the DataAdapter with the DataTable to add the storm seasons to our database
                 daADO.Update(dtData)
+                If trnADO IsNot Nothing Then
+                    trnADO.Commit()
+                    trnADO = Nothing
+                End If
 
                 ' This reports only row-level validation and duplicate errors. Failures that
                 ' return -1 set this flag on their own paths.
@@ -322,6 +334,10 @@ Partial Module modImportTemplates
             End If
 
         Catch ex As Exception
+            If trnADO IsNot Nothing Then
+                trnADO.Rollback()
+                trnADO = Nothing
+            End If
             WriteUnhandledError("ImportStormSeasonsFromCSV", "modImportTemplates", ex)
             intNumberOfRecordsImported = -1
             blnErrorsOccurred = True
