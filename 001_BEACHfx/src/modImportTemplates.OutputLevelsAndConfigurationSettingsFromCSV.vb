@@ -330,7 +330,7 @@ Partial Module modImportTemplates
                             Case Not IsNumeric(excelDataReader.Item("Value"))
                                 colImportErrors.Add(CreateValueNotNumericError("Value", "Value", excelDataReader.Item("Value"), intCurrentRecord))
                             Case Else
-                                intNumDelimiter = alConfigSettingTags.IndexOf(CStr(excelDataReader.Item("Tag")).ToUpper)
+                                intNumDelimiter = alConfigSettingTags.IndexOf(CStr(excelDataReader.Item("Tag")).Trim.ToUpper)
                                 If intNumDelimiter <> -1 Then
                                     ' Parameters bind by position. Value must be added before Tag.
                                     strSQL = "update tblConfigurationSettings cs set cs.[Value] = ?" & _
