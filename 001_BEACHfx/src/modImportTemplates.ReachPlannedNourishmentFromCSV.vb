@@ -34,6 +34,7 @@ Partial Module modImportTemplates
  
         Dim drAccess As DataRow = Nothing
         Dim dtAccess As DataTable = Nothing
+        Dim trAccess As OleDbTransaction = Nothing
 
         Dim strErrorMessage As String = ""
 
@@ -175,12 +176,15 @@ Partial Module modImportTemplates
                 ''if we were to overwrite the existing data, then that data must first be deleted
                 If blnOverwrite = True Then
 
-                    ' The delete runs before any row is checked and commits at once. If a later
-                    ' step fails, the existing records are already gone. It must stay before the
+                    ' The delete runs before any row is checked, inside a transaction that is
+                    ' committed only after Update. If a later step fails, it is rolled back and the
+                    ' existing records stay. It must stay before the
                     ' Fill below so that the table holds no old rows in overwrite mode.
+                    trAccess = cnAccess.BeginTransaction
                     strSQL = "DELETE * FROM tblReachPlannedNourishmentAlternative"
                     cmdAccess.Connection = cnAccess
                     cmdAccess.CommandText = strSQL
+                    cmdAccess.Transaction = trAccess
                     cmdAccess.ExecuteNonQuery()
 
                 End If
@@ -189,6 +193,7 @@ Partial Module modImportTemplates
 
                 strSQL = "SELECT * FROM tblReachPlannedNourishmentAlternative;"
                 daAccess = New OleDbDataAdapter(strSQL, cnAccess)
+                daAccess.SelectCommand.Transaction = trAccess
                 dtAccess = New DataTable("tblReachPlannedNourishmentAlternative")
                 daAccess.Fill(dtAccess)
 
@@ -199,6 +204,11 @@ Partial Module modImportTemplates
                 daAccess.InsertCommand = cbAccess.GetInsertCommand
                 daAccess.DeleteCommand = cbAccess.GetDeleteCommand
                 daAccess.UpdateCommand = cbAccess.GetUpdateCommand
+                daAccess.InsertCommand.Transaction = trAccess
+                daAccess.DeleteCommand.Transaction = trAccess
+                daAccess.UpdateCommand.Transaction = trAccess
+
+                lCurrentRow = 1
 
                 lRecordsInserted = 0
            
@@ -213,11 +223,10 @@ Partial Module modImportTemplates
                     Do While .Read = True
 
 
-                        ' Worked number: the first data row gives 0 + 0 + 1 + 1 = 2, its row in
-                        ' the spreadsheet, since one is added for counting from one and one for
-                        ' the header row. This holds only while every earlier row added exactly
-                        ' one insert or one error.
-                        lCurrentRow = lRecordsInserted + cError.Count + 1 + 1
+                        ' Worked number: the first data row gives 1 + 1 = 2, its row in
+                        ' the spreadsheet, since lCurrentRow starts at 1 for the header row and
+                        ' one is added for each data row read, whatever that row added.
+                        lCurrentRow = lCurrentRow + 1
 
 
                         ' Select Case True stops at the first matching Case. Each row reports only
@@ -294,9 +303,9 @@ Partial Module modImportTemplates
                                             lSpecifiedPNAIndex = alPlannedNourishmentAlternativeNames.IndexOf("NULL")
                                             If lSpecifiedPNAIndex = -1 Then 'if null isn't found, then give an error in the numeric.errors collection
                                                 ' Neither the name nor "NULL" was found. The row is
-                                                ' still added below with
-                                                ' PlannedNourishmentAlternativeID left unset.
-                                                cError.Add(CreateAlternativeValueInsertedError("PlannedNourishmentAlternativeName", "Planned Nourishment Alternative Name", CType(drData("PlannedNourishmentAlternativeName"), String), "", lCurrentRow))
+                                                ' not added below, since
+                                                ' PlannedNourishmentAlternativeID is left unset.
+                                                cError.Add(CreateParentRecordNotFoundError("PlannedNourishmentAlternativeName", "Planned Nourishment Alternative Name", CType(drData("PlannedNourishmentAlternativeName"), String), lCurrentRow))
                                             Else 'note we don't use the default null value otherwise the validator discriminant model can go out of sync.
                                                 ' A substituted name is still logged in cError, so
                                                 ' blnErrorsOccurred becomes True even though the row
@@ -310,10 +319,9 @@ Partial Module modImportTemplates
                                     Else    'identify that the null planned nourishment alternative has been used if it is specified in the database with a null name in our CSV.
                                         lSpecifiedPNAIndex = alPlannedNourishmentAlternativeNames.IndexOf("NULL")
                                         If lSpecifiedPNAIndex = -1 Then 'if the null planned nourishment alternative couldn't be found, then generate an error
-                                            cError.Add(CreateAlternativeValueInsertedError("PlannedNourishmentAlternativeName", "Planned Nourishment Alternative Name", "", "", lCurrentRow))
+                                            cError.Add(CreateParentRecordNotFoundError("PlannedNourishmentAlternativeName", "Planned Nourishment Alternative Name", "", lCurrentRow))
 
-                                            'leave the defaultID for the null planned nourishment alternative what it is -- it is this value anyway.
-                                            'note that we don't simply assign the defaultid value unless we found it otherwise the validator discriminent model can get out of sync.
+                                            ' The ID stays unset, so the row is not added below.
                                             drAccess("PlannedNourishmentAlternativeID") = drData("PlannedNourishmentAlternativeName")
 
                                         Else
@@ -339,9 +347,11 @@ Partial Module modImportTemplates
                                     drAccess("DuneHeightPlannedNourishmentTrigger") = drData("DuneHeightPlannedNourishmentTrigger")
                                     drAccess("ReachPlannedNourishmentMobilizationCost") = drData("ReachPlannedNourishmentMobilizationCost")
 
-                                    dtAccess.Rows.Add(drAccess)
+                                    If Not IsDBNull(drAccess("PlannedNourishmentAlternativeID")) Then
+                                        dtAccess.Rows.Add(drAccess)
 
-                                    lRecordsInserted = lRecordsInserted + 1
+                                        lRecordsInserted = lRecordsInserted + 1
+                                    End If
                                 Else
                                     'the file contains a reach that doesn't exist in our database, so we will reject this record.
                                     cError.Add(CreateParentRecordNotFoundError("ReachNumber", "Reach Number", CType(drData("ReachNumber"), String), lCurrentRow))
@@ -357,6 +367,11 @@ Partial Module modImportTemplates
                 ' Rows are only staged in dtAccess until this point. No new record reaches the
                 ' database before Update, so a failure here leaves none of the rows written.
                 daAccess.Update(dtAccess)
+
+                If trAccess IsNot Nothing Then
+                    trAccess.Commit()
+                    trAccess = Nothing
+                End If
 
                 ' Row-level errors do not stop the import. The rows that passed are saved, and the
                 ' errors only set this flag and go to the log.
@@ -383,6 +398,11 @@ Partial Module modImportTemplates
 
         Catch ex As Exception
 
+
+            If trAccess IsNot Nothing Then
+                trAccess.Rollback()
+                trAccess = Nothing
+            End If
 
             WriteUnhandledError("ImportReachPlannedNourishmentAlternativesFromCSV", "modImportTemplates", ex, "")
 
