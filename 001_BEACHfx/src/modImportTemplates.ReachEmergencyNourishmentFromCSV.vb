@@ -37,6 +37,7 @@ Partial Module modImportTemplates
         Dim arrAlternativeIDs As ArrayList = Nothing
         Dim arrReachNumbers As ArrayList = Nothing
         Dim arrReachIDs As ArrayList = Nothing
+        Dim oleADOTransaction As OleDbTransaction = Nothing
 
         Try
             oleADOConnect = New System.Data.OleDb.OleDbConnection
@@ -153,16 +154,20 @@ Partial Module modImportTemplates
                 'if desired, clear out the existing data with delete query
                 If blnOverwrite Then
                     ' This delete runs directly against the database, not through the DataTable.
-                    ' It takes effect before any CSV row has been checked.
+                    ' It runs before any CSV row has been checked, inside a transaction that is
+                    ' committed only after the Update succeeds.
+                    oleADOTransaction = oleADOConnect.BeginTransaction()
                     strSQL = "DELETE * FROM tblReachEmergencyNourishmentAlternative"
                     oleADOCommand.Connection = oleADOConnect
                     oleADOCommand.CommandText = strSQL
+                    oleADOCommand.Transaction = oleADOTransaction
                     oleADOCommand.ExecuteNonQuery()
                 End If
 
                 'define the data table
                 strSQL = "SELECT * FROM tblReachEmergencyNourishmentAlternative;"
                 oleADOAdapter = New OleDb.OleDbDataAdapter(strSQL, oleADOConnect)
+                oleADOAdapter.SelectCommand.Transaction = oleADOTransaction
                 tblDataTable = New DataTable("tblReachEmergencyNourishmentAlternative")
                 ' In overwrite mode the table is filled after the delete, so it starts empty.
                 ' Every row added below is new and is sent as an insert by Update.
@@ -173,19 +178,21 @@ Partial Module modImportTemplates
                 oleADOAdapter.InsertCommand = oleADOCommandBuilder.GetInsertCommand
                 oleADOAdapter.DeleteCommand = oleADOCommandBuilder.GetDeleteCommand
                 oleADOAdapter.UpdateCommand = oleADOCommandBuilder.GetUpdateCommand
+                oleADOAdapter.InsertCommand.Transaction = oleADOTransaction
+                oleADOAdapter.DeleteCommand.Transaction = oleADOTransaction
+                oleADOAdapter.UpdateCommand.Transaction = oleADOTransaction
 
                 intRecordsImported = 0
                 Dim intReachID As Integer = 0
-                Dim intCSVRecordNumber As Integer = 0
+                Dim intCSVRecordNumber As Integer = 1
 
                 With oleCSVReader
                     While .Read
 
-                        ' The row number counts both the header line and the current row, on the
-                        ' basis that every earlier row was either imported or produced one error.
-                        ' For example, after 3 imports and 1 error the current row is reported as
-                        ' 6, which is the fifth data row below the header.
-                        intCSVRecordNumber = intRecordsImported + colErrorMessages.Count() + 1 + 1
+                        ' The row number counts both the header line and every data row read so
+                        ' far, including the current row.
+                        ' For example, the fifth data row below the header is reported as 6.
+                        intCSVRecordNumber = intCSVRecordNumber + 1
 
                         ' Only the first failing check in this ElseIf chain is reported for a row,
                         ' so a row with several bad fields gets one message. The optional numeric
@@ -247,12 +254,12 @@ Partial Module modImportTemplates
 
                                         ' An unknown alternative name falls back to an alternative
                                         ' actually named NULL, if the table has one. In either
-                                        ' case an error is logged, but the row is still added.
+                                        ' case an error is logged; without one the row is not added.
                                         intArrayLocation = arrAlternativeNames.IndexOf("NULL")
                                         If intArrayLocation = -1 Then
-                                            ' No fallback alternative exists, so the row is added
-                                            ' with EmergencyNourishmentAlternativeID left unset.
-                                            colErrorMessages.Add(CreateAlternativeValueInsertedError("EmergencyNourishmentAlternativeName", "Emergency Nourishment Alternative Name", "", "", intCSVRecordNumber))
+                                            ' No fallback alternative exists, so
+                                            ' EmergencyNourishmentAlternativeID stays unset and the row is not added.
+                                            colErrorMessages.Add(CreateParentRecordNotFoundError("EmergencyNourishmentAlternativeName", "Emergency Nourishment Alternative Name", oleCSVReader("EmergencyNourishmentAlternativeName"), intCSVRecordNumber))
                                         Else
                                             colErrorMessages.Add(CreateAlternativeValueInsertedError("EmergencyNourishmentAlternativeName", "Emergency Nourishment Alternative Name", oleCSVReader("EmergencyNourishmentAlternativeName"), "NULL", intCSVRecordNumber))
                                             drDataRow("EmergencyNourishmentAlternativeID") = arrAlternativeIDs(intArrayLocation)
@@ -265,7 +272,7 @@ Partial Module modImportTemplates
                                     ' NULL alternative as an unknown name.
                                     intArrayLocation = arrAlternativeNames.IndexOf("NULL")
                                     If intArrayLocation = -1 Then
-                                        colErrorMessages.Add(CreateAlternativeValueInsertedError("EmergencyNourishmentAlternativeName", "Emergency Nourishment Alternative Name", "", "", intCSVRecordNumber))
+                                        colErrorMessages.Add(CreateParentRecordNotFoundError("EmergencyNourishmentAlternativeName", "Emergency Nourishment Alternative Name", "", intCSVRecordNumber))
                                     Else
                                         colErrorMessages.Add(CreateAlternativeValueInsertedError("EmergencyNourishmentAlternativeName", "Emergency Nourishment Alternative Name", "", "NULL", intCSVRecordNumber))
                                         drDataRow("EmergencyNourishmentAlternativeID") = arrAlternativeIDs(intArrayLocation)
@@ -291,10 +298,12 @@ Partial Module modImportTemplates
                                 drDataRow("PriorityOrder") = oleCSVReader("PriorityOrder")
 
                                 'add the row and increment the number of records imported
-                                tblDataTable.Rows.Add(drDataRow)
-                                ' This row counts as imported even when an alternative-name error
-                                ' was also logged for it.
-                                intRecordsImported = intRecordsImported + 1
+                                If Not IsDBNull(drDataRow("EmergencyNourishmentAlternativeID")) Then
+                                    tblDataTable.Rows.Add(drDataRow)
+                                    ' This row counts as imported even when an alternative-name error
+                                    ' was also logged for it.
+                                    intRecordsImported = intRecordsImported + 1
+                                End If
                             Else
                                 'parent record isn't present yet, create error message
                                 colErrorMessages.Add(CreateParentRecordNotFoundError("ReachNumber", "Reach Number", oleCSVReader("ReachNumber"), intCSVRecordNumber))
@@ -310,6 +319,10 @@ Partial Module modImportTemplates
 
                 'update the database
                 oleADOAdapter.Update(tblDataTable)
+                If oleADOTransaction IsNot Nothing Then
+                    oleADOTransaction.Commit()
+                    oleADOTransaction = Nothing
+                End If
 
                 'log results
                 blnErrorsOccurred = colErrorMessages.Count() > 0
@@ -332,6 +345,12 @@ Partial Module modImportTemplates
                 End If
             End If
         Catch ex As Exception
+            If oleADOTransaction IsNot Nothing Then
+                Try
+                    oleADOTransaction.Rollback()
+                Catch
+                End Try
+            End If
             WriteUnhandledError("ImportReachEmergencyNourishmentAlternativesFromCSV", "modImportTemplates", ex, "")
             intRecordsImported = -1
             blnErrorsOccurred = True
