@@ -30,6 +30,7 @@ Partial Module modImportTemplates
         Dim cmdData As OleDbCommand = Nothing
         Dim daData As OleDbDataAdapter = Nothing
         Dim cmdBuilder As OleDbCommandBuilder = Nothing
+        Dim trnData As OleDbTransaction = Nothing
         Dim tblData As DataTable = Nothing
         Dim drNew As DataRow = Nothing
         Dim intPos As Integer = 0
@@ -175,19 +176,23 @@ Partial Module modImportTemplates
                 End Try
 
                 'if overwriting, remove all the Reach Planform Rate records
+                trnData = conData.BeginTransaction()
+
                 If blnOverwrite Then
 
-                    ' This delete runs at once on its own command, apart from the adapter update
-                    ' below. If a later step throws, the existing rates are already gone.
+                    ' This delete runs in the same transaction as the adapter update below, so
+                    ' if a later step throws, the existing rates are kept.
                     strSQL = "DELETE * FROM tblReachPlanformRate"
 
                     cmdData.Connection = conData
+                    cmdData.Transaction = trnData
                     cmdData.CommandText = strSQL
                     cmdData.ExecuteNonQuery()
                 End If
 
                 strSQL = "SELECT * FROM tblReachPlanformRate;"
                 daData = New OleDbDataAdapter(strSQL, conData)
+                daData.SelectCommand.Transaction = trnData
                 tblData = New DataTable("tblReachPlanformRate")
                 ' The table is filled after the delete, so when overwriting it starts empty and
                 ' every row added below becomes an insert.
@@ -202,15 +207,18 @@ Partial Module modImportTemplates
                 daData.InsertCommand = cmdBuilder.GetInsertCommand()
                 daData.DeleteCommand = cmdBuilder.GetDeleteCommand()
                 daData.UpdateCommand = cmdBuilder.GetUpdateCommand()
+                daData.InsertCommand.Transaction = trnData
+                daData.DeleteCommand.Transaction = trnData
+                daData.UpdateCommand.Transaction = trnData
 
                 intRecordsAppended = 0
                 Dim intReachID As Integer = 0
-                Dim intCSVRowNumber As Integer = 0
+                Dim intCSVRowNumber As Integer = 1
 
                 While tblCSVReader.Read
 
-                    'add one for the header row
-                    intCSVRowNumber = intRecordsAppended + colErrorMessages.Count + 1 + 1
+                    'move to the next CSV row; row 1 is the header row
+                    intCSVRowNumber = intCSVRowNumber + 1
 
                     'check each field for validity here
 
@@ -241,13 +249,13 @@ Partial Module modImportTemplates
                                 intPos = arlPlannedNourishmentAlternativeNames.IndexOf(CStr(tblCSVReader.Item("PlannedNourishmentAlternativeName")).ToUpper)
                                 ' An unknown alternative name falls back to an alternative named
                                 ' "NULL" and is logged, but the row is still appended. If no such
-                                ' alternative exists, the ID is left unset.
+                                ' alternative exists, the ID is left unset and the row is not appended.
                                 If intPos = -1 Then
                                     intPos = arlPlannedNourishmentAlternativeNames.IndexOf("NULL")
 
                                     If intPos = -1 Then
-                                        colErrorMessages.Add(CreateAlternativeValueInsertedError("PlannedNourishmentAlternativeName", _
-                                                            "Planned Nourishment Alternative Name", CStr(tblCSVReader.Item("PlannedNourishmentAlternativeName")), "", intCSVRowNumber))
+                                        colErrorMessages.Add(CreateParentRecordNotFoundError("PlannedNourishmentAlternativeName", _
+                                                            "Planned Nourishment Alternative Name", CStr(tblCSVReader.Item("PlannedNourishmentAlternativeName")), intCSVRowNumber))
                                     Else
                                         colErrorMessages.Add(CreateAlternativeValueInsertedError("PlannedNourishmentAlternativeName", _
                                                         "Planned Nourishment Alternative Name", CStr(tblCSVReader.Item("PlannedNourishmentAlternativeName")), "NULL", intCSVRowNumber))
@@ -263,8 +271,8 @@ Partial Module modImportTemplates
                                 intPos = arlPlannedNourishmentAlternativeNames.IndexOf("NULL")
 
                                 If intPos = -1 Then
-                                    colErrorMessages.Add(CreateAlternativeValueInsertedError("PlannedNourishmentAlternativeName", _
-                                                        "Planned Nourishment Alternative Name", "", "", intCSVRowNumber))
+                                    colErrorMessages.Add(CreateParentRecordNotFoundError("PlannedNourishmentAlternativeName", _
+                                                        "Planned Nourishment Alternative Name", "", intCSVRowNumber))
                                 Else
                                     colErrorMessages.Add(CreateAlternativeValueInsertedError("PlannedNourishmentAlternativeName", _
                                                     "Planned Nourishment Alternative Name", "", "NULL", intCSVRowNumber))
@@ -276,11 +284,13 @@ Partial Module modImportTemplates
                             drNew("ReachID") = intReachID
                             drNew("NourishmentCycle") = tblCSVReader.Item("NourishmentCycle")
                             drNew("BermWidthChangeRate") = tblCSVReader.Item("BermWidthChangeRate")
-                            tblData.Rows.Add(drNew)
+                            If Not IsDBNull(drNew("PlannedNourishmentAlternativeID")) Then
+                                tblData.Rows.Add(drNew)
 
-                            ' This count includes rows that also produced a fallback message
-                            ' above.
-                            intRecordsAppended = intRecordsAppended + 1
+                                ' This count includes rows that also produced a fallback message
+                                ' above.
+                                intRecordsAppended = intRecordsAppended + 1
+                            End If
                         Else
                             colErrorMessages.Add(CreateParentRecordNotFoundError("ReachNumber", "Reach Number", CStr(tblCSVReader.Item("ReachNumber")), intCSVRowNumber))
                         End If
@@ -292,6 +302,8 @@ Partial Module modImportTemplates
 
                 'update the new records on the database
                 daData.Update(tblData)
+                trnData.Commit()
+                trnData = Nothing
 
                 'specify whether or not any errors occurred
                 blnErrorsOccurred = (colErrorMessages.Count > 0)
@@ -318,6 +330,10 @@ Partial Module modImportTemplates
             End If
 
         Catch excError As Exception
+            If trnData IsNot Nothing Then
+                trnData.Rollback()
+                trnData = Nothing
+            End If
             WriteUnhandledError("ImportReachPlanformRatesFromCSV", "modImportTemplates", excError, "")
             intRecordsAppended = -1
             blnErrorsOccurred = True
