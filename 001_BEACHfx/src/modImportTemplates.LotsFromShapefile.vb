@@ -16,6 +16,7 @@ Partial Module modImportTemplates
         Dim strSQL As String = ""
         Dim oleConn As OleDbConnection = Nothing
         Dim oleCmnd As OleDbCommand = Nothing
+        Dim oleTrans As OleDbTransaction = Nothing
         Dim oleAdptr As OleDbDataAdapter = Nothing
         Dim oleCmndBldr As OleDbCommandBuilder = Nothing
         Dim dtLots As DataTable = Nothing
@@ -163,6 +164,8 @@ Partial Module modImportTemplates
                 End If
 
                 'The table adapter and commands commands for the target table (tblLotInventory)need to be instantiated here becasue the table needs to be cleared prior to insertion if overwrite is true
+                oleTrans = oleConn.BeginTransaction
+                oleCmnd.Transaction = oleTrans
                 If blnOverWrite Then
                     strSQL = "DELETE * FROM tblLotInventory"
                     oleCmnd.CommandText = strSQL
@@ -172,6 +175,7 @@ Partial Module modImportTemplates
                 strSQL = "SELECT * FROM tblLotInventory"
                 oleAdptr = New OleDbDataAdapter(strSQL, oleConn)
                 dtLots = New DataTable("tblLotInventory")
+                oleAdptr.SelectCommand.Transaction = oleTrans
                 ' Fill runs after the DELETE, so in overwrite mode dtLots starts empty. In append
                 ' mode it holds the existing rows, which stay Unchanged and are not written back
                 ' by Update.
@@ -183,6 +187,9 @@ Partial Module modImportTemplates
                 oleAdptr.InsertCommand = oleCmndBldr.GetInsertCommand
                 oleAdptr.DeleteCommand = oleCmndBldr.GetDeleteCommand
                 oleAdptr.UpdateCommand = oleCmndBldr.GetUpdateCommand
+                oleAdptr.InsertCommand.Transaction = oleTrans
+                oleAdptr.DeleteCommand.Transaction = oleTrans
+                oleAdptr.UpdateCommand.Transaction = oleTrans
 
                 'Loop through the shapefile records, store the attributes and GPS coordinates, and add a record to tblLotInvnetory
                 intNumLotsImported = 0  'Counts the number of records inserted into the table
@@ -231,14 +238,14 @@ Partial Module modImportTemplates
                                                                                         'Store the GPS coordinates
 
                                                                                         'Retrieve the system point information
-                                                                                        TypeCastAttributeAsDouble(dblCurP1X, shpLot, intCurrentShape, 6, colErrorLog)
-                                                                                        TypeCastAttributeAsDouble(dblCurP1Y, shpLot, intCurrentShape, 7, colErrorLog)
-                                                                                        TypeCastAttributeAsDouble(dblCurP2X, shpLot, intCurrentShape, 8, colErrorLog)
-                                                                                        TypeCastAttributeAsDouble(dblCurP2Y, shpLot, intCurrentShape, 9, colErrorLog)
-                                                                                        TypeCastAttributeAsDouble(dblCurP3X, shpLot, intCurrentShape, 10, colErrorLog)
-                                                                                        TypeCastAttributeAsDouble(dblCurP3Y, shpLot, intCurrentShape, 11, colErrorLog)
-                                                                                        TypeCastAttributeAsDouble(dblCurP4X, shpLot, intCurrentShape, 12, colErrorLog)
-                                                                                        TypeCastAttributeAsDouble(dblCurP4Y, shpLot, intCurrentShape, 13, colErrorLog)
+                                                                                        If Not TypeCastAttributeAsDouble(dblCurP1X, shpLot, intCurrentShape, 6, colErrorLog) Then dblCurP1X = 0
+                                                                                        If Not TypeCastAttributeAsDouble(dblCurP1Y, shpLot, intCurrentShape, 7, colErrorLog) Then dblCurP1Y = 0
+                                                                                        If Not TypeCastAttributeAsDouble(dblCurP2X, shpLot, intCurrentShape, 8, colErrorLog) Then dblCurP2X = 0
+                                                                                        If Not TypeCastAttributeAsDouble(dblCurP2Y, shpLot, intCurrentShape, 9, colErrorLog) Then dblCurP2Y = 0
+                                                                                        If Not TypeCastAttributeAsDouble(dblCurP3X, shpLot, intCurrentShape, 10, colErrorLog) Then dblCurP3X = 0
+                                                                                        If Not TypeCastAttributeAsDouble(dblCurP3Y, shpLot, intCurrentShape, 11, colErrorLog) Then dblCurP3Y = 0
+                                                                                        If Not TypeCastAttributeAsDouble(dblCurP4X, shpLot, intCurrentShape, 12, colErrorLog) Then dblCurP4X = 0
+                                                                                        If Not TypeCastAttributeAsDouble(dblCurP4Y, shpLot, intCurrentShape, 13, colErrorLog) Then dblCurP4Y = 0
 
                                                                                         'Check for a duplicate Lot External ID
                                                                                         intIndex = alLotExtIDs.IndexOf(strCurLotExtID)
@@ -276,11 +283,12 @@ Partial Module modImportTemplates
                                                                                                 ' numPoints counts every part, so a multi-part
                                                                                                 ' polygon or one with a hole is rejected here.
                                                                                                 If shpCurrent.numPoints <> 5 Then
-                                                                                                    ' Convert.ToInt32 needs the trimmed external ID to
-                                                                                                    ' be an integer. Other text throws, and the outer
-                                                                                                    ' Catch turns that into a -1 result before any row
-                                                                                                    ' reaches the database.
-                                                                                                    colErrorLog.Add(CreateInvalidNumberOfPointsError(Convert.ToInt32(strCurLotExtID.Trim), strCurLotDescription, intCurrentShape, "Lot", shpCurrent.numPoints))
+                                                                                                    ' The trimmed external ID is passed as an integer
+                                                                                                    ' when it is numeric; other text is passed as 0 and
+                                                                                                    ' the lot is skipped.
+                                                                                                    Dim intExtIDNum As Integer = 0
+                                                                                                    Integer.TryParse(strCurLotExtID.Trim, intExtIDNum)
+                                                                                                    colErrorLog.Add(CreateInvalidNumberOfPointsError(intExtIDNum, strCurLotDescription, intCurrentShape, "Lot", shpCurrent.numPoints))
                                                                                                 Else
                                                                                                     ' An attribute coordinate of exactly 0 is treated as
                                                                                                     ' not given and is replaced by the matching vertex.
@@ -389,6 +397,8 @@ Partial Module modImportTemplates
 
                 'Update the tblLotInventory table
                 oleAdptr.Update(dtLots)
+                oleTrans.Commit()
+                oleTrans = Nothing
 
                 'Check for errors
                 blnErrorsOccurred = (colErrorLog.Count > 0)
@@ -411,6 +421,13 @@ Partial Module modImportTemplates
             End If
 
         Catch ex As Exception
+            If oleTrans IsNot Nothing Then
+                Try
+                    oleTrans.Rollback()
+                Catch
+                End Try
+                oleTrans = Nothing
+            End If
             WriteUnhandledError("ImportLotsFromShapefile", "modImportTemplates", ex, "")
             intNumLotsImported = -1
             blnErrorsOccurred = True
