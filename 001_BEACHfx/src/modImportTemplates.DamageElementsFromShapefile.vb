@@ -27,6 +27,7 @@ Partial Module modImportTemplates
         Dim cnDamageElements As System.Data.OleDb.OleDbConnection = Nothing
         Dim cmdInsertCommand As System.Data.OleDb.OleDbCommand = Nothing
         Dim daInvetory As System.Data.OleDb.OleDbDataAdapter = Nothing
+        Dim trnInventory As System.Data.OleDb.OleDbTransaction = Nothing
         Dim cbInventory As System.Data.OleDb.OleDbCommandBuilder = Nothing
         Dim dtInventory As System.Data.DataTable = Nothing
         Dim drNewRow As System.Data.DataRow = Nothing
@@ -186,6 +187,8 @@ Partial Module modImportTemplates
                         ' file rejected by those checks leaves the existing damage elements
                         ' untouched.
                         strSQL = "DELETE * FROM tblDamageElementInventory"
+                        trnInventory = cnDamageElements.BeginTransaction()
+                        cmdInsertCommand.Transaction = trnInventory
                         cmdInsertCommand.CommandText = strSQL
                         cmdInsertCommand.ExecuteNonQuery()
                     End If
@@ -194,6 +197,7 @@ Partial Module modImportTemplates
                     ' below sends only the rows added in the loop.
                     strSQL = "SELECT * FROM tblDamageElementInventory"
                     daInvetory = New System.Data.OleDb.OleDbDataAdapter(strSQL, cnDamageElements)
+                    daInvetory.SelectCommand.Transaction = trnInventory
                     dtInventory = New System.Data.DataTable("tblDamageElementInventory")
                     daInvetory.Fill(dtInventory)
                     cbInventory = New System.Data.OleDb.OleDbCommandBuilder(daInvetory)
@@ -204,6 +208,9 @@ Partial Module modImportTemplates
                     daInvetory.InsertCommand = cbInventory.GetInsertCommand()
                     daInvetory.DeleteCommand = cbInventory.GetDeleteCommand()
                     daInvetory.UpdateCommand = cbInventory.GetUpdateCommand()
+                    daInvetory.InsertCommand.Transaction = trnInventory
+                    daInvetory.DeleteCommand.Transaction = trnInventory
+                    daInvetory.UpdateCommand.Transaction = trnInventory
                     imNumElements = 0
                     ' With zero shapes the loop does not run, Update has nothing to send, and 0 is
                     ' returned.
@@ -270,11 +277,11 @@ Partial Module modImportTemplates
                                 colFileErrors.Add( _
                                        CreateValueNotBooleanError("DEActive", "Damage Element Active", strDEActive, intShapeIndex))
                             Else
-                                ' Northing and easting are optional. Their cast results are
-                                ' ignored, so a bad value here logs an error but does not reject
+                                ' Northing and easting are optional. A bad value here logs an
+                                ' error and falls back to the shape's point, but does not reject
                                 ' the record.
-                                Call TypeCastAttributeAsDouble(dblRepNorthing, sfFile, intShapeIndex, 25, colFileErrors)
-                                Call TypeCastAttributeAsDouble(dblRepEasting, sfFile, intShapeIndex, 26, colFileErrors)
+                                If Not TypeCastAttributeAsDouble(dblRepNorthing, sfFile, intShapeIndex, 25, colFileErrors) Then dblRepNorthing = 0.0R
+                                If Not TypeCastAttributeAsDouble(dblRepEasting, sfFile, intShapeIndex, 26, colFileErrors) Then dblRepEasting = 0.0R
                                 'If the damage element doesn't exist then we can proceed with 
                                 'validation otherwise we'll just skip this record  
                                 If alExistingDEs.IndexOf(strDEExtID) < 0 Then
@@ -442,6 +449,10 @@ Partial Module modImportTemplates
                     Next
                     'Write all data in dtInventory to the database
                     daInvetory.Update(dtInventory)
+                    If trnInventory IsNot Nothing Then
+                        trnInventory.Commit()
+                        trnInventory = Nothing
+                    End If
 
                     ' True if any record logged an error, even when other records were imported.
                     blnErrorsOccurred = (colFileErrors.Count > 0)
@@ -463,6 +474,10 @@ Partial Module modImportTemplates
             End If
         Catch ex As System.Exception
             ' Any unexpected exception ends the whole import, and -1 is returned through Finally.
+            If trnInventory IsNot Nothing Then
+                trnInventory.Rollback()
+                trnInventory = Nothing
+            End If
             WriteUnhandledError("ImportDamageElementsFromShapefile", _
                                   "modImportTemplates", ex)
             imNumElements = -1
