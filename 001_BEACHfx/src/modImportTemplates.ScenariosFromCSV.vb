@@ -29,6 +29,7 @@ Public Function ImportScenariosFromCSV(ByRef strCSVFilePath As String, _
     Dim cnJetConnection As OleDbConnection = Nothing
     Dim cmdJetCommand As OleDbCommand = Nothing
     Dim daScenarioDataAdapter As OleDbDataAdapter = Nothing
+    Dim trnJetTransaction As OleDbTransaction = Nothing
     Dim cmbScenarioCommandBuilder As OleDbCommandBuilder = Nothing
     Dim dtScenario As DataTable = Nothing
     Dim drScenarioNew As DataRow = Nothing
@@ -165,12 +166,15 @@ Public Function ImportScenariosFromCSV(ByRef strCSVFilePath As String, _
             End Try
 
             ' The delete comes only after the CSV reader opened, so a wrong or unreadable file
-            ' aborts before existing scenarios are touched. After this point the delete is already
-            ' committed: if no row passes validation, tblScenario is left empty.
+            ' aborts before existing scenarios are touched. The delete and the Update below run in
+            ' one transaction, so if a later step throws, it is rolled back and the existing
+            ' scenarios stay. If no row passes validation, tblScenario is left empty.
             If blnOverwrite Then
                 'First delete all from tblScenario
                 strSQL = "DELETE * FROM tblScenario"
                 cmdJetCommand.Connection = cnJetConnection
+                trnJetTransaction = cnJetConnection.BeginTransaction()
+                cmdJetCommand.Transaction = trnJetTransaction
                 cmdJetCommand.CommandText = strSQL
                 cmdJetCommand.ExecuteNonQuery()
             End If
@@ -179,12 +183,16 @@ Public Function ImportScenariosFromCSV(ByRef strCSVFilePath As String, _
             ' builder derives the insert command from this SELECT *.
             strSQL = "SELECT * FROM tblScenario;"
             daScenarioDataAdapter = New OleDbDataAdapter(strSQL, cnJetConnection)
+            daScenarioDataAdapter.SelectCommand.Transaction = trnJetTransaction
             dtScenario = New DataTable("tblScenario")
             daScenarioDataAdapter.Fill(dtScenario)
             cmbScenarioCommandBuilder = New OleDbCommandBuilder(daScenarioDataAdapter)
             daScenarioDataAdapter.InsertCommand = cmbScenarioCommandBuilder.GetInsertCommand()
             daScenarioDataAdapter.DeleteCommand = cmbScenarioCommandBuilder.GetDeleteCommand
             daScenarioDataAdapter.UpdateCommand = cmbScenarioCommandBuilder.GetUpdateCommand
+            daScenarioDataAdapter.InsertCommand.Transaction = trnJetTransaction
+            daScenarioDataAdapter.DeleteCommand.Transaction = trnJetTransaction
+            daScenarioDataAdapter.UpdateCommand.Transaction = trnJetTransaction
 
             intNumRecordsImported = 0
             intRecordCount = 0
@@ -194,8 +202,8 @@ Public Function ImportScenariosFromCSV(ByRef strCSVFilePath As String, _
                     ' The names and IDs lists were filled in step, so the position of a name also
                     ' locates its ID. IndexOf is an exact, case-sensitive match and gives -1 for
                     ' an unknown name, which the cases further down report.
-                    intPlannedNAID = aryPlannedNourishmentAlternativeNames.IndexOf(CStr(rdrJetDataReader("PlannedNourishmentAlternativeName")))
-                    intEmergencyNAID = aryEmergencyNourishmentAlternativeNames.IndexOf(CStr(rdrJetDataReader("EmergencyNourishmentAlternativeName")))
+                    intPlannedNAID = aryPlannedNourishmentAlternativeNames.IndexOf(rdrJetDataReader("PlannedNourishmentAlternativeName").ToString())
+                    intEmergencyNAID = aryEmergencyNourishmentAlternativeNames.IndexOf(rdrJetDataReader("EmergencyNourishmentAlternativeName").ToString())
                     ' Select Case True stops at the first case that holds, so each row gets at
                     ' most one error and is inserted only if every check above the insert case
                     ' fails. Moving a case changes which problem is reported for a row with
@@ -217,7 +225,7 @@ Public Function ImportScenariosFromCSV(ByRef strCSVFilePath As String, _
                             colErrorOutput.Add(CreateValueNotNumericError("StartMonth", "Start Month", rdrJetDataReader("StartMonth"), intRecordCount))
                         ' Start Month must lie between 1 and 12 inclusive, so 0 or 13 is reported
                         ' as outside the range.
-                        Case (Convert.ToInt32(rdrJetDataReader("StartMonth")) < 1 Or Convert.ToInt32(rdrJetDataReader("StartMonth")) > 12)
+                        Case (Not IsDBNull(rdrJetDataReader("StartMonth")) AndAlso (Convert.ToInt32(rdrJetDataReader("StartMonth")) < 1 Or Convert.ToInt32(rdrJetDataReader("StartMonth")) > 12))
                             colErrorOutput.Add(CreateValueOutsideRangeError("StartMonth", "Start Month", rdrJetDataReader("StartMonth"), "1", "12", intRecordCount))
                         Case (Not IsDBNull(rdrJetDataReader("BaseYear")) And Not IsNumeric(rdrJetDataReader("BaseYear")))
                             colErrorOutput.Add(CreateValueNotNumericError("BaseYear", "Base Year", rdrJetDataReader("BaseYear"), intRecordCount))
@@ -256,11 +264,11 @@ Public Function ImportScenariosFromCSV(ByRef strCSVFilePath As String, _
                             colErrorOutput.Add(CreateValueNotNumericError("SeaLevelChangeRate", "Sea Level Change Rate", rdrJetDataReader("SeaLevelChangeRate"), intRecordCount))
                         ' The three sea level selection flags may be blank as far as these checks
                         ' go. Only a non-blank value other than TRUE or FALSE is rejected.
-                        Case (Not IsDBNull(rdrJetDataReader("LowSLCSelected")) And CStr(rdrJetDataReader("LowSLCSelected")).ToUpper <> "TRUE" And CStr(rdrJetDataReader("LowSLCSelected")).ToUpper <> "FALSE")
+                        Case (Not IsDBNull(rdrJetDataReader("LowSLCSelected")) AndAlso CStr(rdrJetDataReader("LowSLCSelected")).ToUpper <> "TRUE" AndAlso CStr(rdrJetDataReader("LowSLCSelected")).ToUpper <> "FALSE")
                             colErrorOutput.Add(CreateValueNotBooleanError("LowSLCSelected", "Low Sea Level Changed Selected", rdrJetDataReader("LowSLCSelected"), intRecordCount))
-                        Case (Not IsDBNull(rdrJetDataReader("IntermediateSLCSelected")) And CStr(rdrJetDataReader("IntermediateSLCSelected")).ToUpper <> "TRUE" And CStr(rdrJetDataReader("IntermediateSLCSelected")).ToUpper <> "FALSE")
+                        Case (Not IsDBNull(rdrJetDataReader("IntermediateSLCSelected")) AndAlso CStr(rdrJetDataReader("IntermediateSLCSelected")).ToUpper <> "TRUE" AndAlso CStr(rdrJetDataReader("IntermediateSLCSelected")).ToUpper <> "FALSE")
                             colErrorOutput.Add(CreateValueNotBooleanError("IntermediateSLCSelected", "Intermediate Sea Level Changed Selected", rdrJetDataReader("IntermediateSLCSelected"), intRecordCount))
-                        Case (Not IsDBNull(rdrJetDataReader("HighSLCSelected")) And CStr(rdrJetDataReader("HighSLCSelected")).ToUpper <> "TRUE" And CStr(rdrJetDataReader("HighSLCSelected")).ToUpper <> "FALSE")
+                        Case (Not IsDBNull(rdrJetDataReader("HighSLCSelected")) AndAlso CStr(rdrJetDataReader("HighSLCSelected")).ToUpper <> "TRUE" AndAlso CStr(rdrJetDataReader("HighSLCSelected")).ToUpper <> "FALSE")
                             colErrorOutput.Add(CreateValueNotBooleanError("HighSLCSelected", "High Sea Level Changed Selected", rdrJetDataReader("HighSLCSelected"), intRecordCount))
                         Case (intPlannedNAID = -1)
                             colErrorOutput.Add(CreateParentRecordNotFoundError("PlannedNourishmentAlternativeName", "Planned Nourishment Alternative Name", rdrJetDataReader("PlannedNourishmentAlternativeName"), intRecordCount))
@@ -293,9 +301,9 @@ Public Function ImportScenariosFromCSV(ByRef strCSVFilePath As String, _
                             ' column for it.
                             drScenarioNew.Item("SeaLevelChangeScenarioID") = 1
                             drScenarioNew.Item("SeaLevelChangeRate") = rdrJetDataReader("SeaLevelChangeRate")
-                            drScenarioNew.Item("LowSLCSelected") = (CStr(rdrJetDataReader("LowSLCSelected")).ToUpper = "TRUE")
-                            drScenarioNew.Item("IntermediateSLCSelected") = (CStr(rdrJetDataReader("IntermediateSLCSelected")).ToUpper = "TRUE")
-                            drScenarioNew.Item("HighSLCSelected") = (CStr(rdrJetDataReader("HighSLCSelected")).ToUpper = "TRUE")
+                            drScenarioNew.Item("LowSLCSelected") = (rdrJetDataReader("LowSLCSelected").ToString().ToUpper = "TRUE")
+                            drScenarioNew.Item("IntermediateSLCSelected") = (rdrJetDataReader("IntermediateSLCSelected").ToString().ToUpper = "TRUE")
+                            drScenarioNew.Item("HighSLCSelected") = (rdrJetDataReader("HighSLCSelected").ToString().ToUpper = "TRUE")
                             dtScenario.Rows.Add(drScenarioNew)
                             intNumRecordsImported += 1
                             ' Recording the name here makes a later row with the same name fall
@@ -311,6 +319,10 @@ Public Function ImportScenariosFromCSV(ByRef strCSVFilePath As String, _
             ' All new rows are sent to the database in one Update, after the whole file has been
             ' read and checked. Until this call no new scenario is stored.
             daScenarioDataAdapter.Update(dtScenario)
+            If trnJetTransaction IsNot Nothing Then
+                trnJetTransaction.Commit()
+                trnJetTransaction = Nothing
+            End If
 
             ' Row-level rejections alone set the flag here. The rows that passed are still saved.
             blnErrorsOccurred = colErrorOutput.Count > 0
@@ -329,6 +341,10 @@ Public Function ImportScenariosFromCSV(ByRef strCSVFilePath As String, _
             End If
         End If
     Catch ex As Exception
+        If trnJetTransaction IsNot Nothing Then
+            trnJetTransaction.Rollback()
+            trnJetTransaction = Nothing
+        End If
         WriteUnhandledError("ImportScenariosFromCSV", "modImportTemplates", ex, "")
         intNumRecordsImported = -1
         blnErrorsOccurred = True

@@ -106,6 +106,28 @@ Public Class ImportExportTests
             Assert.Equal(strExpected, p.Rows(strQuery).Single())
         End Using
     End Sub
+    ' A Load/Reload whose file lacks a column that only the row loop reads fails after the delete:
+    ' the rows already there are kept.
+    <Theory>
+    <InlineData(importObject.Scenarios, "ScenarioName,ScenarioDescription,BaseYear,StartYear,StartMonth,Iterations,Duration,Seed,Interest/Beach2,second,2000,2001,1,5,10,7,0.03", "SELECT ScenarioName FROM tblScenario", "Beach1")>
+    <InlineData(importObject.DamageFunctions, "FunctionTypeName,FunctionDescriptionGroupName,FunctionDescriptionGroupDescription,X,YMin,YMostLikely/1Damage1,F2,two,0,0,0", "SELECT FunctionDescriptionGroupName FROM tblFunctionDescriptionGroup", "F1")>
+    <InlineData(importObject.DetailedProfiles, "ProfileNumber,ProfileDescription,X/1,P1,50", "SELECT COUNT(*) FROM tblSubmergedProfile", "2")>
+    Public Sub LoadReloadThatFailsPartwayKeepsTheRowsThere(ByVal eObject As importObject, ByVal strCsv As String, ByVal strQuery As String, ByVal strExpected As String)
+        Using p As New TestProjects()
+            p.Open(p.Create("P"))
+            p.Exec(SourceRows)
+            Using answers As New MessageBoxAnswers("Yes"), frm As New frmImportObjectFromCSV(eObject)
+                frm.txtPath.Text = p.WriteFile("import.csv", strCsv.Split("/"c))
+                frm.rbOverwrite.Select()
+                frm.Show()
+                frm.cmdImport.PerformClick()
+                Assert.Contains(answers.Shown, Function(s) s.Contains("Import Completed With Errors"))
+            End Using
+            CloseImportLogs()
+            Assert.Equal(strExpected, p.Rows(strQuery).Single())
+        End Using
+    End Sub
+
     ''' <summary>Runs the storm import dialog on a CSV and returns the log it shows (the form stays open after an error).</summary>
     Private Shared Function ImportStormsWithErrors(ByVal p As TestProjects, ByVal ParamArray strLines() As String) As String
         Using answers As New MessageBoxAnswers(), frm As New frmImportObjectFromCSV(importObject.Storms)
