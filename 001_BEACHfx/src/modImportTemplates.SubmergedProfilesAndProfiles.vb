@@ -28,6 +28,7 @@ Partial Module modImportTemplates
 
         Dim objADODataAdapter As OleDbDataAdapter = Nothing
         Dim objADOCommandBuilder As OleDbCommandBuilder = Nothing
+        Dim trnADO As OleDbTransaction = Nothing
         Dim objDataTable As DataTable = Nothing
         Dim objDataRow As DataRow = Nothing
 
@@ -133,8 +134,11 @@ Partial Module modImportTemplates
                 End Try
 
                 ' Existing points are deleted only after the CSV reader has opened. A wrong or
-                ' unreadable file therefore exits above with the table untouched.
+                ' unreadable file therefore exits above with the table untouched. The delete and
+                ' the adapter update run in one transaction, so a later failure keeps the points.
                 If blnOverWrite = True Then
+                    trnADO = objADOConnection.BeginTransaction()
+                    objADOCommand.Transaction = trnADO
                     strSQL = "DELETE * FROM tblSubmergedProfile"
                     objADOCommand.CommandText = strSQL
                     objADOCommand.ExecuteNonQuery()
@@ -144,6 +148,7 @@ Partial Module modImportTemplates
 
                 'Establish a table adapter to update the database
                 objADODataAdapter = New OleDbDataAdapter(strSQL, objADOConnection)
+                objADODataAdapter.SelectCommand.Transaction = trnADO
                 objDataTable = New DataTable("tblSubmergedProfile")
                 ' The whole table is loaded so that duplicates can be checked in memory. New rows
                 ' go into this same table, so a point repeated later in the file is also caught.
@@ -161,6 +166,9 @@ Partial Module modImportTemplates
                 objADODataAdapter.InsertCommand = objADOCommandBuilder.GetInsertCommand()
                 objADODataAdapter.DeleteCommand = objADOCommandBuilder.GetDeleteCommand()
                 objADODataAdapter.UpdateCommand = objADOCommandBuilder.GetUpdateCommand()
+                objADODataAdapter.InsertCommand.Transaction = trnADO
+                objADODataAdapter.DeleteCommand.Transaction = trnADO
+                objADODataAdapter.UpdateCommand.Transaction = trnADO
 
                 intRecordCount = 0
                 Dim intRecordNumber As Integer = 0
@@ -188,7 +196,7 @@ Partial Module modImportTemplates
                             profileIndex = listProfileNumbers.IndexOf(profileNumber)
                             If profileIndex <> -1 Then
                                 'Check db for the given row
-                                Dim rows() As DataRow = objDataTable.Select("ProfileID  = " & listProfileIDs.Item(profileIndex) & " and X = " & objADODataReader("X") & " and Z = " & objADODataReader("Z"))
+                                Dim rows() As DataRow = objDataTable.Select("ProfileID  = " & listProfileIDs.Item(profileIndex) & " and " & PointFilterTerm("X", objADODataReader("X")) & " and " & PointFilterTerm("Z", objADODataReader("Z")))
                                 If rows Is Nothing Or rows.Length = 0 Then
                                     objDataRow = objDataTable.NewRow()
                                     objDataRow.Item("ProfileID") = listProfileIDs.Item(profileIndex)
@@ -220,6 +228,10 @@ Partial Module modImportTemplates
 
                 'Update the records in the table, to reflect the new table records
                 objADODataAdapter.Update(objDataTable)
+                If trnADO IsNot Nothing Then
+                    trnADO.Commit()
+                    trnADO = Nothing
+                End If
 
                 ' This is set when any row was rejected, even if other rows were imported.
                 blnErrorsOccurred = colErrors.Count > 0
@@ -242,6 +254,10 @@ Partial Module modImportTemplates
                 End If
             End If
         Catch ex As Exception
+            If trnADO IsNot Nothing Then
+                trnADO.Rollback()
+                trnADO = Nothing
+            End If
             ' Display an error message to the user
             WriteUnhandledError("ImportSubmergedProfilesFromCSV", "modImportTemplates", ex)
             intRecordCount = -1
@@ -272,6 +288,13 @@ Partial Module modImportTemplates
         End Try
     End Function
 
+    Private Function PointFilterTerm(ByVal strColumn As String, ByVal objValue As Object) As String
+        If IsDBNull(objValue) Then
+            Return strColumn & " IS NULL"
+        End If
+        Return strColumn & " = " & objValue
+    End Function
+
     ''' <summary>
     ''' Imports profiles from the Profiles sheet of an Excel template. Returns the number of
     ''' profiles added, or -1 when the workbook or sheet cannot be queried.
@@ -288,6 +311,7 @@ Partial Module modImportTemplates
         Dim objDataRow As DataRow = Nothing
         Dim objDataTable As DataTable = Nothing
         Dim objADOCommandBuilder As OleDbCommandBuilder = Nothing
+        Dim trnADO As OleDbTransaction = Nothing
         Dim objAdapterExcel As OleDbDataAdapter = Nothing
         Dim objConnectionExcel As OleDbConnection = Nothing
         Dim objADODataReader As OleDbDataReader = Nothing
@@ -380,6 +404,10 @@ Partial Module modImportTemplates
                     End If
 
                     objADOCommand.Connection = objADOConnection
+                    ' The deletes and the adapter update run in one transaction, so a later
+                    ' failure keeps the existing data.
+                    trnADO = objADOConnection.BeginTransaction()
+                    objADOCommand.Transaction = trnADO
 
                     'note that records in joined tables must be deleted before 
                     'records in main table can be deleted
@@ -427,6 +455,7 @@ Partial Module modImportTemplates
 
                 'Establish a table adapter to update the database
                 objAdapterExcel = New OleDbDataAdapter(strSQL, objADOConnection)
+                objAdapterExcel.SelectCommand.Transaction = trnADO
                 objDataTable = New DataTable("tblProfile")
                 objAdapterExcel.Fill(objDataTable)
 
@@ -440,6 +469,9 @@ Partial Module modImportTemplates
                 objAdapterExcel.InsertCommand() = objADOCommandBuilder.GetInsertCommand()
                 objAdapterExcel.DeleteCommand() = objADOCommandBuilder.GetDeleteCommand()
                 objAdapterExcel.UpdateCommand() = objADOCommandBuilder.GetUpdateCommand()
+                objAdapterExcel.InsertCommand.Transaction = trnADO
+                objAdapterExcel.DeleteCommand.Transaction = trnADO
+                objAdapterExcel.UpdateCommand.Transaction = trnADO
 
                 intRecordCount = 0
                 Dim intRecordNumber As Integer = 0
@@ -482,6 +514,8 @@ Partial Module modImportTemplates
                         ElseIf IsDBNull(objADODataReader.Item("SubmergedProfileParameter")) = False And _
                         Not IsNumeric(objADODataReader.Item("SubmergedProfileParameter")) Then
                             colErrors.Add(CreateValueNotNumericError("SubmergedProfileParameter", "Submerged Profile Parameter", objADODataReader.Item("SubmergedProfileParameter"), intRecordNumber))
+                        ElseIf Not IsNumeric(objADODataReader.Item("ProfileNumber")) Then
+                            colErrors.Add(CreateValueNotNumericError("ProfileNumber", "Profile Number", objADODataReader.Item("ProfileNumber"), intRecordNumber))
                         ElseIf listProfileNumbers.IndexOf(CInt(objADODataReader.Item("ProfileNumber"))) > -1 Then
                             colErrors.Add(CreateDuplicateRecordError("ProfileNumber", "Profile Number", objADODataReader.Item("ProfileNumber"), intRecordNumber))
                         Else
@@ -518,6 +552,10 @@ Partial Module modImportTemplates
 
                 'Update the records in the table, to reflect the new table records
                 objAdapterExcel.Update(objDataTable)
+                If trnADO IsNot Nothing Then
+                    trnADO.Commit()
+                    trnADO = Nothing
+                End If
 
                 If blnImportLog = True Then
                     swOutputFile.WriteLine()
@@ -551,8 +589,13 @@ Partial Module modImportTemplates
             End If
 
         Catch ex As Exception
+            If trnADO IsNot Nothing Then
+                trnADO.Rollback()
+                trnADO = Nothing
+            End If
             'display an error message to the user
             WriteUnhandledError("ImportProfiles", "modImportTemplates", ex)
+            intRecordCount = -1
         Finally
             disconnectFromData(objADOConnection)
             disconnectFromData(objConnectionExcel)
