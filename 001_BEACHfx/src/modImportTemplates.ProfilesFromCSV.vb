@@ -35,6 +35,7 @@ Partial Module modImportTemplates
         Dim cmmBEACH_fx As OleDbCommand = Nothing
         Dim adpAdapter As OleDbDataAdapter = Nothing
         Dim cmdCommandBuilder As OleDbCommandBuilder = Nothing
+        Dim trnBEACH_fx As OleDbTransaction = Nothing
         Dim tblData As DataTable = Nothing
         Dim rowNewRecord As DataRow = Nothing
 
@@ -199,8 +200,20 @@ Partial Module modImportTemplates
 
                 ' The deletes run only after the CSV reader has opened, so a wrong template file
                 ' aborts the import before any existing data is removed.
+                ' GetOrdinal throws for a missing column, so a file without every expected column
+                ' also aborts here, through the outer Catch, before anything is deleted.
+                For Each strColumn As String In New String() {"ProfileNumber", "ProfileDescription", "DefaultDuneHeight", _
+                                                               "DefaultDuneWidth", "DefaultBermWidth", "DefaultBermHeight", _
+                                                               "DuneSlope", "ForeSlope", "UplandElevation", "DepthOfClosure", _
+                                                               "DetailedSubmergedProfileFlag", "SubmergedProfileParameter", "ProfileActive"}
+                    odrDataReader.GetOrdinal(strColumn)
+                Next
                 If blnOverWrite Then
 
+                    ' The deletes, the adapter update and the storm response relinking run in one
+                    ' transaction, so if a later step throws, the existing data is kept.
+                    trnBEACH_fx = cnxBEACH_fx.BeginTransaction()
+                    cmmBEACH_fx.Transaction = trnBEACH_fx
                     strSQL = "DELETE * FROM tblSubmergedProfile"
                     cmmBEACH_fx.CommandText = strSQL
                     cmmBEACH_fx.ExecuteNonQuery()
@@ -238,6 +251,7 @@ Partial Module modImportTemplates
                 'Clear the adapter
                 strSQL = "SELECT * FROM tblProfile"
                 adpAdapter = New OleDbDataAdapter(strSQL, cnxBEACH_fx)
+                adpAdapter.SelectCommand.Transaction = trnBEACH_fx
                 tblData = New DataTable("tblProfile")
                 ' Filling the table gives the command builder the column schema it needs to
                 ' generate the insert, update and delete commands from this SELECT.
@@ -249,6 +263,9 @@ Partial Module modImportTemplates
                 adpAdapter.InsertCommand = cmdCommandBuilder.GetInsertCommand()
                 adpAdapter.DeleteCommand = cmdCommandBuilder.GetDeleteCommand()
                 adpAdapter.UpdateCommand = cmdCommandBuilder.GetUpdateCommand()
+                adpAdapter.InsertCommand.Transaction = trnBEACH_fx
+                adpAdapter.DeleteCommand.Transaction = trnBEACH_fx
+                adpAdapter.UpdateCommand.Transaction = trnBEACH_fx
 
                 intRecordCount = 0
                 intNewRecordNumber = 0
@@ -274,6 +291,10 @@ Partial Module modImportTemplates
                         Case IsDBNull(odrDataReader("ProfileDescription"))
 
                             valErrors.Add(CreateValueRequiredError("ProfileDescription", "Profile Description", intNewRecordNumber))
+
+                        Case Not IsNumeric(odrDataReader("ProfileNumber"))
+
+                            valErrors.Add(CreateValueNotNumericError("ProfileNumber", "Profile Number", odrDataReader("ProfileNumber"), intNewRecordNumber))
 
                         ' IsNumeric is False for DBNull, so the null test is needed to let empty
                         ' numeric cells through. They are stored as 0 further down.
@@ -423,6 +444,7 @@ Partial Module modImportTemplates
                                  "WHERE UCase(p.ProfileDescription) = ?;"
 
                         cmmNonXCheck.Connection = cnxBEACH_fx
+                        cmmNonXCheck.Transaction = trnBEACH_fx
                         cmmNonXCheck.CommandText = strSQL
                         ' The command is reused, so earlier parameters must be cleared. OLE DB
                         ' binds parameters by the position of "?", not by name.
@@ -459,6 +481,10 @@ Partial Module modImportTemplates
                     Next
 
                 End If
+                If trnBEACH_fx IsNot Nothing Then
+                    trnBEACH_fx.Commit()
+                    trnBEACH_fx = Nothing
+                End If
 
                 ' Rejected rows do not stop the import. The count can be positive while this flag
                 ' is True.
@@ -482,6 +508,10 @@ Partial Module modImportTemplates
         
         Catch ex As Exception
 
+            If trnBEACH_fx IsNot Nothing Then
+                trnBEACH_fx.Rollback()
+                trnBEACH_fx = Nothing
+            End If
             WriteUnhandledError("ImportProfilesFromCSV", "modImportTemplates", ex, "")
             intRecordCount = -1
             blnErrorsOccurred = True
