@@ -23,6 +23,7 @@ Partial Module modImportTemplates
         Dim insCommandBuilder As OleDbCommandBuilder = Nothing
         Dim insDataAdapter As OleDbDataAdapter = Nothing
         Dim insDataRow As DataRow = Nothing
+        Dim insTransaction As OleDbTransaction = Nothing
 
         'excel data objects
         Dim xlsConnection As OleDbConnection = Nothing
@@ -63,12 +64,11 @@ Partial Module modImportTemplates
                 "Data Source=" & strExcelFilePath & ";" & _
                 "Extended Properties=""Excel 8.0;HDR=YES;IMEX=1"""
 
-            ' This Open sits outside the inner Try, so an unreadable path goes to the general
-            ' handler, not the "Incorrect File" message.
-            xlsConnection.Open()
-
             '   create excel data reader
             Try
+                ' An unreadable path is reported as a wrong template.
+                xlsConnection.Open()
+
                 '   look up parent ID
                 alParentRecordIDs = New ArrayList
                 alParentRecordNumbers = New ArrayList
@@ -133,6 +133,8 @@ Partial Module modImportTemplates
                 swOutputFile.WriteLine()
             End If
             InsCommand.Connection = insConnection
+            insTransaction = insConnection.BeginTransaction()
+            InsCommand.Transaction = insTransaction
 
             '   overwrite all records in table?
             If blnOverWrite Then
@@ -144,8 +146,8 @@ Partial Module modImportTemplates
                 ' could fail if the database enforces their references to reaches.
                 strSQL = "DELETE * FROM tblReachEmergencyNourishmentAlternative"
                 InsCommand.CommandText = strSQL
-                ' These deletes take effect at once. The new rows are only written by Update after
-                ' the loop.
+                ' These deletes run in the import transaction and are only committed together with
+                ' the new rows written by Update after the loop.
                 InsCommand.ExecuteNonQuery()
 
                 strSQL = "DELETE * FROM tblReachPlannedNourishmentAlternative"
@@ -171,9 +173,11 @@ Partial Module modImportTemplates
             ' Fill loads the existing rows, which stay unchanged, so Update only inserts the rows
             ' added below. The command builder needs the key column returned by this SELECT to
             ' build the delete and update commands.
+            insDataAdapter.SelectCommand.Transaction = insTransaction
             insDataAdapter.Fill(insTable1)
             insCommandBuilder = New OleDbCommandBuilder(insDataAdapter)
             insDataAdapter.InsertCommand = insCommandBuilder.GetInsertCommand
+            insDataAdapter.InsertCommand.Transaction = insTransaction
             insDataAdapter.DeleteCommand = insCommandBuilder.GetDeleteCommand
             insDataAdapter.UpdateCommand = insCommandBuilder.GetUpdateCommand
 
@@ -198,6 +202,10 @@ Partial Module modImportTemplates
                         Case IsDBNull(xlsReader("ProfileNumber"))
                             colErrors.Add(CreateValueRequiredError("ProfileNumber", "Profile Number", intRowNumber))
                             '   number format validation
+                        Case Not IsNumeric(xlsReader("ReachNumber"))
+                            colErrors.Add(CreateValueNotNumericError("ReachNumber", "Reach Number", xlsReader("ReachNumber"), intRowNumber))
+                        Case Not IsNumeric(xlsReader("ProfileNumber"))
+                            colErrors.Add(CreateValueNotNumericError("ProfileNumber", "Profile Number", xlsReader("ProfileNumber"), intRowNumber))
                         Case Not IsNumeric(xlsReader("Length")) AndAlso Not IsDBNull(xlsReader("Length"))
                             colErrors.Add(CreateValueNotNumericError("Length", "Length", xlsReader("Length"), intRowNumber))
                         Case Not IsNumeric(xlsReader("AppliedErosionRate")) AndAlso _
@@ -334,7 +342,7 @@ Partial Module modImportTemplates
                                     insDataRow("ControlLineOffset") = xlsReader("ControlLineOffset")
                                     ' The flags are stored as True only for the text TRUE.
                                     ' Anything else, including FALSE in any case, stores False.
-                                    insDataRow("BackBayFloodingFlag") = CStr(xlsReader("BackBayFloodingFlag")).Trim.ToUpper = "TRUE"
+                                    insDataRow("BackBayFloodingFlag") = Not IsDBNull(xlsReader("BackBayFloodingFlag")) AndAlso CStr(xlsReader("BackBayFloodingFlag")).Trim.ToUpper = "TRUE"
                                     insDataRow("ReachActive") = CStr(xlsReader("ReachActive")).Trim.ToUpper = "TRUE"
                                     insDataRow("PlannedNourishmentFlag") = CStr(xlsReader("PlannedNourishmentFlag")).Trim.ToUpper = "TRUE"
                                     insDataRow("EmergencyNourishmentFlag") = CStr(xlsReader("EmergencyNourishmentFlag")).Trim.ToUpper = "TRUE"
@@ -355,8 +363,10 @@ Partial Module modImportTemplates
                 .Close()
             End With
             ' All validated rows are inserted in this single call. If an exception happens
-            ' earlier, none of them are saved, yet the returned count still includes them.
+            ' earlier, none of them are saved and the returned count is 0.
             insDataAdapter.Update(insTable1)
+            insTransaction.Commit()
+            insTransaction = Nothing
 
             If blnImportLog Then
                 swOutputFile.WriteLine()
@@ -391,6 +401,13 @@ Partial Module modImportTemplates
             '   clean up
         Catch ex As Exception
             WriteUnhandledError("ImportReaches", "modImportTemplates", ex, "")
+            If insTransaction IsNot Nothing Then
+                lngRecordCounter = 0
+                Try
+                    insTransaction.Rollback()
+                Catch
+                End Try
+            End If
         Finally
             ' Both connections are released on every exit path, including the GoTo jumps and
             ' unhandled exceptions.
