@@ -28,6 +28,7 @@ Partial Module modImportTemplates
     Dim cnnDBConnection As OleDb.OleDbConnection = Nothing
     Dim cmdNonInsertCommand As OleDb.OleDbCommand = Nothing
     Dim cnnDBConnection2 As OleDb.OleDbConnection
+    Dim trnImport As OleDb.OleDbTransaction = Nothing
     Dim cmdInsertCommand As OleDb.OleDbCommand
     Dim cmdCurrencyUnitAdapter As OleDb.OleDbDataAdapter
     Dim cmbOleDbCommandBuilder As OleDb.OleDbCommandBuilder
@@ -174,6 +175,8 @@ Partial Module modImportTemplates
 
         ' In overwrite mode the three tblReach related tables are emptied first and tblReach last.
         ' These deletes run only after the template has been read successfully.
+        trnImport = cnnDBConnection2.BeginTransaction()
+        cmdNonInsertCommand.Transaction = trnImport
         If blnOverWrite = True Then
 
           strSQL = "DELETE * FROM tblReachEmergencyNourishmentAlternative"
@@ -198,10 +201,12 @@ Partial Module modImportTemplates
         ' so Update sends INSERTs only for the rows added below.
         strSQL = "SELECT * FROM tblReach"
         cmdCurrencyUnitAdapter = New OleDb.OleDbDataAdapter(strSQL, cnnDBConnection2)
+        cmdCurrencyUnitAdapter.SelectCommand.Transaction = trnImport
         dtbDataTable = New DataTable("tblReach")
         cmdCurrencyUnitAdapter.Fill(dtbDataTable)
         cmbOleDbCommandBuilder = New OleDb.OleDbCommandBuilder(cmdCurrencyUnitAdapter)
         cmdCurrencyUnitAdapter.InsertCommand = cmbOleDbCommandBuilder.GetInsertCommand
+        cmdCurrencyUnitAdapter.InsertCommand.Transaction = trnImport
         cmdCurrencyUnitAdapter.DeleteCommand = cmbOleDbCommandBuilder.GetDeleteCommand
         cmdCurrencyUnitAdapter.UpdateCommand = cmbOleDbCommandBuilder.GetUpdateCommand
 
@@ -231,6 +236,10 @@ Partial Module modImportTemplates
                 colErrors.Add(CreateValueRequiredError("ReachDescription", "Reach Description", intRowCount))
               Case IsDBNull(rdrDataReader("ProfileNumber"))
                 colErrors.Add(CreateValueRequiredError("ProfileNumber", "Profile Number", intRowCount))
+              Case Not IsNumeric(rdrDataReader("ReachNumber"))
+                colErrors.Add(CreateValueNotNumericError("ReachNumber", "Reach Number", rdrDataReader("ReachNumber"), intRowCount))
+              Case Not IsNumeric(rdrDataReader("ProfileNumber"))
+                colErrors.Add(CreateValueNotNumericError("ProfileNumber", "Profile Number", rdrDataReader("ProfileNumber"), intRowCount))
 
                 '***Inserted to validate all BEACH-FX Number fields in all BEACH-FX Import Master Spreadsheets
               Case Not IsNumeric(rdrDataReader("Length")) AndAlso Not IsDBNull(rdrDataReader("Length"))
@@ -417,6 +426,8 @@ Partial Module modImportTemplates
         ' do not stop the others, and a failure here is reported by the outer Catch and returns
         ' -1.
         cmdCurrencyUnitAdapter.Update(dtbDataTable)
+        trnImport.Commit()
+        trnImport = Nothing
 
         ' True when any row was rejected, even though the valid rows were still saved.
         blnErrorsOccurred = (colErrors.Count > 0)
@@ -442,6 +453,7 @@ Partial Module modImportTemplates
 
     Catch ex As Exception
 
+      If Not trnImport Is Nothing Then trnImport.Rollback()
       WriteUnhandledError("ImportReachesFromCSV", "modImportTemplates", ex, "")
       blnErrorsOccurred = True
       intNextProfileID = -1
