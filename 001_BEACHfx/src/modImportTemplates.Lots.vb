@@ -36,6 +36,7 @@ Partial Module modImportTemplates
         Dim olecmd As OleDbCommandBuilder = New OleDbCommandBuilder
         Dim daDataAdapter As OleDbDataAdapter = New OleDbDataAdapter
         Dim rsRecordset As OleDbDataReader
+        Dim trnImport As OleDbTransaction = Nothing
 
         Dim drNewRow As DataRow = Nothing
 
@@ -59,9 +60,9 @@ Partial Module modImportTemplates
                 'Excel
                 conExcelConnection.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strExcelFilePath & ";Extended Properties=""Excel 8.0;HDR=YES;IMEX=1"""
 
-                conExcelConnection.Open()
-
                 Try
+                    conExcelConnection.Open()
+
                     'Create Parent Key Arrays
                     aryReachIDs = New ArrayList
                     aryReachNumbers = New ArrayList
@@ -126,6 +127,8 @@ Partial Module modImportTemplates
                 End Try
 
                 cmdDBCommand.Connection = conAccessConnection
+                trnImport = conAccessConnection.BeginTransaction()
+                cmdDBCommand.Transaction = trnImport
 
                 If blnImportLog = True Then
                     swOutputFile.WriteLine()
@@ -157,12 +160,14 @@ Partial Module modImportTemplates
                 ' The whole table is loaded so the command builder can build commands that match
                 ' its columns. Only new rows are added here, so Update sends inserts only.
                 daDataAdapter = New OleDb.OleDbDataAdapter(strCommand, conAccessConnection)
+                daDataAdapter.SelectCommand.Transaction = trnImport
                 dtDataTable = New DataTable("tblLotInventory")
                 daDataAdapter.Fill(dtDataTable)
 
                 'Build the Insert, Update and Delete Commands
                 olecmd = New OleDb.OleDbCommandBuilder(daDataAdapter)
                 daDataAdapter.InsertCommand = olecmd.GetInsertCommand()
+                daDataAdapter.InsertCommand.Transaction = trnImport
                 daDataAdapter.DeleteCommand = olecmd.GetDeleteCommand()
                 daDataAdapter.UpdateCommand = olecmd.GetUpdateCommand()
 
@@ -304,6 +309,8 @@ Partial Module modImportTemplates
                 ' New rows are written in one Update after the whole sheet has been read. An
                 ' exception before this point saves none of them.
                 daDataAdapter.Update(dtDataTable)
+                trnImport.Commit()
+                trnImport = Nothing
 
                 If blnImportLog = True Then
                     swOutputFile.WriteLine()
@@ -341,6 +348,10 @@ Partial Module modImportTemplates
             ' The exception is logged and not rethrown. The caller still gets a count from
             ' Finally.
             Call WriteUnhandledError("ImportLots", "modImportTemplates", e, "")
+            If trnImport IsNot Nothing Then
+                intNewRecords = 0
+                trnImport.Rollback()
+            End If
         Finally
             'Disconnect from the database
             Call disconnectFromData(conAccessConnection)
@@ -355,8 +366,8 @@ Partial Module modImportTemplates
             cmdDBExcelCommand = Nothing
             rsRecordset = Nothing
             ' The result is set in Finally so that every path returns intNewRecords, including the
-            ' Exit Function after a bad template (-1) and a caught exception. After a failure this
-            ' count can include rows that were added to the table but never saved by Update.
+            ' Exit Function after a bad template (-1) and a caught exception. After a failure
+            ' before the save is committed this count is 0.
             ImportLots = intNewRecords
         End Try
     End Function
