@@ -41,6 +41,7 @@ Partial Module modImportTemplates
         Dim intReachID As Integer = 0
         Dim intReachNumber As Integer = 0
         Dim intLotTypeID As Integer = 0
+        Dim trnAccessDB As OleDbTransaction = Nothing
 
         Try
             conAccessDB = New OleDbConnection
@@ -167,10 +168,12 @@ Partial Module modImportTemplates
 
                 'Clear existing lots if requested
                 If blnOverWrite Then
-                    ' This delete commits at once and is not part of the later Update. If anything
-                    ' after it throws, such as a bad ReachNumber or a failed insert, the outer
-                    ' handler returns -1 and the lots table stays empty.
+                    ' This delete and the later Update run in one transaction. If anything after
+                    ' it throws, such as a failed insert, the outer handler rolls it back, returns
+                    ' -1 and the existing lots stay.
                     strSQL = "DELETE * FROM tblLotInventory"
+                    trnAccessDB = conAccessDB.BeginTransaction
+                    cmdAccessDB.Transaction = trnAccessDB
                     cmdAccessDB.CommandText = strSQL
                     cmdAccessDB.ExecuteNonQuery()
                 End If
@@ -178,6 +181,7 @@ Partial Module modImportTemplates
                 'create the data adapter
                 strSQL = "SELECT * FROM tblLotInventory"
                 dtaAccessDB = New OleDbDataAdapter(strSQL, conAccessDB)
+                dtaAccessDB.SelectCommand.Transaction = trnAccessDB
                 dtbLots = New DataTable("tblLotInventory")
 
                 ' In overwrite mode this runs after the delete and loads nothing. In append mode
@@ -188,6 +192,7 @@ Partial Module modImportTemplates
                 cbdAccessDB = New OleDbCommandBuilder(dtaAccessDB)
 
                 dtaAccessDB.InsertCommand = cbdAccessDB.GetInsertCommand()
+                dtaAccessDB.InsertCommand.Transaction = trnAccessDB
                 dtaAccessDB.DeleteCommand = cbdAccessDB.GetDeleteCommand()
                 dtaAccessDB.UpdateCommand = cbdAccessDB.GetUpdateCommand()
 
@@ -208,6 +213,8 @@ Partial Module modImportTemplates
                             colErrors.Add(CreateValueRequiredError("LotDescription", "Lot Description", intRowNumber))
                         ElseIf IsDBNull(dtrCSVFile("ReachNumber")) Then
                             colErrors.Add(CreateValueRequiredError("ReachNumber", "Reach Number", intRowNumber))
+                        ElseIf Not IsNumeric(dtrCSVFile("ReachNumber")) Then
+                            colErrors.Add(CreateValueNotNumericError("ReachNumber", "Reach Number", CStr(dtrCSVFile("ReachNumber")), intRowNumber))
                         ElseIf IsDBNull(dtrCSVFile("LotTypeCode")) Then
                             colErrors.Add(CreateValueRequiredError("LotTypeCode", "Lot Type Code", intRowNumber))
                         ElseIf Not IsDBNull(dtrCSVFile("LotTypeCode")) _
@@ -264,12 +271,14 @@ Partial Module modImportTemplates
                             If intIDIndex = -1 Then
 
                                 'obtain the reach id from the reach array
-                                intReachNumberForSorting = CInt(dtrCSVFile("ReachNumber"))
-                                ' ReachNumber is never checked for being numeric. If CInt cannot
-                                ' convert the value, it throws and the outer handler ends the
-                                ' whole import. CInt also rounds to even, so "2.5" looks up reach
-                                ' 2 and "3.5" looks up reach 4.
-                                intIDIndex = arlReachNumbers.IndexOf(intReachNumberForSorting)
+                                ' ReachNumber is checked for being numeric above. A fraction or a
+                                ' value out of range matches no reach and is reported as not found.
+                                Dim dblReachNumber As Double = CDbl(dtrCSVFile("ReachNumber"))
+                                intIDIndex = -1
+                                If dblReachNumber = Math.Floor(dblReachNumber) AndAlso Math.Abs(dblReachNumber) <= Integer.MaxValue Then
+                                    intReachNumberForSorting = CInt(dblReachNumber)
+                                    intIDIndex = arlReachNumbers.IndexOf(intReachNumberForSorting)
+                                End If
                                 If intIDIndex = -1 Then
                                     'if the reach doesn't exist - raise an error
                                     colErrors.Add(CreateParentRecordNotFoundError("ReachNumber", "Reach Number", CStr(dtrCSVFile("ReachNumber")), intRowNumber))
@@ -341,6 +350,10 @@ Partial Module modImportTemplates
 
                 'Update the data source
                 dtaAccessDB.Update(dtbLots)
+                If trnAccessDB IsNot Nothing Then
+                    trnAccessDB.Commit()
+                    trnAccessDB = Nothing
+                End If
 
                 ' Validation errors only skip the row they occur in. Valid rows are still saved,
                 ' and this flag reports that some rows were skipped.
@@ -352,6 +365,7 @@ Partial Module modImportTemplates
                 MsgBox("Could not connect to the database.", MsgBoxStyle.Critical)
                 ' -1 means the import failed, as distinct from 0, which means no rows were valid.
                 intNumRowsImported = -1
+                blnErrorsOccurred = True
                 'write it to the log if desired
                 If blnImportLog Then
                     swOutputFile.WriteLine()
@@ -362,6 +376,10 @@ Partial Module modImportTemplates
 
         Catch ex As Exception
             WriteUnhandledError("ImportLotsFromCSV", "modImportTemplates", ex, "")
+            If trnAccessDB IsNot Nothing Then
+                trnAccessDB.Rollback()
+                trnAccessDB = Nothing
+            End If
             intNumRowsImported = -1
             blnErrorsOccurred = True
             If blnImportLog Then
