@@ -17,7 +17,7 @@ Partial Module modImportTemplates
 
     ''' <summary>
     ''' Returns the number of storms inserted, or -1 if the database or the workbook could not be
-    ''' opened. blnErrorsOccurred is set when any row is rejected or the import fails, and the log
+    ''' opened or the import failed. blnErrorsOccurred is set when any row is rejected or the import fails, and the log
     ''' is written only when blnImportLog is True.
     ''' </summary>
     Public Function ImportStorms(ByRef strExcelFilePath As String, _
@@ -38,6 +38,7 @@ Partial Module modImportTemplates
         Dim oleDataTable As DataTable = Nothing
         Dim oleCommandBuilder As OleDbCommandBuilder = Nothing
         Dim oleDataAdapter As OleDbDataAdapter = Nothing
+        Dim oleTransaction As OleDbTransaction = Nothing
         Dim cnExcel As OleDbConnection = Nothing
         Dim drExcel As OleDbDataReader = Nothing
         Dim cmExcel As OleDbCommand = Nothing
@@ -170,9 +171,12 @@ Partial Module modImportTemplates
 
                     ' The stored rows are deleted only after the spreadsheet opened successfully,
                     ' so an unreadable file leaves the existing storms in place. tblSpecificStorms
-                    ' is cleared along with tblStorm.
+                    ' is cleared along with tblStorm. The deletes and the adapter update run in one
+                    ' transaction, so a later failure keeps the existing storms.
                     strSQL = "DELETE * FROM tblStorm"
                     oleImportCommand.Connection = oleImportConnection
+                    oleTransaction = oleImportConnection.BeginTransaction()
+                    oleImportCommand.Transaction = oleTransaction
                     oleImportCommand.CommandText = strSQL
                     oleImportCommand.ExecuteNonQuery()
 
@@ -189,6 +193,7 @@ Partial Module modImportTemplates
                 ' builder derives the INSERT from this SELECT. Only rows added below are new, so
                 ' Update sends inserts only.
                 oleDataAdapter = New OleDbDataAdapter(strSQL, oleImportConnection)
+                oleDataAdapter.SelectCommand.Transaction = oleTransaction
                 oleDataTable = New DataTable("tblStorm")
                 oleDataAdapter.Fill(oleDataTable)
 
@@ -196,6 +201,9 @@ Partial Module modImportTemplates
                 oleDataAdapter.InsertCommand = oleCommandBuilder.GetInsertCommand
                 oleDataAdapter.DeleteCommand = oleCommandBuilder.GetDeleteCommand
                 oleDataAdapter.UpdateCommand = oleCommandBuilder.GetUpdateCommand
+                oleDataAdapter.InsertCommand.Transaction = oleTransaction
+                oleDataAdapter.DeleteCommand.Transaction = oleTransaction
+                oleDataAdapter.UpdateCommand.Transaction = oleTransaction
 
                 intRecordCount = 0
 
@@ -304,6 +312,10 @@ Partial Module modImportTemplates
 
                 'write the inserts
                 oleDataAdapter.Update(oleDataTable)
+                If oleTransaction IsNot Nothing Then
+                    oleTransaction.Commit()
+                    oleTransaction = Nothing
+                End If
 
                 ' Rejected rows do not stop the import; valid rows are still inserted and the
                 ' errors are reported through this flag and the log.
@@ -337,10 +349,16 @@ Partial Module modImportTemplates
 
         Catch exErr As Exception
 
+            If oleTransaction IsNot Nothing Then
+                oleTransaction.Rollback()
+                oleTransaction = Nothing
+            End If
             'handle errors
             WriteUnhandledError("ImportStorms", _
                                  "modImportTemplates", _
                                  exErr, "")
+            intRecordCount = -1
+            blnErrorsOccurred = True
 
         Finally
 
@@ -434,7 +452,7 @@ Partial Module modImportTemplates
                     xlBook = xlApp.Workbooks.Open(strExcelFilePath)
                     xlSheet = xlBook.Worksheets("Storms")
 
-                Catch dbError As OleDbException
+                Catch dbError As Exception
 
                     MsgBox("Incorrect File. Please Choose The Correct Excel Template.", MsgBoxStyle.Critical, "Incorrect File")
                     intRecordCount = -1
@@ -492,19 +510,19 @@ Partial Module modImportTemplates
                         oleDataRow("StormIdentifier") = xlSheet.Range("A" & i).Value
 
                         'Add the Storm Number to the record
-                        If xlSheet.Range("B" & i).Value <> Nothing Then oleDataRow("StormNumber") = xlSheet.Range("B" & i).Value
+                        If xlSheet.Range("B" & i).Value IsNot Nothing Then oleDataRow("StormNumber") = xlSheet.Range("B" & i).Value
 
                         'Add the Storm Type to the record
-                        If xlSheet.Range("C" & i).Value <> Nothing Then oleDataRow("StormType") = xlSheet.Range("C" & i).Value
+                        If xlSheet.Range("C" & i).Value IsNot Nothing Then oleDataRow("StormType") = xlSheet.Range("C" & i).Value
 
                         'Add the Relative Probability to the record
-                        If xlSheet.Range("D" & i).Value <> Nothing Then oleDataRow("RelativeProbability") = xlSheet.Range("D" & i).Value
+                        If xlSheet.Range("D" & i).Value IsNot Nothing Then oleDataRow("RelativeProbability") = xlSheet.Range("D" & i).Value
 
                         'Add the Peak Surge Plus Tide to the record
-                        If xlSheet.Range("E" & i).Value <> Nothing Then oleDataRow("PeakSurgePlusTide") = xlSheet.Range("E" & i).Value
+                        If xlSheet.Range("E" & i).Value IsNot Nothing Then oleDataRow("PeakSurgePlusTide") = xlSheet.Range("E" & i).Value
 
                         'Add the Date of the Storm to the record
-                        If xlSheet.Range("F" & i).Value <> Nothing Then oleDataRow("DateOfStorm") = xlSheet.Range("F" & i).Value
+                        If xlSheet.Range("F" & i).Value IsNot Nothing Then oleDataRow("DateOfStorm") = xlSheet.Range("F" & i).Value
 
                         'Increase the Import record count by 1
                         intRecordCount = intRecordCount + 1
@@ -536,6 +554,9 @@ Partial Module modImportTemplates
 
             ' The workbook is closed and Excel is quit before their COM references are released,
             ' so no Excel process is left running after the import.
+            If ((Not (xlSheet Is Nothing))) Then
+                ReleaseComObject(xlSheet)
+            End If
             If ((Not (xlBook Is Nothing))) Then
                 xlBook.Close()
                 ReleaseComObject(xlBook)
@@ -545,9 +566,10 @@ Partial Module modImportTemplates
                 ReleaseComObject(xlApp)
             End If
 
-            ' A forced collection finalizes any remaining COM wrappers, such as the worksheet,
-            ' that were not released explicitly.
+            ' A forced collection finalizes any remaining COM wrappers, such as the workbooks
+            ' collection, that were not released explicitly.
             Collect()
+            WaitForPendingFinalizers()
 
             oleImportConnection = Nothing
             oleImportCommand = Nothing
