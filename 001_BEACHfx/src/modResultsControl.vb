@@ -13,13 +13,14 @@ Module modResultsControl
         ' Looks up the run for the scenario and SLC, fills pgGraph from one of six
         ' tblOutputStatistics queries, and then applies common styling. One point is plotted per
         ' row, labelled with ID1. A graph number outside 1 to 6 leaves the data as it was but
-        ' still restyles the graph. The result is True on every path, including failures, which
-        ' are only logged.
+        ' still restyles the graph. The result is False when the connection or any step fails;
+        ' failures are logged.
         Dim cnADO As OleDb.OleDbConnection = Nothing
         Dim cmdADO As OleDb.OleDbCommand = Nothing
         Dim adpADO As OleDb.OleDbDataAdapter = Nothing
         Dim rsITR As DataTable = Nothing
         Dim lngScenarioRunID As Double = 0
+        Dim blnSuccess As Boolean = False
 
         Try
             cnADO = New OleDb.OleDbConnection
@@ -216,6 +217,7 @@ Module modResultsControl
                         .PeString.SubsetLabels(2) = "Maximum"
                     End With
                 End Select
+                blnSuccess = True
             End If
 
             'Configure the graph
@@ -272,6 +274,7 @@ Module modResultsControl
 
         Catch ex As Exception
             WriteUnhandledError("GraphMobilizationCost", "modGraphControl", ex)
+            blnSuccess = False
         Finally
             ' Runs on every path, so the connection from connectToData is closed even after a
             ' failed query.
@@ -281,7 +284,7 @@ Module modResultsControl
             cmdADO = Nothing
         End Try
 
-        Return True
+        Return blnSuccess
     End Function
 
     ''' <summary>
@@ -707,7 +710,7 @@ Module modResultsControl
             End If
 
         Catch ex As Exception
-            WriteUnhandledError("RemoveAllScenarioGeneratedFiles", "modResultsControl", ex, "FileName:  " & p_strFullyQualifiedName & CStr(p_alFileNames.Item(p_intCount)))
+            WriteUnhandledError("RemoveAllScenarioGeneratedFiles", "modResultsControl", ex, "FileName:  " & p_strFullyQualifiedName & p_alFileNames.Item(p_intCount).ToString())
         End Try
     End Sub
 
@@ -756,7 +759,7 @@ Module modResultsControl
             End If
 
         Catch ex As Exception
-            WriteUnhandledError("RemoveScenarioRunFiles", "modResultsControl", ex, "FileName:  " & p_strFullyQualifiedName & CStr(p_alFileNames.Item(p_intCount)))
+            WriteUnhandledError("RemoveScenarioRunFiles", "modResultsControl", ex, "FileName:  " & p_strFullyQualifiedName & p_alFileNames.Item(p_intCount).ToString())
         End Try
     End Sub
 
