@@ -38,11 +38,15 @@ Module modUtilities
 
             'mindex used to count number of replaces and adjust location within string
             Dim mindex As Long = 1
+            If Len(strValueToBeReplaced) = 0 Then mindex = 0
             Do While mindex > 0
-                ' Each pass searches again from the start, and CompareMethod.Text ignores case.
+                ' Each pass searches on from just after the last inserted text, and CompareMethod.Text ignores case.
                 ' Replacing "a" with "b" in "Aaa" gives "bbb".
-                mindex = InStr(1, strMasterString, strValueToBeReplaced, CompareMethod.Text)
-                If mindex > 0 Then strMasterString = Left$(strMasterString, mindex - 1) & strValueToInsert & Mid$(strMasterString, mindex + Len(strValueToBeReplaced))
+                mindex = InStr(CInt(mindex), strMasterString, strValueToBeReplaced, CompareMethod.Text)
+                If mindex > 0 Then
+                    strMasterString = Left$(strMasterString, mindex - 1) & strValueToInsert & Mid$(strMasterString, mindex + Len(strValueToBeReplaced))
+                    mindex = mindex + Len(strValueToInsert)
+                End If
             Loop
 
         Catch excep As Exception
@@ -608,6 +612,10 @@ Module modUtilities
 
         Catch excep As Exception
             WriteUnhandledError("RemoveNourishmentAltForReach", MODULE_NAME, excep)
+        Finally
+            disconnectFromData(DBConn)
+            DBConn.Dispose()
+            DBCmd.Dispose()
         End Try
 
     End Sub
