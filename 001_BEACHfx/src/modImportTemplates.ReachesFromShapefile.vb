@@ -29,6 +29,7 @@ Partial Module modImportTemplates
         Dim conData As OleDbConnection = Nothing
         Dim cmdInsert As OleDbCommand = Nothing
         Dim daReach As OleDb.OleDbDataAdapter = Nothing
+        Dim trnReach As OleDbTransaction = Nothing
         Dim cbReach As OleDb.OleDbCommandBuilder = Nothing
         Dim dtReach As DataTable = Nothing
         Dim rowReach As DataRow = Nothing
@@ -192,6 +193,8 @@ Partial Module modImportTemplates
                 'delete existing records if necessary
                 If blnOverWrite = True Then
                     'delete reach data
+                    trnReach = conData.BeginTransaction()
+                    cmdInsert.Transaction = trnReach
 
                     strSQL = "DELETE * FROM tblReachEmergencyNourishmentAlternative"
                     cmdInsert.CommandText = strSQL
@@ -214,6 +217,7 @@ Partial Module modImportTemplates
                 'get adapter for inserting
                 strSQL = "SELECT * FROM tblReach"
                 daReach = New OleDbDataAdapter(strSQL, conData)
+                daReach.SelectCommand.Transaction = trnReach
                 dtReach = New DataTable("tblReach")
                 ' Fill gives the command builder the column schema it needs to generate the insert
                 ' command. Rows added with NewRow stay in the Added state, so Update only inserts
@@ -223,6 +227,9 @@ Partial Module modImportTemplates
                 daReach.InsertCommand = cbReach.GetInsertCommand
                 daReach.DeleteCommand = cbReach.GetDeleteCommand
                 daReach.UpdateCommand = cbReach.GetUpdateCommand
+                daReach.InsertCommand.Transaction = trnReach
+                daReach.DeleteCommand.Transaction = trnReach
+                daReach.UpdateCommand.Transaction = trnReach
 
                 'iterate through shapes to get attribute info
                 totalRecordCt = 0
@@ -268,25 +275,25 @@ Partial Module modImportTemplates
                             errorCollection.Add(CreateValueNotBooleanError("PNourishF", "Planned Nourishment Flag", plannedNourishStr, IntI))
                         Else
 
-                            ' The conversion results for the coordinate fields are ignored, so a
-                            ' failure here does not reject the record.
-                            TypeCastAttributeAsDouble(reachStartX, shpReach, IntI, 6, errorCollection)
-                            TypeCastAttributeAsDouble(reachStartY, shpReach, IntI, 7, errorCollection)
+                            ' A coordinate field that fails to convert is logged and set to 0, as if
+                            ' blank, so the record is not rejected and keeps no earlier record's value.
+                            If Not TypeCastAttributeAsDouble(reachStartX, shpReach, IntI, 6, errorCollection) Then reachStartX = 0
+                            If Not TypeCastAttributeAsDouble(reachStartY, shpReach, IntI, 7, errorCollection) Then reachStartY = 0
 
-                            TypeCastAttributeAsDouble(reachEndX, shpReach, IntI, 8, errorCollection)
-                            TypeCastAttributeAsDouble(reachEndY, shpReach, IntI, 9, errorCollection)
+                            If Not TypeCastAttributeAsDouble(reachEndX, shpReach, IntI, 8, errorCollection) Then reachEndX = 0
+                            If Not TypeCastAttributeAsDouble(reachEndY, shpReach, IntI, 9, errorCollection) Then reachEndY = 0
 
-                            TypeCastAttributeAsDouble(reachShorewardStartX, shpReach, IntI, 10, errorCollection)
-                            TypeCastAttributeAsDouble(reachShorewardStartY, shpReach, IntI, 11, errorCollection)
+                            If Not TypeCastAttributeAsDouble(reachShorewardStartX, shpReach, IntI, 10, errorCollection) Then reachShorewardStartX = 0
+                            If Not TypeCastAttributeAsDouble(reachShorewardStartY, shpReach, IntI, 11, errorCollection) Then reachShorewardStartY = 0
 
-                            TypeCastAttributeAsDouble(reachShorewardEndX, shpReach, IntI, 12, errorCollection)
-                            TypeCastAttributeAsDouble(reachShorewardEndY, shpReach, IntI, 13, errorCollection)
+                            If Not TypeCastAttributeAsDouble(reachShorewardEndX, shpReach, IntI, 12, errorCollection) Then reachShorewardEndX = 0
+                            If Not TypeCastAttributeAsDouble(reachShorewardEndY, shpReach, IntI, 13, errorCollection) Then reachShorewardEndY = 0
 
-                            TypeCastAttributeAsDouble(landwardBoundaryX, shpReach, IntI, 14, errorCollection)
-                            TypeCastAttributeAsDouble(landwardBoundaryY, shpReach, IntI, 15, errorCollection)
+                            If Not TypeCastAttributeAsDouble(landwardBoundaryX, shpReach, IntI, 14, errorCollection) Then landwardBoundaryX = 0
+                            If Not TypeCastAttributeAsDouble(landwardBoundaryY, shpReach, IntI, 15, errorCollection) Then landwardBoundaryY = 0
 
-                            TypeCastAttributeAsDouble(seawardBoundaryX, shpReach, IntI, 16, errorCollection)
-                            TypeCastAttributeAsDouble(seawardBoundaryY, shpReach, IntI, 17, errorCollection)
+                            If Not TypeCastAttributeAsDouble(seawardBoundaryX, shpReach, IntI, 16, errorCollection) Then seawardBoundaryX = 0
+                            If Not TypeCastAttributeAsDouble(seawardBoundaryY, shpReach, IntI, 17, errorCollection) Then seawardBoundaryY = 0
 
                             ' This also catches reach numbers repeated within the same file,
                             ' because each accepted number is added to the list below. The first
@@ -400,10 +407,15 @@ Partial Module modImportTemplates
                 Next
 
                 ' All accepted rows are written in one Update at the end. If it throws, the Catch
-                ' block returns -1 even though some rows may already have been inserted.
+                ' block returns -1; when overwriting, it rolls back the deletes and any inserted
+                ' rows, but when appending some rows may already have been inserted.
                 If totalRecordCt > 0 Then
                     'insert records
                     daReach.Update(dtReach)
+                End If
+                If trnReach IsNot Nothing Then
+                    trnReach.Commit()
+                    trnReach = Nothing
                 End If
 
                 ' Any rejected record sets the error flag, even when other rows were inserted.
@@ -426,6 +438,10 @@ Partial Module modImportTemplates
             End If
 
         Catch ex As Exception
+            If trnReach IsNot Nothing Then
+                trnReach.Rollback()
+                trnReach = Nothing
+            End If
             WriteUnhandledError("ImportReachesFromShapefile", "modImportTemplates", ex, "")
             blnErrorsOccurred = True
             totalRecordCt = -1
