@@ -32,6 +32,7 @@ Partial Module modImportTemplates
         Dim drData As DataRow = Nothing
         Dim arlStormIdentifiers As ArrayList = Nothing
         Dim clnRecordErrors As Collection = Nothing
+        Dim trnData As OleDbTransaction = Nothing
 
         'these fields are given defaults when not specified
         'in the input file.
@@ -120,9 +121,8 @@ Partial Module modImportTemplates
             'Get list of current Storm Identifiers so we can check for duplicates
             arlStormIdentifiers = New ArrayList
             ' When overwriting, tblStorm is emptied before any rows are added, so there are no
-            ' existing identifiers to compare against. Duplicates are only checked against
-            ' identifiers that were in tblStorm before the import. This list is not extended while
-            ' the file is read.
+            ' existing identifiers to compare against. Each row added from the file is put in this
+            ' list too, so a repeat within the file is caught as a duplicate.
             If (Not blnOverwrite) Then
                 strSQL = "SELECT DISTINCT s.StormIdentifier " & _
                         "FROM tblStorm s " & _
@@ -189,10 +189,13 @@ Partial Module modImportTemplates
 
                 ' Specific storms are cleared together with their parent storms, because they
                 ' refer to tblStorm through StormID. The deletes run before Fill, so dtData starts
-                ' empty when overwriting.
+                ' empty when overwriting. They run in one transaction with the Update below, so if a
+                ' later step throws, they are rolled back and the existing storms stay.
                 strSQL = "DELETE * FROM tblStorm"
 
                 cmdData.Connection = cnData
+                trnData = cnData.BeginTransaction()
+                cmdData.Transaction = trnData
                 cmdData.CommandText = strSQL
                 cmdData.ExecuteNonQuery()
 
@@ -210,6 +213,7 @@ Partial Module modImportTemplates
             & "FROM tblStorm;"
 
             daData = New OleDbDataAdapter(strSQL, cnData)
+            daData.SelectCommand.Transaction = trnData
             dtData = New DataTable("tblStorm")
             ' The table is loaded so the command builder can derive commands from its schema. Only
             ' new rows are added to dtData, so Update issues only inserts.
@@ -220,6 +224,9 @@ Partial Module modImportTemplates
             daData.InsertCommand = dcbData.GetInsertCommand()
             daData.DeleteCommand = dcbData.GetDeleteCommand()
             daData.UpdateCommand = dcbData.GetUpdateCommand()
+            daData.InsertCommand.Transaction = trnData
+            daData.DeleteCommand.Transaction = trnData
+            daData.UpdateCommand.Transaction = trnData
 
 
             'ok, step thru the input table and append the records to
@@ -303,6 +310,7 @@ Partial Module modImportTemplates
                         drData.Item("DateOfStorm") = drInputData.Item("DateOfStorm")
 
                         dtData.Rows.Add(drData)
+                        arlStormIdentifiers.Add(CStr(drInputData.Item("StormIdentifier")))
                         intInputRowCount = intInputRowCount + 1
 
                     End If
@@ -315,6 +323,10 @@ Partial Module modImportTemplates
 
             'in this instance we just save all the data to the database at once.  
             daData.Update(dtData)
+            If trnData IsNot Nothing Then
+                trnData.Commit()
+                trnData = Nothing
+            End If
 
             'check if an error occured
             blnErrorsOccurred = (clnRecordErrors.Count > 0)
@@ -326,6 +338,10 @@ Partial Module modImportTemplates
 
         Catch ex As Exception
 
+            If trnData IsNot Nothing Then
+                trnData.Rollback()
+                trnData = Nothing
+            End If
             WriteUnhandledError("ImportStormsFromCSV", "modImportTemplates", ex, "")
             intInputRowCount = -1
             blnErrorsOccurred = True
@@ -390,6 +406,7 @@ Partial Module modImportTemplates
         Dim arlStormIdentifiers As ArrayList = Nothing
         Dim intStormIndex As Integer = 0
         Dim clnRecordErrors As Collection = Nothing
+        Dim trnData As OleDbTransaction = Nothing
 
         Try
 
@@ -530,10 +547,13 @@ Partial Module modImportTemplates
             If (blnOverwrite) Then
 
                 ' Only the specific storms are removed. Parent storms stay, so the lookup lists
-                ' remain valid.
+                ' remain valid. The delete shares a transaction with the Update below, so if a
+                ' later step throws, the existing specific storms stay.
                 strSQL = "DELETE * FROM tblSpecificStorms"
 
                 cmdData.Connection = cnData
+                trnData = cnData.BeginTransaction()
+                cmdData.Transaction = trnData
                 cmdData.CommandText = strSQL
                 cmdData.ExecuteNonQuery()
 
@@ -545,6 +565,7 @@ Partial Module modImportTemplates
             & "FROM tblSpecificStorms;"
 
             daData = New OleDbDataAdapter(strSQL, cnData)
+            daData.SelectCommand.Transaction = trnData
             dtData = New DataTable("tblSpecificStorms")
             ' Loads the table so the command builder can derive its commands. Only inserts are
             ' produced, because rows are only added.
@@ -555,6 +576,9 @@ Partial Module modImportTemplates
             daData.InsertCommand = dcbData.GetInsertCommand()
             daData.DeleteCommand = dcbData.GetDeleteCommand()
             daData.UpdateCommand = dcbData.GetUpdateCommand()
+            daData.InsertCommand.Transaction = trnData
+            daData.DeleteCommand.Transaction = trnData
+            daData.UpdateCommand.Transaction = trnData
 
 
             'ok, step thru the input table and append the records to
@@ -628,6 +652,10 @@ Partial Module modImportTemplates
 
             'in this instance we just save all the data to the database at once.  
             daData.Update(dtData)
+            If trnData IsNot Nothing Then
+                trnData.Commit()
+                trnData = Nothing
+            End If
 
             'check if an error occured
             blnErrorsOccurred = (clnRecordErrors.Count > 0)
@@ -639,6 +667,10 @@ Partial Module modImportTemplates
 
         Catch ex As Exception
 
+            If trnData IsNot Nothing Then
+                trnData.Rollback()
+                trnData = Nothing
+            End If
             WriteUnhandledError("ImportStormsFromCSV", "modImportTemplates", ex, "")
             intInputRowCount = -1
             blnErrorsOccurred = True
