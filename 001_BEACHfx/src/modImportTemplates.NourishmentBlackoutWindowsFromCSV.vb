@@ -34,6 +34,7 @@ Partial Module modImportTemplates
         Dim cbTarget As OleDbCommandBuilder = Nothing
         Dim dtTarget As DataTable = Nothing
         Dim drTarget As DataRow = Nothing
+        Dim trnNew As OleDbTransaction = Nothing
 
         Dim intImportRowNumber As Integer
         Dim colValidationErrors As Collection = Nothing
@@ -142,9 +143,13 @@ Partial Module modImportTemplates
                 'If importing and overwriting, delete all of the current time windows
                 If blnOverwrite = True Then
                     ' In overwrite mode every existing window is removed before any CSV row is
-                    ' validated. Rows rejected later do not bring the deleted rows back.
+                    ' validated. Rows rejected later do not bring the deleted rows back. The DELETE
+                    ' and the Update below run in one transaction, so if a later step throws, it is
+                    ' rolled back and the existing windows stay.
                     strSQL = "DELETE * FROM tblNourishmentBlackoutWindows"
                     cmNew.Connection = cnNew
+                    trnNew = cnNew.BeginTransaction()
+                    cmNew.Transaction = trnNew
                     cmNew.CommandText = strSQL
                     cmNew.ExecuteNonQuery()
                 End If
@@ -152,6 +157,7 @@ Partial Module modImportTemplates
                 'Get the table adapter ready to accept the new data
                 strSQL = "SELECT * FROM tblNourishmentBlackoutWindows;"
                 daTarget = New OleDbDataAdapter(strSQL, cnNew)
+                daTarget.SelectCommand.Transaction = trnNew
 
                 'Obtain the data set, then create a table to hold the data from the table and fill
                 'the table with the data from the database...
@@ -170,6 +176,9 @@ Partial Module modImportTemplates
                 daTarget.InsertCommand = cbTarget.GetInsertCommand
                 daTarget.DeleteCommand = cbTarget.GetDeleteCommand
                 daTarget.UpdateCommand = cbTarget.GetUpdateCommand
+                daTarget.InsertCommand.Transaction = trnNew
+                daTarget.DeleteCommand.Transaction = trnNew
+                daTarget.UpdateCommand.Transaction = trnNew
 
                 intRecordCount = 0
                 intImportRowNumber = intRecordCount 'ADD PLUS 1 HERE ONLY WHEN HEADER IS PRESENT ON THE INPUT FILE. I.E. WHEN A COL_definition file is used.
@@ -245,6 +254,10 @@ Partial Module modImportTemplates
 
                 'Insert all the data in the dataset back into the database
                 daTarget.Update(dtTarget)
+                If trnNew IsNot Nothing Then
+                    trnNew.Commit()
+                    trnNew = Nothing
+                End If
 
                 ' Duplicate descriptions count as errors here just like missing or out-of-range
                 ' values. The valid rows are still saved.
@@ -267,6 +280,10 @@ Partial Module modImportTemplates
             End If
 
         Catch ex As Exception
+            If trnNew IsNot Nothing Then
+                trnNew.Rollback()
+                trnNew = Nothing
+            End If
             WriteUnhandledError("ImportNourishmentBlackoutWindowsFromCSV", "modImportTemplates", ex, "")
             intRecordCount = -1
             blnErrorsOccurred = True
