@@ -28,26 +28,4 @@ Public Class DatabaseTests
             End Using
         End Using
     End Sub
-
-    <Fact>
-    Public Sub AProjectWhoseInputFileLacksItsVersionTableLeavesTheGovernorInPlace()
-        Using gov As New TestGovernor(), answers As New MessageBoxAnswers()
-            For Each strFile As String In {"InputTemplate.idb", "SRDTemplate.sdb", "OutputTemplate.odb"}
-                File.Copy(Path.Combine(Application.StartupPath, "Data", "Template", strFile), Path.Combine(gov.Folder, "Dune" & Path.GetExtension(strFile)))
-            Next
-            gov.Scalar("INSERT INTO tblProjects (ProjectName, InputDatabasePath, OutputDatabasePath, SRDPath, CurrentProject) VALUES (?, ?, ?, ?, True)",
-                       "Dune Study", gov.Folder & "\Dune.idb", gov.Folder & "\Dune.odb", gov.Folder & "\Dune.sdb")
-            Using cnt As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(gov.Folder, "Dune.idb"))
-                cnt.Open()
-                Call New Mono.Data.Sqlite.SqliteCommand("DROP TABLE tblInputVersion", cnt).ExecuteNonQuery()
-            End Using
-
-            Assert.False(checkDatabase(CInt(gov.Scalar("SELECT ProjectsID FROM tblProjects"))))
-
-            ' The project is no longer the current one, and the governor is neither archived nor replaced.
-            Assert.Contains(answers.Shown, Function(s) s.Contains("There was a problem accessing the linked Project files."))
-            Assert.Empty(Directory.GetFiles(gov.Folder, "Governor-corupt*"))
-            Assert.Equal("Dune Study", gov.Scalar("SELECT ProjectName FROM tblProjects WHERE CurrentProject = False"))
-        End Using
-    End Sub
 End Class

@@ -137,6 +137,23 @@ Public Class ProjectManagerTests
     End Sub
 
     <Fact>
+    Public Sub AProjectWhoseInputFileLacksItsVersionTableLeavesTheGovernorInPlace()
+        Using gov As New TestGovernor()
+            Dim intID As Integer = NewProject(gov, "North Beach")
+            FileScalar(gov, Path.Combine(gov.Folder, "NorthBeach.idb"), "DROP TABLE tblInputVersion")
+
+            Using answers As New MessageBoxAnswers()
+                Assert.False(checkDatabase(intID))
+                Assert.Contains(answers.Shown, Function(s) s.Contains("There was a problem accessing the linked Project files."))
+            End Using
+
+            ' The governor is neither archived nor replaced, and the project is no longer the current one.
+            Assert.Empty(Directory.GetFiles(gov.Folder, "Governor-corupt*"))
+            Assert.False(CBool(gov.Scalar("SELECT CurrentProject FROM tblProjects WHERE ProjectsID = ?", intID)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OpeningWithAGovernorAt2_9UpgradesItTo3_4()
         Using gov As New TestGovernor()
             Dim intID As Integer = NewProject(gov, "North Beach")
