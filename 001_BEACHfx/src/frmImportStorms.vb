@@ -144,8 +144,8 @@ Public Class frmImportStorms
 
             'If successful then close form
             If bolImportError = False And sbMsg IsNot Nothing Then
-                ' After an error the form stays open so the user can change the file or method and
-                ' try again.
+                ' After an error, or a declined Load/Reload (no summary yet), the form stays open so
+                ' the user can change the file or method and try again.
                 Me.Close()
             End If
 
