@@ -23,6 +23,13 @@ Partial Module modDataControl
         End Try
     End Function
 
+    ''' <summary>Tells the user that the project's linked files could not be reached.</summary>
+    Private Sub ShowProjectFilesNotFound()
+        MsgBox("There was a problem accessing the linked Project files." & ControlChars.NewLine &
+               "This could be caused by moving and/or deleting any project files." & ControlChars.NewLine &
+               "Please use the Project Manager to locate the missing files.", MsgBoxStyle.Critical, "Connection Error")
+    End Sub
+
     ''' <summary>
     ''' Opens connOLEDB on the given Jet file, or on the governor when no path is given. An open
     ''' connection is closed first. An OleDbException returns False without logging; any other
@@ -225,9 +232,7 @@ Partial Module modDataControl
                 If Not connectToData(connInput, recProjectData.Input_Path) Then
                     retVal = False
                     strProjectName = ""
-                    MsgBox("There was a problem accessing the linked Project files." & ControlChars.NewLine &
-                           "This could be caused by moving and/or deleting any project files." & ControlChars.NewLine &
-                           "Please use the Project Manager to locate the missing files.", MsgBoxStyle.Critical, "Connection Error")
+                    Call ShowProjectFilesNotFound()
                     Exit Function
                 End If
 
@@ -276,9 +281,7 @@ Partial Module modDataControl
                 If Not connectToData(connInput, recProjectData.Output_Path) Then
                     retVal = False
                     strProjectName = ""
-                    MsgBox("There was a problem accessing the linked Project files." & ControlChars.NewLine &
-                           "This could be caused by moving and/or deleting any project files." & ControlChars.NewLine &
-                           "Please use the Project Manager to locate the missing files.", MsgBoxStyle.Critical, "Connection Error")
+                    Call ShowProjectFilesNotFound()
                     Exit Function
                 End If
 
@@ -355,9 +358,7 @@ Partial Module modDataControl
                     strProjectName = ""
                     retVal = False
 
-                    MsgBox("There was a problem accessing the linked Project files." & ControlChars.NewLine &
-                           "This could be caused by moving and/or deleting any project files." & ControlChars.NewLine &
-                           "Please use the Project Manager to locate the missing files.", MsgBoxStyle.Critical, "Connection Error")
+                    Call ShowProjectFilesNotFound()
 
                 Catch exIgnore As Exception
                     'The governor database is unusable.
