@@ -31,6 +31,11 @@ Public Class frmSelectScenario
     ''' Starts as the opposite of bolSaveNeeded, so the two differ when the form loads.
     ''' </summary>
     Private bolPreviousSaveStatus As Boolean
+    ''' <summary>
+    ''' The shown scenario's storm response output level. The form has no field for it, so a save
+    ''' writes back the value it was loaded with.
+    ''' </summary>
+    Private intStormResponseOutputLevel As Integer
 
 #End Region
 
@@ -151,7 +156,7 @@ Public Class frmSelectScenario
             cmd.Parameters.AddWithValue("?", CDbl(txtDebugOutput.Text))
             cmd.Parameters.AddWithValue("?", CDbl(txtStormOutput.Text))
             cmd.Parameters.AddWithValue("?", CDbl(txtNourishmenOutputLevel.Text))
-            cmd.Parameters.AddWithValue("?", CDbl(txtStormOutput.Text))
+            cmd.Parameters.AddWithValue("?", intStormResponseOutputLevel)
             cmd.Parameters.AddWithValue("?", CDbl(txtDamageOutput.Text))
             cmd.Parameters.AddWithValue("?", chkEmergencyNourishmentFlag.Checked)
             cmd.Parameters.AddWithValue("?", intPlannedNourishmentAlternativeID)
@@ -234,6 +239,7 @@ Public Class frmSelectScenario
                 txtStormOutput.Text = IIf(Not IsDBNull(datreader.Item("StormOutputLevel")), datreader.Item("StormOutputLevel"), 0)
                 txtDamageOutput.Text = IIf(Not IsDBNull(datreader.Item("DamageOutputLevel")), datreader.Item("DamageOutputLevel"), 0)
                 txtNourishmenOutputLevel.Text = IIf(Not IsDBNull(datreader.Item("NourishmentOutputLevel")), datreader.Item("NourishmentOutputLevel"), 0)
+                intStormResponseOutputLevel = IIf(Not IsDBNull(datreader.Item("StormResponseOutputLevel")), datreader.Item("StormResponseOutputLevel"), 0)
                 ' These columns are read without a DBNull check. A null here throws, the fields
                 ' after it keep the previous scenario's values, and the error is logged.
                 chkEmergencyNourishmentFlag.Checked = datreader.Item("EmergencyNourishmentFlag")

@@ -219,6 +219,8 @@ Public Class ScenarioTests
                 frm.txtStartYear.Text = "2010"
                 frm.txtStartMonth.Text = "3"
                 frm.txtIterations.Text = "40"
+                ' The form has no field for the storm response level, so it keeps its own value.
+                frm.txtStormOutput.Text = "2"
                 ' A scenario added here takes the template's "Null" alternatives.
                 Assert.Equal("Null", frm.cboPlannedNourishment.Text)
                 Assert.Equal("Null", frm.cboEmergencyNourishment.Text)
@@ -227,6 +229,7 @@ Public Class ScenarioTests
                 Assert.Equal(2010, CInt(prj.Gov.Scalar(String.Format(strScenario, "StartYear"), intNewID)))
                 Assert.Equal(3, CInt(prj.Gov.Scalar(String.Format(strScenario, "StartMonth"), intNewID)))
                 Assert.Equal(40, CInt(prj.Gov.Scalar(String.Format(strScenario, "Iterations"), intNewID)))
+                Assert.Equal(0, CInt(prj.Gov.Scalar(String.Format(strScenario, "StormResponseOutputLevel"), intNewID)))
 
                 ' A run's output file of the deleted scenario goes with it.
                 Dim strRunFile As String = Path.Combine(prj.Gov.Folder, "Base Case_L_Reach.csv")
