@@ -266,6 +266,14 @@ Partial Module modImportTemplates
                                     ' A missing lot rejects the row before any value is converted
                                     ' or staged, and the row is not counted as imported.
                                     colErrors.Add(CreateParentRecordNotFoundError("LotNumber", "Lot Number", CStr(dtrExcelData("LotNumber")), curRow))
+                                ElseIf intCurrentContent = 0 Then
+                                    colErrors.Add(CreateParentRecordNotFoundError("DamageElementTypeCode", "Damage Element Type Code", CStr(dtrExcelData("DamageElementTypeCode")), curRow))
+                                ElseIf intCurrentFoundation = 0 Then
+                                    colErrors.Add(CreateParentRecordNotFoundError("FoundationTypeCode", "Foundation Type Code", CStr(dtrExcelData("FoundationTypeCode")), curRow))
+                                ElseIf intCurrentConst = 0 Then
+                                    colErrors.Add(CreateParentRecordNotFoundError("ConstructionTypeCode", "Construction Type Code", CStr(dtrExcelData("ConstructionTypeCode")), curRow))
+                                ElseIf intCurrentArmor = 0 Then
+                                    colErrors.Add(CreateParentRecordNotFoundError("ArmorTypeCode", "Armor Type Code", CStr(dtrExcelData("ArmorTypeCode")), curRow))
                                 Else 'Parent Loc record exists, okay to add record
 
                                     ' A blank P value becomes 0 before the ordering check.

@@ -364,6 +364,32 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
+    Public Sub DamageElementsFromAWorkbookRejectARowWithAnUnknownTypeCode()
+        Using p As New TestProjects()
+            p.Open(p.Create("P"))
+            p.Exec("INSERT INTO tblProfile (ProfileNumber, ProfileDescription) VALUES (1, 'North')",
+                   "INSERT INTO tblReach (ProfileID, ReachNumber, ReachDescription) VALUES (1, 1, 'R1')",
+                   "INSERT INTO tblLotInventory (ReachID, LotExternalID, LotDescription) VALUES (1, '7', 'Lot 7')")
+            Const VALUES As String = ",1,2,3,1,2,3,1,2,3,1,2,3,1,1,10,10,100,200"
+            Dim strBook As String = p.WriteWorkbook("structures.xls", "DamageElements",
+                "LotNumber,DamageElementExternalID,DEDescription,DamageElementTypeCode,FoundationTypeCode,ConstructionTypeCode,ArmorTypeCode," &
+                "StructureValueP1,StructureValueP2,StructureValueP3,ContentsValueP1,ContentsValueP2,ContentsValueP3,DEFirstFloorElevationP1,DEFirstFloorElevationP2,DEFirstFloorElevationP3," &
+                "TimeToRebuildP1,TimeToRebuildP2,TimeToRebuildP3,DENumberOfFloors,NumberOfTimesRebuildingAllowed,DEWidth,DELength,RepresentativePointEasting,RepresentativePointNorthing",
+                "7,D1,House,NULL,NULL,NULL,NULL" & VALUES, "7,D2,Shed,XX,NULL,NULL,NULL" & VALUES)
+            Using answers As New MessageBoxAnswers(), frm As New frmImportStructures
+                frm.txtImportTemplate.Text = strBook
+                frm.cmdImport.Enabled = True
+                frm.chkCreateImportLog.Checked = False
+                frm.Show()
+                frm.chkDamageElements.Checked = True
+                frm.cmdImport.PerformClick()
+                Assert.Contains(answers.Shown, Function(s) s.Contains("1 Damage Elements Imported"))
+            End Using
+            Assert.Equal({"House|1"}, p.Rows("SELECT DEDescription, DamageElementTypeID FROM tblDamageElementInventory"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DecliningTheLoadReloadOfAWorkbookKeepsTheDialogOpen()
         Using p As New TestProjects()
             p.Open(p.Create("P"))
