@@ -119,122 +119,123 @@ Partial Public Class frmExplorer
             ' because this query takes none.
             cmdAddToTable.Parameters.Clear()
             cmdAddToTable.CommandText = "SELECT @@IDENTITY;"
-            ' aRow.Index is used as the DataTable row index, so grid rows and table rows must stay
-            ' in the same order. The new key is written back here because every later step that
-            ' builds names, numbers or tree nodes reads the ID from the table.
-            dtTable.Rows(aRow.Index).Item(strPrimaryKey) = cmdAddToTable.ExecuteScalar()
+            ' The grid row's own DataRow is looked up in the table, since a sorted grid shows the
+            ' rows in another order. The new key is written back here because every later step
+            ' that builds names, numbers or tree nodes reads the ID from the table.
+            Dim intRowIndex As Integer = dtTable.Rows.IndexOf(CType(aRow.ListObject, DataRowView).Row)
+            dtTable.Rows(intRowIndex).Item(strPrimaryKey) = cmdAddToTable.ExecuteScalar()
 
             ' Each case runs after the insert, so the key column is already set. A CInt on a null
             ' column in any case throws, and the Catch logs it.
             Select Case strKeySplit(0)
                 Case "Profile"
-                    If IsDBNull(dtTable.Rows(aRow.Index).Item("ProfileDescription")) = True Then
-                        dtTable.Rows(aRow.Index).Item("ProfileDescription") = "New Profile"
-                        CreateDefaultName("tblProfile", "ProfileDescription", "ProfileID", CInt(dtTable.Rows(aRow.Index).Item("ProfileID")), CStr(dtTable.Rows(aRow.Index).Item("ProfileDescription")))
+                    If IsDBNull(dtTable.Rows(intRowIndex).Item("ProfileDescription")) = True Then
+                        dtTable.Rows(intRowIndex).Item("ProfileDescription") = "New Profile"
+                        CreateDefaultName("tblProfile", "ProfileDescription", "ProfileID", CInt(dtTable.Rows(intRowIndex).Item("ProfileID")), CStr(dtTable.Rows(intRowIndex).Item("ProfileDescription")))
 
                     End If
 
-                    profileTemp = New clsProfile(tvNavigationTree, CStr(dtTable.Rows(aRow.Index)("ProfileDescription")), CInt(dtTable.Rows(aRow.Index)("ProfileID")), True)
+                    profileTemp = New clsProfile(tvNavigationTree, CStr(dtTable.Rows(intRowIndex)("ProfileDescription")), CInt(dtTable.Rows(intRowIndex)("ProfileID")), True)
 
                     Dim tAdd1 As New clsTreeNodeHeader(tvNavigationTree, "Detail Submerged Profile", enuTreeNodeHeaderType.SubmergedProfiles, 0, 0, profileTemp.ProfileID)
-                    Dim tAdd As New clsTreeNodeHeader(tvNavigationTree, "Reaches", enuTreeNodeHeaderType.Reaches, 0, 0, CInt(dtTable.Rows(aRow.Index)("ProfileID")))
+                    Dim tAdd As New clsTreeNodeHeader(tvNavigationTree, "Reaches", enuTreeNodeHeaderType.Reaches, 0, 0, CInt(dtTable.Rows(intRowIndex)("ProfileID")))
                     ' A non-null, non-zero number entered by the user is kept. A null or 0 gets
                     ' the value from FindMaxNumberForNewRow. Exit Select skips only this
                     ' numbering, because it is the last step of the case.
-                    If (Not IsDBNull(dtTable.Rows(aRow.Index).Item("ProfileNumber"))) Then
-                        If (dtTable.Rows(aRow.Index)("ProfileNumber") <> 0) Then Exit Select
+                    If (Not IsDBNull(dtTable.Rows(intRowIndex).Item("ProfileNumber"))) Then
+                        If (dtTable.Rows(intRowIndex)("ProfileNumber") <> 0) Then Exit Select
                     End If
-                    dtTable.Rows(aRow.Index).Item("ProfileNumber") = FindMaxNumberForNewRow("tblProfile", "ProfileNumber", "ProfileID", CInt(dtTable.Rows(aRow.Index).Item("ProfileID")), "")
+                    dtTable.Rows(intRowIndex).Item("ProfileNumber") = FindMaxNumberForNewRow("tblProfile", "ProfileNumber", "ProfileID", CInt(dtTable.Rows(intRowIndex).Item("ProfileID")), "")
                 Case "Reach"
                     ' The default name is written to the table first, then sent to
                     ' CreateDefaultName together with the new ReachID.
-                    If IsDBNull(dtTable.Rows(aRow.Index).Item("ReachDescription")) = True Then
-                        dtTable.Rows(aRow.Index).Item("ReachDescription") = "New Reach"
-                        CreateDefaultName("tblReach", "ReachDescription", "ReachID", CInt(dtTable.Rows(aRow.Index).Item("ReachID")), CStr(dtTable.Rows(aRow.Index).Item("ReachDescription")))
+                    If IsDBNull(dtTable.Rows(intRowIndex).Item("ReachDescription")) = True Then
+                        dtTable.Rows(intRowIndex).Item("ReachDescription") = "New Reach"
+                        CreateDefaultName("tblReach", "ReachDescription", "ReachID", CInt(dtTable.Rows(intRowIndex).Item("ReachID")), CStr(dtTable.Rows(intRowIndex).Item("ReachDescription")))
                     End If
 
-                    reachTemp = New clsReach(tvNavigationTree, CStr(dtTable.Rows(aRow.Index)("ReachDescription")), CInt(dtTable.Rows(aRow.Index)("ReachID")), CInt(dtTable.Rows(aRow.Index)("ProfileID")), True)
+                    reachTemp = New clsReach(tvNavigationTree, CStr(dtTable.Rows(intRowIndex)("ReachDescription")), CInt(dtTable.Rows(intRowIndex)("ReachID")), CInt(dtTable.Rows(intRowIndex)("ProfileID")), True)
 
                     Dim tAdd1 As New clsTreeNodeHeader(tvNavigationTree, "Emergency Nourishment Alternative", enuTreeNodeHeaderType.ReachEmergencyNourishment, 0, reachTemp.ReachID, reachTemp.ProfileID)
                     Dim tAdd2 As New clsTreeNodeHeader(tvNavigationTree, "Planned Nourishment Alternative", enuTreeNodeHeaderType.ReachPlannedNourishment, 0, reachTemp.ReachID, reachTemp.ProfileID)
                     Dim tAdd3 As New clsTreeNodeHeader(tvNavigationTree, "Reach Planform Rate", enuTreeNodeHeaderType.ReachPlanformRate, 0, reachTemp.ReachID, reachTemp.ProfileID)
                     Dim tAdd4 As New clsTreeNodeHeader(tvNavigationTree, "Lots", enuTreeNodeHeaderType.Lots, 0, reachTemp.ReachID, reachTemp.ProfileID)
 
-                    If (Not IsDBNull(dtTable.Rows(aRow.Index).Item("ReachNumber"))) Then
-                        If (dtTable.Rows(aRow.Index)("ReachNumber") <> 0) Then Exit Select
+                    If (Not IsDBNull(dtTable.Rows(intRowIndex).Item("ReachNumber"))) Then
+                        If (dtTable.Rows(intRowIndex)("ReachNumber") <> 0) Then Exit Select
                     End If
-                    dtTable.Rows(aRow.Index).Item("ReachNumber") = FindMaxNumberForNewRow("tblReach", "ReachNumber", "ReachID", CInt(dtTable.Rows(aRow.Index).Item("ReachID")), "")
+                    dtTable.Rows(intRowIndex).Item("ReachNumber") = FindMaxNumberForNewRow("tblReach", "ReachNumber", "ReachID", CInt(dtTable.Rows(intRowIndex).Item("ReachID")), "")
                 Case "Lot"
                     ' The lot node is built under the existing reach node with key "Reach " &
                     ' ReachID, and that node's ProfileID is used. The cast fails if that key is
                     ' not a clsReach.
-                    reachTemp = CType(tvNavigationTree.GetNodeByKey("Reach " & dtTable.Rows(aRow.Index).Item("ReachID")), clsReach)
-                    If IsDBNull(dtTable.Rows(aRow.Index).Item("LotDescription")) = True Then
-                        dtTable.Rows(aRow.Index).Item("LotDescription") = "New Lot"
-                        CreateDefaultName("tblLotInventory", "LotDescription", "LotID", CInt(dtTable.Rows(aRow.Index).Item("LotID")), CStr(dtTable.Rows(aRow.Index).Item("LotDescription")))
+                    reachTemp = CType(tvNavigationTree.GetNodeByKey("Reach " & dtTable.Rows(intRowIndex).Item("ReachID")), clsReach)
+                    If IsDBNull(dtTable.Rows(intRowIndex).Item("LotDescription")) = True Then
+                        dtTable.Rows(intRowIndex).Item("LotDescription") = "New Lot"
+                        CreateDefaultName("tblLotInventory", "LotDescription", "LotID", CInt(dtTable.Rows(intRowIndex).Item("LotID")), CStr(dtTable.Rows(intRowIndex).Item("LotDescription")))
                     End If
 
-                    lotTemp = New clsLot(tvNavigationTree, CStr(dtTable.Rows(aRow.Index)("LotDescription")), CInt(dtTable.Rows(aRow.Index)("LotID")), _
-                                    CInt(dtTable.Rows(aRow.Index)("ReachID")), reachTemp.ProfileID, True)
+                    lotTemp = New clsLot(tvNavigationTree, CStr(dtTable.Rows(intRowIndex)("LotDescription")), CInt(dtTable.Rows(intRowIndex)("LotID")), _
+                                    CInt(dtTable.Rows(intRowIndex)("ReachID")), reachTemp.ProfileID, True)
 
                     Dim tAdd1 As New clsTreeNodeHeader(tvNavigationTree, "Damage Elements", enuTreeNodeHeaderType.DamageElements, lotTemp.LotID, lotTemp.ReachID, lotTemp.ProfileID)
 
                     ' An external ID is kept only when NewValueIsUnique confirms it. A null or
                     ' duplicate value is replaced.
-                    If (Not IsDBNull(dtTable.Rows(aRow.Index).Item("LotExternalID"))) Then
-                        If (NewValueIsUnique("tblLotInventory", "LotExternalID", CStr(dtTable.Rows(aRow.Index)("LotExternalID")), _
-                                            dtTable.Rows(aRow.Index)("LotExternalID").GetType) = True) Then
+                    If (Not IsDBNull(dtTable.Rows(intRowIndex).Item("LotExternalID"))) Then
+                        If (NewValueIsUnique("tblLotInventory", "LotExternalID", CStr(dtTable.Rows(intRowIndex)("LotExternalID")), _
+                                            dtTable.Rows(intRowIndex)("LotExternalID").GetType) = True) Then
                             Exit Select
                         End If
                     End If
-                    dtTable.Rows(aRow.Index).Item("LotExternalID") = FindMaxNumberForNewRow("tblLotInventory", "LotExternalID", "LotID", CInt(dtTable.Rows(aRow.Index).Item("LotID")), "")
+                    dtTable.Rows(intRowIndex).Item("LotExternalID") = FindMaxNumberForNewRow("tblLotInventory", "LotExternalID", "LotID", CInt(dtTable.Rows(intRowIndex).Item("LotID")), "")
                 Case "DE"
                     ' The damage element takes its profile, reach and lot IDs from the lot node
                     ' with key "Lot " & LotID.
-                    lotTemp = CType(tvNavigationTree.GetNodeByKey("Lot " & dtTable.Rows(aRow.Index).Item("LotID")), clsLot)
-                    If IsDBNull(dtTable.Rows(aRow.Index).Item("DEDescription")) = True Then
-                        dtTable.Rows(aRow.Index).Item("DEDescription") = "New DE"
+                    lotTemp = CType(tvNavigationTree.GetNodeByKey("Lot " & dtTable.Rows(intRowIndex).Item("LotID")), clsLot)
+                    If IsDBNull(dtTable.Rows(intRowIndex).Item("DEDescription")) = True Then
+                        dtTable.Rows(intRowIndex).Item("DEDescription") = "New DE"
                         CreateDefaultName("tblDamageElementInventory", "DEDescription", "DamageElementID", _
-                                    CInt(dtTable.Rows(aRow.Index).Item("DamageElementID")), "New DE")
+                                    CInt(dtTable.Rows(intRowIndex).Item("DamageElementID")), "New DE")
                     End If
 
-                    Dim DamageElementTemp As clsDamageElement = New clsDamageElement(tvNavigationTree, CStr(dtTable.Rows(aRow.Index)("DEDescription")), _
-                                    CInt(dtTable.Rows(aRow.Index)("DamageElementID")), lotTemp.ProfileID, lotTemp.ReachID, lotTemp.LotID, True)
-                    If (Not IsDBNull(dtTable.Rows(aRow.Index).Item("DamageElementExternalID"))) Then
-                        If (NewValueIsUnique("tblDamageElementInventory", "DamageElementExternalID", CStr(dtTable.Rows(aRow.Index)("DamageElementExternalID")), dtTable.Rows(aRow.Index)("DamageElementExternalID").GetType) = True) Then
+                    Dim DamageElementTemp As clsDamageElement = New clsDamageElement(tvNavigationTree, CStr(dtTable.Rows(intRowIndex)("DEDescription")), _
+                                    CInt(dtTable.Rows(intRowIndex)("DamageElementID")), lotTemp.ProfileID, lotTemp.ReachID, lotTemp.LotID, True)
+                    If (Not IsDBNull(dtTable.Rows(intRowIndex).Item("DamageElementExternalID"))) Then
+                        If (NewValueIsUnique("tblDamageElementInventory", "DamageElementExternalID", CStr(dtTable.Rows(intRowIndex)("DamageElementExternalID")), dtTable.Rows(intRowIndex)("DamageElementExternalID").GetType) = True) Then
                             Exit Select
                         End If
                     End If
-                    dtTable.Rows(aRow.Index).Item("DamageElementExternalID") = FindMaxNumberForNewRow("tblDamageElementInventory", "DamageElementExternalID", "DamageElementID", CInt(dtTable.Rows(aRow.Index).Item("DamageElementID")), "")
+                    dtTable.Rows(intRowIndex).Item("DamageElementExternalID") = FindMaxNumberForNewRow("tblDamageElementInventory", "DamageElementExternalID", "DamageElementID", CInt(dtTable.Rows(intRowIndex).Item("DamageElementID")), "")
                 Case "PNAReach"
                     'is a primary key.  DO NOT allow the same value twice. Validate
-                    If (Not IsDBNull(dtTable.Rows(aRow.Index).Item("ProcessingOrder"))) Then
+                    If (Not IsDBNull(dtTable.Rows(intRowIndex).Item("ProcessingOrder"))) Then
                         ' The alternative ID is read from the grid cell, while the order is read
                         ' from the table row.
-                        If (NourishmentAlternativeProcessingOrderIsUnique(CInt(aRow.Cells("PlannedNourishmentAlternativeID").Value), CInt(dtTable.Rows(aRow.Index)("ProcessingOrder")))) Then Exit Select
+                        If (NourishmentAlternativeProcessingOrderIsUnique(CInt(aRow.Cells("PlannedNourishmentAlternativeID").Value), CInt(dtTable.Rows(intRowIndex)("ProcessingOrder")))) Then Exit Select
                     End If
                     ' A null or non-unique ProcessingOrder is replaced so that no order repeats
                     ' within the alternative.
-                    dtTable.Rows(aRow.Index).Item("ProcessingOrder") = FindMaxProcessingOrderForNewPlannedNourishmentAlternative(CInt(dtTable.Rows(aRow.Index)("PlannedNourishmentAlternativeID")), CInt(dtTable.Rows(aRow.Index)("ReachPlannedNourishmentAlternativeID")))
+                    dtTable.Rows(intRowIndex).Item("ProcessingOrder") = FindMaxProcessingOrderForNewPlannedNourishmentAlternative(CInt(dtTable.Rows(intRowIndex)("PlannedNourishmentAlternativeID")), CInt(dtTable.Rows(intRowIndex)("ReachPlannedNourishmentAlternativeID")))
                 Case "Scenario"
-                    If IsDBNull(dtTable.Rows(aRow.Index).Item("ScenarioName")) = True Then
-                        dtTable.Rows(aRow.Index).Item("ScenarioName") = "New Scenario"
-                        CreateDefaultName("tblScenario", "ScenarioName", "ScenarioID", CInt(dtTable.Rows(aRow.Index).Item("ScenarioID")), "New Scenario")
+                    If IsDBNull(dtTable.Rows(intRowIndex).Item("ScenarioName")) = True Then
+                        dtTable.Rows(intRowIndex).Item("ScenarioName") = "New Scenario"
+                        CreateDefaultName("tblScenario", "ScenarioName", "ScenarioID", CInt(dtTable.Rows(intRowIndex).Item("ScenarioID")), "New Scenario")
                     End If
                     ' A scenario gets no child header nodes, only its own node with a fixed
                     ' description.
-                    Dim ScenarioTemp As clsScenario = New clsScenario(tvNavigationTree, CStr(dtTable.Rows(aRow.Index)("ScenarioName")), _
-                                                                      CInt(dtTable.Rows(aRow.Index)("ScenarioID")), "No Description")
+                    Dim ScenarioTemp As clsScenario = New clsScenario(tvNavigationTree, CStr(dtTable.Rows(intRowIndex)("ScenarioName")), _
+                                                                      CInt(dtTable.Rows(intRowIndex)("ScenarioID")), "No Description")
                 Case "DamageFuncDescriptions"
-                    If IsDBNull(dtTable.Rows(aRow.Index).Item("FunctionDescriptionGroupName")) = True Then
-                        dtTable.Rows(aRow.Index).Item("FunctionDescriptionGroupName") = "New"
+                    If IsDBNull(dtTable.Rows(intRowIndex).Item("FunctionDescriptionGroupName")) = True Then
+                        dtTable.Rows(intRowIndex).Item("FunctionDescriptionGroupName") = "New"
                         CreateDefaultName("tblFunctionDescriptionGroup", "FunctionDescriptionGroupName", "FunctionDescriptionGroupID", _
-                                              CInt(dtTable.Rows(aRow.Index).Item("FunctionDescriptionGroupID")), "New")
+                                              CInt(dtTable.Rows(intRowIndex).Item("FunctionDescriptionGroupID")), "New")
                     End If
 
                     damageFunctionTemp = New clsDamageFunctions(tvNavigationTree, _
-                        CStr(dtTable.Rows(aRow.Index)("FunctionDescriptionGroupName")), CInt(dtTable.Rows(aRow.Index)("FunctionDescriptionGroupID")), _
-                        CInt(dtTable.Rows(aRow.Index)("FunctionTypeID")))
+                        CStr(dtTable.Rows(intRowIndex)("FunctionDescriptionGroupName")), CInt(dtTable.Rows(intRowIndex)("FunctionDescriptionGroupID")), _
+                        CInt(dtTable.Rows(intRowIndex)("FunctionTypeID")))
 
                 Case "DamageFunctions"
 
@@ -251,67 +252,67 @@ Partial Public Class frmExplorer
                     damageFunctionTemp.GenerateGraphs(pgProfileView, pgPlanView)
 
                 Case "ArmorTypes"
-                    If IsDBNull(dtTable.Rows(aRow.Index).Item("ArmorTypeDescription")) = True Then
-                        dtTable.Rows(aRow.Index).Item("ArmorTypeDescription") = "New Armor Type"
+                    If IsDBNull(dtTable.Rows(intRowIndex).Item("ArmorTypeDescription")) = True Then
+                        dtTable.Rows(intRowIndex).Item("ArmorTypeDescription") = "New Armor Type"
                         CreateDefaultName("tblArmorType", "ArmorTypeDescription", "ArmorTypeID", _
-                                              CInt(dtTable.Rows(aRow.Index).Item("ArmorTypeID")), CStr(dtTable.Rows(aRow.Index).Item("ArmorTypeDescription")))
+                                              CInt(dtTable.Rows(intRowIndex).Item("ArmorTypeID")), CStr(dtTable.Rows(intRowIndex).Item("ArmorTypeDescription")))
                     End If
 
-                    If (Not IsDBNull(dtTable.Rows(aRow.Index).Item("ArmorTypeNumber"))) Then
-                        If (dtTable.Rows(aRow.Index)("ArmorTypeNumber") <> 0) Then Exit Select
+                    If (Not IsDBNull(dtTable.Rows(intRowIndex).Item("ArmorTypeNumber"))) Then
+                        If (dtTable.Rows(intRowIndex)("ArmorTypeNumber") <> 0) Then Exit Select
                     End If
-                    dtTable.Rows(aRow.Index).Item("ArmorTypeNumber") = FindMaxNumberForNewRow("tblArmorType", "ArmorTypeNumber", "ArmorTypeID", CInt(dtTable.Rows(aRow.Index).Item("ArmorTypeID")), "")
+                    dtTable.Rows(intRowIndex).Item("ArmorTypeNumber") = FindMaxNumberForNewRow("tblArmorType", "ArmorTypeNumber", "ArmorTypeID", CInt(dtTable.Rows(intRowIndex).Item("ArmorTypeID")), "")
 
                 Case "ConstructionType"
-                    If IsDBNull(dtTable.Rows(aRow.Index).Item("ConstructionTypeDescription")) = True Then
-                        dtTable.Rows(aRow.Index).Item("ConstructionTypeDescription") = "New Construction Type"
+                    If IsDBNull(dtTable.Rows(intRowIndex).Item("ConstructionTypeDescription")) = True Then
+                        dtTable.Rows(intRowIndex).Item("ConstructionTypeDescription") = "New Construction Type"
 
                         CreateDefaultName("tblConstructionType", "ConstructionTypeDescription", "ConstructionTypeID", _
-                                              CInt(dtTable.Rows(aRow.Index).Item("ConstructionTypeID")), CStr(dtTable.Rows(aRow.Index).Item("ConstructionTypeDescription")))
+                                              CInt(dtTable.Rows(intRowIndex).Item("ConstructionTypeID")), CStr(dtTable.Rows(intRowIndex).Item("ConstructionTypeDescription")))
                     End If
-                    If (Not IsDBNull(dtTable.Rows(aRow.Index).Item("ConstructionTypeNumber"))) Then
-                        If (dtTable.Rows(aRow.Index)("ConstructionTypeNumber") <> 0) Then Exit Select
+                    If (Not IsDBNull(dtTable.Rows(intRowIndex).Item("ConstructionTypeNumber"))) Then
+                        If (dtTable.Rows(intRowIndex)("ConstructionTypeNumber") <> 0) Then Exit Select
                     End If
-                    dtTable.Rows(aRow.Index).Item("ConstructionTypeNumber") = FindMaxNumberForNewRow("tblConstructionType", "ConstructionTypeNumber", "ConstructionTypeID", CInt(dtTable.Rows(aRow.Index).Item("ConstructionTypeID")), "")
+                    dtTable.Rows(intRowIndex).Item("ConstructionTypeNumber") = FindMaxNumberForNewRow("tblConstructionType", "ConstructionTypeNumber", "ConstructionTypeID", CInt(dtTable.Rows(intRowIndex).Item("ConstructionTypeID")), "")
 
                 Case "DamageElementType"
-                    If IsDBNull(dtTable.Rows(aRow.Index).Item("DamageElementTypeDescription")) = True Then
-                        dtTable.Rows(aRow.Index).Item("DamageElementTypeDescription") = "New Damage Element Type"
+                    If IsDBNull(dtTable.Rows(intRowIndex).Item("DamageElementTypeDescription")) = True Then
+                        dtTable.Rows(intRowIndex).Item("DamageElementTypeDescription") = "New Damage Element Type"
                         CreateDefaultName("tblDamageElementType", "DamageElementTypeDescription", "DamageElementTypeID", _
-                                            CInt(dtTable.Rows(aRow.Index).Item("DamageElementTypeID")), CStr(dtTable.Rows(aRow.Index).Item("DamageElementTypeDescription")))
+                                            CInt(dtTable.Rows(intRowIndex).Item("DamageElementTypeID")), CStr(dtTable.Rows(intRowIndex).Item("DamageElementTypeDescription")))
                     End If
-                    If (Not IsDBNull(dtTable.Rows(aRow.Index).Item("DamageElementTypeNumber"))) Then
-                        If (dtTable.Rows(aRow.Index)("DamageElementTypeNumber") <> 0) Then Exit Select
+                    If (Not IsDBNull(dtTable.Rows(intRowIndex).Item("DamageElementTypeNumber"))) Then
+                        If (dtTable.Rows(intRowIndex)("DamageElementTypeNumber") <> 0) Then Exit Select
                     End If
-                    dtTable.Rows(aRow.Index).Item("DamageElementTypeNumber") = FindMaxNumberForNewRow("tblDamageElementType", "DamageElementTypeNumber", "DamageElementTypeID", CInt(dtTable.Rows(aRow.Index).Item("DamageElementTypeID")), "")
+                    dtTable.Rows(intRowIndex).Item("DamageElementTypeNumber") = FindMaxNumberForNewRow("tblDamageElementType", "DamageElementTypeNumber", "DamageElementTypeID", CInt(dtTable.Rows(intRowIndex).Item("DamageElementTypeID")), "")
 
                 Case "FoundationType"
-                    If IsDBNull(dtTable.Rows(aRow.Index).Item("FoundationTypeDescription")) = True Then
-                        dtTable.Rows(aRow.Index).Item("FoundationTypeDescription") = "New Foundation Type"
+                    If IsDBNull(dtTable.Rows(intRowIndex).Item("FoundationTypeDescription")) = True Then
+                        dtTable.Rows(intRowIndex).Item("FoundationTypeDescription") = "New Foundation Type"
                         CreateDefaultName("tblFoundationType", "FoundationTypeDescription", "FoundationTypeID", _
-                                          CInt(dtTable.Rows(aRow.Index).Item("FoundationTypeID")), CStr(dtTable.Rows(aRow.Index).Item("FoundationTypeDescription")))
+                                          CInt(dtTable.Rows(intRowIndex).Item("FoundationTypeID")), CStr(dtTable.Rows(intRowIndex).Item("FoundationTypeDescription")))
                     End If
-                    If (Not IsDBNull(dtTable.Rows(aRow.Index).Item("FoundationTypeNumber"))) Then
-                        If (dtTable.Rows(aRow.Index)("FoundationTypeNumber") <> 0) Then Exit Select
+                    If (Not IsDBNull(dtTable.Rows(intRowIndex).Item("FoundationTypeNumber"))) Then
+                        If (dtTable.Rows(intRowIndex)("FoundationTypeNumber") <> 0) Then Exit Select
                     End If
-                    dtTable.Rows(aRow.Index).Item("FoundationTypeNumber") = FindMaxNumberForNewRow("tblFoundationType", "FoundationTypeNumber", "FoundationTypeID", CInt(dtTable.Rows(aRow.Index).Item("FoundationTypeID")), "")
+                    dtTable.Rows(intRowIndex).Item("FoundationTypeNumber") = FindMaxNumberForNewRow("tblFoundationType", "FoundationTypeNumber", "FoundationTypeID", CInt(dtTable.Rows(intRowIndex).Item("FoundationTypeID")), "")
 
                 Case "StormSeasons"
-                    If IsDBNull(dtTable.Rows(aRow.Index).Item("StormSeasonDescription")) = True Then
-                        dtTable.Rows(aRow.Index).Item("StormSeasonDescription") = "New Storm Season Type"
+                    If IsDBNull(dtTable.Rows(intRowIndex).Item("StormSeasonDescription")) = True Then
+                        dtTable.Rows(intRowIndex).Item("StormSeasonDescription") = "New Storm Season Type"
                         CreateDefaultName("tblStormSeason", "StormSeasonDescription", "StormSeasonID", _
-                                           CInt(dtTable.Rows(aRow.Index).Item("StormSeasonID")), CStr(dtTable.Rows(aRow.Index).Item("StormSeasonDescription")))
+                                           CInt(dtTable.Rows(intRowIndex).Item("StormSeasonID")), CStr(dtTable.Rows(intRowIndex).Item("StormSeasonDescription")))
                     End If
 
                     ' storm Season Number can be any number between 0 - 12
                     ' Please Note: It is actually possible to have more than one Season
                     '              with the same season number.   We are going arbitrarily choose not allowing this. 
-                    If IsDBNull(dtTable.Rows(aRow.Index).Item("StormSeasonNumber")) = True OrElse _
-                                        dtTable.Rows(aRow.Index)("StormSeasonNumber") = 0 Then
+                    If IsDBNull(dtTable.Rows(intRowIndex).Item("StormSeasonNumber")) = True OrElse _
+                                        dtTable.Rows(intRowIndex)("StormSeasonNumber") = 0 Then
                         ' A null or 0 season number is replaced. Any other value is kept without a
                         ' uniqueness check.
-                        dtTable.Rows(aRow.Index).Item("StormSeasonNumber") = _
-                                    FindMaxNumberForNewRow("tblStormSeason", "StormSeasonNumber", "StormSeasonID", CInt(dtTable.Rows(aRow.Index).Item("StormSeasonID")), "")
+                        dtTable.Rows(intRowIndex).Item("StormSeasonNumber") = _
+                                    FindMaxNumberForNewRow("tblStormSeason", "StormSeasonNumber", "StormSeasonID", CInt(dtTable.Rows(intRowIndex).Item("StormSeasonID")), "")
                     End If
             End Select
             ' Rebinding shows the new key, default names and numbers that were written into

@@ -23,7 +23,7 @@ Partial Class frmExplorer
             If Not e.Cell.Row.Update() Then Return False
 
             If IsDBNull(e.Cell.Row.Cells(strPrimaryKey).Value) Then
-                drRow = vData.Rows(e.Cell.Row.Index)
+                drRow = CType(e.Cell.Row.ListObject, DataRowView).Row
                 If Not connectToData(dbConn, "") Then Return False
                 If InsertNewObjectRecordIntoGrid(vData, strTableName, strPrimaryKey, e.Cell.Row, dbConn, strCollectionName.Split("|"c)) = False _
                    OrElse IsDBNull(drRow(strPrimaryKey)) Then Return False

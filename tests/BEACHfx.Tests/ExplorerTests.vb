@@ -141,7 +141,11 @@ Public Class ExplorerTests
         Using prj As New ExplorerProject()
             prj.SelectNode("Lot 1|" & CInt(enuTreeNodeHeaderType.DamageElements))
             Dim ugGrid As UltraGrid = prj.Explorer.ugDataGrid
-            Dim ugNew As UltraGridRow = ugGrid.Rows(ugGrid.Rows.Count - 1)
+            ' Sorted by description, the empty row comes first, above the rows that are in the table before it.
+            Dim dgvView As DataGridView = ugGrid.Controls.OfType(Of DataGridView)().First()
+            GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+                .Invoke(dgvView, {New DataGridViewCellMouseEventArgs(ugGrid.DisplayLayout.Bands(0).Columns("DEDescription").Index, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))})
+            Dim ugNew As UltraGridRow = ugGrid.Rows(0)
             Assert.True(IsDBNull(ugNew.Cells("DamageElementID").Value))
 
             ugNew.Cells("DEDescription").Value = "Shed"
@@ -149,6 +153,7 @@ Public Class ExplorerTests
             Dim intID As Integer = prj.IntegerScalar("SELECT DamageElementID FROM tblDamageElementInventory WHERE DEDescription = 'Shed'")
             Assert.Equal(1, prj.IntegerScalar("SELECT LotID FROM tblDamageElementInventory WHERE DamageElementID = ?", intID))
             Assert.Same(prj.Node("Lot 1|" & CInt(enuTreeNodeHeaderType.DamageElements)), prj.Node("DE " & intID).Parent)
+            Assert.Equal("Shed", prj.Node("DE " & intID).Text)
             ' A later edit of the new row updates it rather than adding it again; a new empty row waits below.
             prj.GridRow("DamageElementID", intID).Cells("DEWidth").Value = 12.0
             Assert.Equal(1, prj.IntegerScalar("SELECT COUNT(*) FROM tblDamageElementInventory WHERE DEDescription = 'Shed' AND DEWidth = 12"))

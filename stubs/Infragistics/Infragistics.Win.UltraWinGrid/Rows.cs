@@ -27,6 +27,8 @@ namespace Infragistics.Win.UltraWinGrid
         internal DataRow DataRow { get; }
         public UltraGridBand Band { get { return Grid.DisplayLayout.Bands[0]; } }
         public int Index { get; internal set; }
+        /// <summary>The bound item: the DataRowView of this row in the grid's view, whatever order the grid shows.</summary>
+        public object ListObject { get { foreach (DataRowView v in Grid.data) if (v.Row == DataRow) return v; return null; } }
         public CellsCollection Cells { get; }
 
         internal UltraGridCell Cell(UltraGridColumn column)

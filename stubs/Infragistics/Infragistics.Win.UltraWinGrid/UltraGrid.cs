@@ -20,7 +20,7 @@ namespace Infragistics.Win.UltraWinGrid
         internal readonly List<UltraGridRow> RowList = new List<UltraGridRow>();
         object dataSource;
         string dataMember = "";
-        DataView data;
+        internal DataView data;
         bool initializing, rowOnly, applying;
         UltraGridCell pendingCell, rejectedCell;
         object pendingValue;
