@@ -92,7 +92,19 @@ namespace Infragistics.Win.UltraWinEditors
 		protected abstract EmbeddableEditorOwnerBase CreateOwner();
 
 		internal EmbeddableEditorOwnerBase Owner { get { return this.owner ?? (this.owner = this.CreateOwner()); } }
-		internal EditorWithText ControlEditor { get { return this.controlEditor ?? (this.controlEditor = this.CreateEditorWithText(this.Owner)); } }
+		/// <summary>The owner reads ControlEditor while it is built, so the editor is made first and given its owner after.</summary>
+		internal EditorWithText ControlEditor
+		{
+			get
+			{
+				if (this.controlEditor == null)
+				{
+					this.controlEditor = this.CreateEditorWithText();
+					this.controlEditor.DefaultOwner = this.Owner;
+				}
+				return this.controlEditor;
+			}
+		}
 		protected EmbeddableEditorBase ProvidedEditor { get { return this.ControlEditor; } }
 		public virtual EmbeddableEditorBase Editor { get { return this.ControlEditor; } }
 		public bool IsInEditMode { get { return this.ControlEditor.IsInEditMode; } }
