@@ -255,9 +255,10 @@ Partial Public Class frmExplorer
                 End If
             End If
         Catch ex As Exception
-            ' Errors are logged and not rethrown. Cancel keeps whatever an earlier check set,
-            ' so an edit that fails partway through validation can still be committed.
+            ' Errors are logged and not rethrown. An edit whose validation fails partway is
+            ' cancelled, so it is never committed unchecked.
             WriteUnhandledError("BeforeCellUpdate", Me.Name, ex, "")
+            e.Cancel = True
         End Try
     End Sub
 

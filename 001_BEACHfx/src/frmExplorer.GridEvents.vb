@@ -455,6 +455,8 @@ Partial Public Class frmExplorer
 
         Catch ex As Exception
             WriteUnhandledError("ugDataGrid_BeforeRowUpdate", "frmExplorer", ex, strSQLStatement)
+            ' A row whose save failed is not accepted by the grid.
+            e.Cancel = True
         Finally
             ' Runs after every exit, including the early Exit Sub calls and the bolUpdatingGrid
             ' guard.

@@ -1959,21 +1959,21 @@ Module modExportTemplates
                 '' Fill the shape file
                 Dim iShape As Integer = 0
                 Do While reader.Read()
-                    reachStartNorthing = IIf(IsNothing(reader.Item("ReachStartPointNorthing")), 0, _
+                    reachStartNorthing = IIf(IsDBNull(reader.Item("ReachStartPointNorthing")), 0, _
                                                 reader.Item("ReachStartPointNorthing"))
-                    reachStartEasting = IIf(IsNothing(reader.Item("ReachStartPointEasting")), 0, _
+                    reachStartEasting = IIf(IsDBNull(reader.Item("ReachStartPointEasting")), 0, _
                                                 reader.Item("ReachStartPointEasting"))
-                    reachEndNorthing = IIf(IsNothing(reader.Item("ReachEndPointNorthing")), 0, _
+                    reachEndNorthing = IIf(IsDBNull(reader.Item("ReachEndPointNorthing")), 0, _
                                                 reader.Item("ReachEndPointNorthing"))
-                    reachEndEasting = IIf(IsNothing(reader.Item("ReachEndPointEasting")), 0, _
+                    reachEndEasting = IIf(IsDBNull(reader.Item("ReachEndPointEasting")), 0, _
                                                 reader.Item("ReachEndPointEasting"))
-                    reachShRwdEndNorthing = IIf(IsNothing(reader.Item("ReachShorewardEndPointNorthing")), 0, _
+                    reachShRwdEndNorthing = IIf(IsDBNull(reader.Item("ReachShorewardEndPointNorthing")), 0, _
                                                 reader.Item("ReachShorewardEndPointNorthing"))
-                    reachShRwdEndEasting = IIf(IsNothing(reader.Item("ReachShorewardEndPointEasting")), 0, _
+                    reachShRwdEndEasting = IIf(IsDBNull(reader.Item("ReachShorewardEndPointEasting")), 0, _
                                                 reader.Item("ReachShorewardEndPointEasting"))
-                    reachShRwdStartNorthing = IIf(IsNothing(reader.Item("ReachShorewardStartPointNorthing")), 0, _
+                    reachShRwdStartNorthing = IIf(IsDBNull(reader.Item("ReachShorewardStartPointNorthing")), 0, _
                                                 reader.Item("ReachShorewardStartPointNorthing"))
-                    reachShRwdStartEasting = IIf(IsNothing(reader.Item("ReachShorewardStartPointEasting")), 0, _
+                    reachShRwdStartEasting = IIf(IsDBNull(reader.Item("ReachShorewardStartPointEasting")), 0, _
                                                 reader.Item("ReachShorewardStartPointEasting"))
 
                     ' The corners go start, end, shoreward end, shoreward start. The ring runs
@@ -2173,21 +2173,21 @@ Module modExportTemplates
                 '' Fill the shape file
                 Dim iShape As Integer = 0
                 Do While reader.Read()
-                    p1Northing = IIf(IsNothing(reader.Item("P1Northing")), 0, _
+                    p1Northing = IIf(IsDBNull(reader.Item("P1Northing")), 0, _
                                                 reader.Item("P1Northing"))
-                    p1Easting = IIf(IsNothing(reader.Item("P1Easting")), 0, _
+                    p1Easting = IIf(IsDBNull(reader.Item("P1Easting")), 0, _
                                                 reader.Item("P1Easting"))
-                    p2Northing = IIf(IsNothing(reader.Item("P2Northing")), 0, _
+                    p2Northing = IIf(IsDBNull(reader.Item("P2Northing")), 0, _
                                                 reader.Item("P2Northing"))
-                    p2Easting = IIf(IsNothing(reader.Item("P2Easting")), 0, _
+                    p2Easting = IIf(IsDBNull(reader.Item("P2Easting")), 0, _
                                                 reader.Item("P2Easting"))
-                    p3Northing = IIf(IsNothing(reader.Item("P3Northing")), 0, _
+                    p3Northing = IIf(IsDBNull(reader.Item("P3Northing")), 0, _
                                                 reader.Item("P3Northing"))
-                    p3Easting = IIf(IsNothing(reader.Item("P3Easting")), 0, _
+                    p3Easting = IIf(IsDBNull(reader.Item("P3Easting")), 0, _
                                                 reader.Item("P3Easting"))
-                    p4Northing = IIf(IsNothing(reader.Item("P4Northing")), 0, _
+                    p4Northing = IIf(IsDBNull(reader.Item("P4Northing")), 0, _
                                                 reader.Item("P4Northing"))
-                    p4Easting = IIf(IsNothing(reader.Item("P4Easting")), 0, _
+                    p4Easting = IIf(IsDBNull(reader.Item("P4Easting")), 0, _
                                                 reader.Item("P4Easting"))
 
                     ' The corners are used in stored order P1 to P4, so the lot polygon follows
@@ -2475,7 +2475,7 @@ Module modExportTemplates
 
     ''' <summary>
     ''' Builds a four-vertex polygon in argument order, with x as easting and y as northing. The
-    ''' first vertex is not repeated at the end.
+    ''' first vertex is repeated at the end to close the ring.
     ''' </summary>
     Private Function GetQuadShape(ByVal dblP1Northing As Double, _
                         ByVal dblP1Easting As Double, _
@@ -2515,6 +2515,12 @@ Module modExportTemplates
         pt.x = dblP4Easting
         pt.y = dblP4Northing
         retval = shp.InsertPoint(pt, 3)
+
+        ' The ring is closed with the first vertex again, as a polygon in a shapefile must be.
+        pt = New MapWinGIS.Point
+        pt.x = dblP1Easting
+        pt.y = dblP1Northing
+        retval = shp.InsertPoint(pt, 4)
 
         GetQuadShape = shp
     End Function

@@ -6,6 +6,8 @@ using System.Windows.Forms;
 using System.Data;
 using System.Text;
 using System.Collections;
+using System.Linq;
+using Microsoft.VisualBasic.FileIO;
 
 namespace PRIVERIO.Common
 {
@@ -323,15 +325,15 @@ namespace PRIVERIO.Common
                         }
                         //***determine index for preceeding columns and current column
                         oCellData[intCellCount].ColIndex = activeCell.Column.Header.VisiblePosition + intPreceedingGroupCols;
-                        // Type names are compared as strings. "Decimal" never equals
-                        // Type.ToString() output, which is "System.Decimal", so decimal cells fall
-                        // through and keep a null Text.
-                        switch (activeCell.Column.DataType.ToString())
+                        // Type names are compared as strings, as Type.ToString() gives them. A
+                        // DBNull cell of any type matches no case and keeps a null Text, which
+                        // becomes an empty field.
+                        switch (activeCell.Value == DBNull.Value ? "" : activeCell.Column.DataType.ToString())
                         {
                             case "System.String":
                                 oCellData[intCellCount].Text = activeCell.Value.ToString();
                                 break;
-                            case "Decimal":
+                            case "System.Decimal":
                                 Decimal decCellValue = (Decimal)activeCell.Value;
                                 oCellData[intCellCount].Text = decCellValue.ToString();
                                 break;
@@ -481,7 +483,7 @@ namespace PRIVERIO.Common
                                         case "System.String":
                                             oCellData[intCellCount].Text = ((System.String)cell.Value).ToString();
                                             break;
-                                        case "Decimal":
+                                        case "System.Decimal":
                                             Decimal decCellValue = (Decimal)cell.Value;
                                             oCellData[intCellCount].Text = decCellValue.ToString();
                                             break;
@@ -620,7 +622,8 @@ namespace PRIVERIO.Common
                 else if (ugGrid.Selected.Rows.Count > 0)
                 {
                     CopyFromGrid(ugGrid);
-                    foreach (UltraGridRow row in ugGrid.Selected.Rows)
+                    // The selection is copied first, since each delete takes its row out of it.
+                    foreach (UltraGridRow row in ugGrid.Selected.Rows.Cast<UltraGridRow>().ToArray())
                     {
                         // Passing false deletes each selected row without the grid's delete
                         // confirmation, because confirmation was already asked above.
@@ -759,6 +762,22 @@ namespace PRIVERIO.Common
         }
 
         /// <summary>
+        /// Splits one clipboard line into its fields. A CSV field may be quoted, so a comma inside
+        /// the quotes stays in that field, as in a,"b,c" giving a and b,c.
+        /// </summary>
+        private static string[] SplitClipboardLine(string strRowText, char chrDelim)
+        {
+            if (chrDelim != ',')
+                return strRowText.Split(chrDelim);
+            TextFieldParser tfpLine = new TextFieldParser(new StringReader(strRowText));
+            tfpLine.SetDelimiters(",");
+            tfpLine.HasFieldsEnclosedInQuotes = true;
+            tfpLine.TrimWhiteSpace = false;
+            // An empty line has no fields to read, and splits as before into one empty field.
+            return tfpLine.ReadFields() ?? strRowText.Split(chrDelim);
+        }
+
+        /// <summary>
         /// Paste data is read as CSV when present, otherwise as tab-separated text. Values are
         /// spread right and down from the active cell, adding DataTable rows as needed. Nothing is
         /// written until read-only and unique checks pass.
@@ -852,7 +871,7 @@ namespace PRIVERIO.Common
                 {
                     return;
                 }
-                sDataList = strRowText.Split(chrDelim);
+                sDataList = SplitClipboardLine(strRowText, chrDelim);
                 do
                 {
                     foreach (string strVal in sDataList)
@@ -903,7 +922,7 @@ namespace PRIVERIO.Common
                     strRowText = sr.ReadLine();
                     if (strRowText == null)
                         break;
-                    sDataList = strRowText.Split(chrDelim);
+                    sDataList = SplitClipboardLine(strRowText, chrDelim);
                     // A line holding only a NUL is treated as the end of the data, since the loop
                     // ends on an empty line.
                     if (strRowText == "\0")
@@ -939,8 +958,10 @@ namespace PRIVERIO.Common
                         DataView tempDV = new DataView(dtTempData);
                         foreach (clsCellData cd2 in oCellDataList)
                         {
-                            if (cd2.ColIndex == colIndex)
-                                tempDV.RowFilter = "[" + dtTempData.Columns[colIndex].ColumnName.Replace("]", "\\]") + "]='" + cd2.Text.Replace("'", "''") + "'";
+                            // Pasted values of other columns are skipped; they have no filter.
+                            if (cd2.ColIndex != colIndex)
+                                continue;
+                            tempDV.RowFilter = "[" + dtTempData.Columns[colIndex].ColumnName.Replace("]", "\\]") + "]='" + cd2.Text.Replace("'", "''") + "'";
                             // A count above 1 means the pasted value matches another row, whether
                             // existing or pasted.
                             if (tempDV.Count > 1)

@@ -106,6 +106,10 @@ Public Class ExplorerTests
 
             Assert.Equal(1, prj.IntegerScalar("SELECT StormSeasonStartDay FROM tblStormSeason WHERE StormSeasonNumber = 1"))
             Assert.Equal(2, prj.IntegerScalar("SELECT StormSeasonStartMonth FROM tblStormSeason WHERE StormSeasonNumber = 1"))
+
+            ' A month the checks can't take is refused, not saved.
+            prj.GridRow("StormSeasonNumber", 2).Cells("StormSeasonStartMonth").Value = DBNull.Value
+            Assert.Equal(6, prj.IntegerScalar("SELECT StormSeasonStartMonth FROM tblStormSeason WHERE StormSeasonNumber = 2"))
         End Using
     End Sub
 

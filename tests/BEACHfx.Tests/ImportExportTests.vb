@@ -197,7 +197,9 @@ Public Class ImportExportTests
             Dim intTarget As Integer = p.Create("Target")
             p.Open(intSource)
             p.Exec(SourceRows)
-            p.Exec("UPDATE tblLotInventory SET P1Easting = 1000, P1Northing = 1000, P2Easting = 1100, P2Northing = 1000, P3Easting = 1100, P3Northing = 1100, P4Easting = 1000, P4Northing = 1100")
+            ' Empty coordinates are written as 0.
+            p.Exec("UPDATE tblLotInventory SET P1Easting = 1000, P1Northing = 1000, P2Easting = NULL, P2Northing = 1000, P3Easting = 1100, P3Northing = 1100, P4Easting = 1000, P4Northing = 1100",
+                   "UPDATE tblReach SET ReachShorewardEndPointEasting = NULL")
             Using answers As New MessageBoxAnswers(), frm As New frmExportStructures(0, Nothing, frmExportStructures.ExportType.Shapefile)
                 frm.txtExportDirectory.Text = p.Gov.Folder & "\Shapes"
                 frm.Show()

@@ -96,12 +96,18 @@ namespace PRIVERIO.Common.Tests
         [Fact]
         public void CopyPutsSelectedCellsOnTheClipboardAsTabSeparatedRows()
         {
+            table.Columns.Add("Cost", typeof(decimal));
+            table.Rows[0]["Cost"] = 12.5m;
+            table.Rows[1]["Depth"] = DBNull.Value;
             Cell(0, "Name").Activate();
             Cell(0, "Name").Selected = true;
             Cell(0, "Code").Selected = true;
+            Cell(0, "Cost").Selected = true;
             Cell(1, "Name").Selected = true;
+            Cell(1, "Depth").Selected = true;
             Key(Keys.Control | Keys.C);
-            Assert.Equal("a\t\t1" + Environment.NewLine + "b" + Environment.NewLine, Clipboard.GetText());
+            // A decimal is copied as its number and an empty number cell as an empty field.
+            Assert.Equal("a\t\t1\t12.5" + Environment.NewLine + "b\t" + Environment.NewLine, Clipboard.GetText());
         }
 
         [Fact]
@@ -127,6 +133,16 @@ namespace PRIVERIO.Common.Tests
             Assert.Equal(4, table.Rows.Count);
             Assert.Equal(new object[] { "a", "x", "y", "z" }, table.Rows.Cast<DataRow>().Select(r => r["Name"]).ToArray());
             Assert.Equal(new object[] { 1.5, 7.0, 8.0, 9.0 }, table.Rows.Cast<DataRow>().Select(r => r["Depth"]).ToArray());
+
+            // Comma-separated data, as a spreadsheet puts it on the clipboard: a quoted comma stays in its field.
+            var csv = new DataObject();
+            csv.SetData(DataFormats.CommaSeparatedValue, new System.IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes("\"x,y\",6" + Environment.NewLine)));
+            Clipboard.SetDataObject(csv);
+            Cell(0, "Name").Activate();
+            Key(Keys.Control | Keys.V);
+            Assert.Empty(messages);
+            Assert.Equal("x,y", table.Rows[0]["Name"]);
+            Assert.Equal(6.0, table.Rows[0]["Depth"]);
         }
 
         [Fact]
@@ -143,12 +159,20 @@ namespace PRIVERIO.Common.Tests
         [Fact]
         public void PasteThatRepeatsAUniqueValueIsRefused()
         {
+            // A new value pasted into a unique column after a plain one is accepted.
+            table.Columns["Depth"].ExtendedProperties["UniqueColumn"] = true;
+            Clipboard.SetText("x\t9.5" + Environment.NewLine);
+            Cell(0, "Name").Activate();
+            Key(Keys.Control | Keys.V);
+            Assert.Empty(messages);
+            Assert.Equal(9.5, table.Rows[0]["Depth"]);
+
             table.Columns["Name"].ExtendedProperties["UniqueColumn"] = true;
             Clipboard.SetText("c" + Environment.NewLine);
             Cell(0, "Name").Activate();
             Key(Keys.Control | Keys.V);
             Assert.Equal(new[] { "Paste Error" }, messages);
-            Assert.Equal("a", table.Rows[0]["Name"]);
+            Assert.Equal("x", table.Rows[0]["Name"]);
         }
 
         [Fact]
